@@ -1,4 +1,4 @@
-Imports SolidEdgeFramework_PBU
+Imports SolidEdgeFramework_VALRETIA
 Imports System.Runtime.InteropServices
 Imports System.Reflection
 
@@ -38,7 +38,7 @@ Public Class PBUAddin
         Dim Ex As Exception
 
         m_addin = AddInInstance
-        m_application = DirectCast(Application, SolidEdgeFramework_PBU.Application)
+        m_application = DirectCast(Application, SolidEdgeFramework_VALRETIA.Application)
 
         'main version is the first part of the Solid Edge version (211.00.03.00)
         Dim sVersion As String = m_application.Version
@@ -81,11 +81,11 @@ Public Class PBUAddin
         If Not (m_addin Is Nothing) Then
             ' The COM references are released and cleared so the host can unload the add-in and
             ' nothing uses them again.
-            Marshal.ReleaseComObject(m_addin)
+            If Marshal.IsComObject(m_addin) Then Marshal.ReleaseComObject(m_addin)
             m_addin = Nothing
         End If
         If Not (m_application Is Nothing) Then
-            Marshal.ReleaseComObject(m_application)
+            If Marshal.IsComObject(m_application) Then Marshal.ReleaseComObject(m_application)
             m_application = Nothing
         End If
 
@@ -177,7 +177,7 @@ Public Class PBUAddin
     ''' Nothing is skipped, so this can be called on references that were never assigned.
     ''' </summary>
     Private Sub ReleaseCOM(ByVal ThisObject As Object)
-        If Not ThisObject Is Nothing Then
+        If Not ThisObject Is Nothing AndAlso Marshal.IsComObject(ThisObject) Then
             Marshal.ReleaseComObject(ThisObject)
         End If
     End Sub

@@ -3,7 +3,7 @@ Option Strict Off
 Imports System
 Imports System.Collections.Generic
 Imports System.Windows.Forms
-Imports SolidEdgeFramework_PBU
+Imports SolidEdgeFramework_VALRETIA
 Imports INIFileInterop
 Imports Microsoft.Win32.Registry
 

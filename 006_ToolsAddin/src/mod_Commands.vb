@@ -261,7 +261,7 @@ Module mod_Commands
             m_SolidEdgeInstallData = New SolidEdgeInstallData_VALRETIA.SEInstallDataClass
             m_SeCulture = System.Globalization.CultureInfo.GetCultureInfo(m_SolidEdgeInstallData.GetLanguageID).Name
             LangFound = LangFound & ", SE: " & m_SeCulture
-            If m_SolidEdgeInstallData IsNot Nothing Then
+            If m_SolidEdgeInstallData IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(m_SolidEdgeInstallData) Then
                 Runtime.InteropServices.Marshal.ReleaseComObject(m_SolidEdgeInstallData)
             End If
         End If

@@ -1,5 +1,5 @@
 Imports SolidEdge.Framework.v105
-Friend Class PBUTools_Licenses
+Friend Class VALRETIATools_Licenses
 
     Public Enum LicenseStatus
         LicenseInvalid = -1
@@ -200,7 +200,7 @@ Friend Class PBUTools_Licenses
         TestLicense = (Status = LicenseStatus.LicenseOK)
     End Function
 
-    Public Sub SetToolLicenses(ByVal TheTools As PBUTools, _
+    Public Sub SetToolLicenses(ByVal TheTools As VALRETIATools, _
                                ByVal ThisVersion As Integer)
         'set licences to the tools in toolcollection
 
