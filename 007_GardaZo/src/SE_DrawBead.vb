@@ -125,25 +125,25 @@ Module SE_DrawBead
 
         If Not m_oArrow1 Is Nothing Then
             m_oArrow1.Delete()
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oArrow1)
+            If System.Runtime.InteropServices.Marshal.IsComObject(m_oArrow1) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oArrow1)
             m_oArrow1 = Nothing
         End If
 
         If Not m_oArrow2 Is Nothing Then
             m_oArrow2.Delete()
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oArrow2)
+            If System.Runtime.InteropServices.Marshal.IsComObject(m_oArrow2) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oArrow2)
             m_oArrow2 = Nothing
         End If
 
         If Not m_oHighlight1 Is Nothing Then
             m_oHighlight1.Delete()
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oHighlight1)
+            If System.Runtime.InteropServices.Marshal.IsComObject(m_oHighlight1) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oHighlight1)
             m_oHighlight1 = Nothing
         End If
 
         If Not m_oHighlight2 Is Nothing Then
             m_oHighlight2.Delete()
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oHighlight2)
+            If System.Runtime.InteropServices.Marshal.IsComObject(m_oHighlight2) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oHighlight2)
             m_oHighlight2 = Nothing
         End If
 
@@ -175,30 +175,30 @@ Module SE_DrawBead
 
         If Not m_oArrow1 Is Nothing Then
             m_oArrow1.Delete()
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oArrow1)
+            If System.Runtime.InteropServices.Marshal.IsComObject(m_oArrow1) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oArrow1)
             m_oArrow1 = Nothing
         End If
 
         If Not m_oArrow2 Is Nothing Then
             m_oArrow2.Delete()
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oArrow2)
+            If System.Runtime.InteropServices.Marshal.IsComObject(m_oArrow2) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oArrow2)
             m_oArrow2 = Nothing
         End If
 
         If Not m_oHighlight1 Is Nothing Then
             m_oHighlight1.Delete()
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oHighlight1)
+            If System.Runtime.InteropServices.Marshal.IsComObject(m_oHighlight1) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oHighlight1)
             m_oHighlight1 = Nothing
         End If
 
         If Not m_oHighlight2 Is Nothing Then
             m_oHighlight2.Delete()
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oHighlight2)
+            If System.Runtime.InteropServices.Marshal.IsComObject(m_oHighlight2) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oHighlight2)
             m_oHighlight2 = Nothing
         End If
 
         If Not m_oSelectedObject Is Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oSelectedObject)
+            If System.Runtime.InteropServices.Marshal.IsComObject(m_oSelectedObject) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oSelectedObject)
             m_oSelectedObject = Nothing
         End If
 
@@ -208,7 +208,7 @@ Module SE_DrawBead
     ''' With an object it only restyles it. With Nothing it removes both arrows and the section
     ''' highlight, but leaves m_oHighlight1 in place.
     ''' </summary>
-    Public Sub UpdateHighlight(ByRef oAppl As SolidEdgeFramework_VALRETIA.Application, ByRef oObject As Object)
+    Public Sub UpdateHighlight(ByRef oAppl As SolidEdgeFramework_VALRETIA.Application, Optional ByRef oObject As Object = Nothing)
         Dim oStyle As GeometryStyle2d = Nothing
         If Not oObject Is Nothing Then
             oStyle = oObject.Style
@@ -217,18 +217,18 @@ Module SE_DrawBead
         Else
             If Not m_oArrow1 Is Nothing Then
                 m_oArrow1.Delete()
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oArrow1)
+                If System.Runtime.InteropServices.Marshal.IsComObject(m_oArrow1) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oArrow1)
                 m_oArrow1 = Nothing
             End If
             If Not m_oArrow2 Is Nothing Then
                 m_oArrow2.Delete()
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oArrow2)
+                If System.Runtime.InteropServices.Marshal.IsComObject(m_oArrow2) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oArrow2)
                 m_oArrow2 = Nothing
             End If
 
             If Not m_oHighlight2 Is Nothing Then
                 m_oHighlight2.Delete()
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oHighlight2)
+                If System.Runtime.InteropServices.Marshal.IsComObject(m_oHighlight2) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(m_oHighlight2)
                 m_oHighlight2 = Nothing
             End If
 
@@ -1325,7 +1325,7 @@ Module SE_DrawBead
                 pTempInEndCurve.Copy(pTempInEnd.RotatePoint(dCreatedArcEndAngle))
 
                 oArc2d(0) = oArcs2d.AddByCenterStartEnd(m_pCenter.x + pTempInEndCurve.x, m_pCenter.y + pTempInEndCurve.y, m_pCenter.x + pTempCurve.x, m_pCenter.y + pTempCurve.y, m_pCenter.x + pTempEndCurve.x, m_pCenter.y + pTempEndCurve.y)
-                oGroup(0).AddToGroup(1, oArc2d(0))
+                oGroup(0).AddToGroup(1, oArc2d)
             Next nBeadCounter
             oGroup(0).UserDefinedName = "Schweißung " & goUom.FormatUnit(UnitDistance, Weld2D.BeadSize / 1000)
         End If

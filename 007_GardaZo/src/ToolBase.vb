@@ -264,7 +264,7 @@ Module ToolBase
     ''' </summary>
     Friend Sub ReleaseCOM(ByVal this As Object)
         If this IsNot Nothing Then
-            Runtime.InteropServices.Marshal.ReleaseComObject(this)
+            If Runtime.InteropServices.Marshal.IsComObject(this) Then Runtime.InteropServices.Marshal.ReleaseComObject(this)
         End If
     End Sub
 End Module

@@ -6,7 +6,7 @@ Imports ToolBase
 Imports SolidEdgeFramework_VALRETIA
 Imports SolidEdgeConstants_VALRETIA
 Imports SolidEdgeDraft_VALRETIA
-Imports VALRETIA_2D_Arithmetik
+Imports VALRETIA_Arithmetik2D
 
 Public Class frmSchweissnaht
     Inherits System.Windows.Forms.Form

@@ -98,6 +98,158 @@ Namespace SolidEdgeFramework_VALRETIA
     Public Class Application
         Public Property Version As String = "105.00.00.00"
         Public Property ActiveDocument As Object
+        ' Weld2D (007): the main window, status bar, commands and global parameters.
+        Public Property hWnd As Integer
+        Public Property StatusBar As String = ""
+        Public Property WindowState As Integer
+        ''' <summary>The commands CreateCommand made, in order: the host's part reaches them here.</summary>
+        Public ReadOnly Property Commands As New List(Of Command)
+        ''' <summary>What GetGlobalParameter answers; a parameter not held leaves the value as it is.</summary>
+        Public ReadOnly Property GlobalParameters As New Dictionary(Of ApplicationGlobalConstants, Object)
+
+        Public Sub SetOLERequestPendingTimeout(ByVal Timeout As Integer)
+        End Sub
+
+        Public Sub SetOLEServerBusyTimeout(ByVal Timeout As Integer)
+        End Sub
+
+        Public Function CreateCommand(ByVal CommandFlags As Integer) As Command
+            Dim NewCommand As New Command
+            Commands.Add(NewCommand)
+            Return NewCommand
+        End Function
+
+        Public Sub GetGlobalParameter(ByVal Parameter As ApplicationGlobalConstants, ByRef Value As Object)
+            If GlobalParameters.ContainsKey(Parameter) Then Value = GlobalParameters(Parameter)
+        End Sub
+    End Class
+
+    Public Enum ApplicationGlobalConstants
+        seApplicationGlobalSelectedElementColor = 1
+        seApplicationGlobalHighlightedElementColor = 2
+    End Enum
+
+    ''' <summary>The kinds of object (the Type property); the same values as SolidEdgeConstants_VALRETIA.ObjectType.</summary>
+    Public Enum ObjectType
+        igReference = 1
+        igLine2d = 2
+        igArc2d = 3
+        igCircle2d = 4
+        igDVLine2d = 5
+        igDVArc2d = 6
+        igDVCircle2d = 7
+    End Enum
+
+    ''' <summary>
+    ''' A command that an add-in created. The host's part: Start raises Activate; Done = True
+    ''' (the first time) raises Terminate.
+    ''' </summary>
+    Public Class Command
+        Public Event Activate()
+        Public Event Deactivate()
+        Public Event Terminate()
+        Public ReadOnly Property Mouse As New Mouse
+        Private m_Done As Boolean
+
+        Public Sub Start()
+            RaiseEvent Activate()
+        End Sub
+
+        Public Property Done As Boolean
+            Get
+                Return m_Done
+            End Get
+            Set(ByVal value As Boolean)
+                If value And Not m_Done Then
+                    m_Done = True
+                    RaiseEvent Terminate()
+                End If
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>
+    ''' A command's mouse. The host's part: Click raises MouseClick with the picked object;
+    ''' Move raises MouseMove, only while EnabledMove is set, as the host does.
+    ''' </summary>
+    Public Class Mouse
+        Public Event MouseClick(ByVal sButton As Short, ByVal sShift As Short, ByVal dX As Double, ByVal dY As Double, ByVal dZ As Double, ByVal pWindowDispatch As Object, ByVal lKeyPointType As Integer, ByVal pGraphicDispatch As Object)
+        Public Event MouseMove(ByVal sButton As Short, ByVal sShift As Short, ByVal dX As Double, ByVal dY As Double, ByVal dZ As Double, ByVal pWindowDispatch As Object, ByVal lKeyPointType As Integer, ByVal pGraphicDispatch As Object)
+        Public Property EnabledMove As Boolean
+        Public Property EnabledDrag As Boolean
+        Public Property WindowTypes As Integer
+        Public Property LocateMode As Integer
+        Public ReadOnly Property LocateFilter As New List(Of Integer)
+
+        Public Sub ClearLocateFilter()
+            LocateFilter.Clear()
+        End Sub
+
+        Public Sub AddToLocateFilter(ByVal Filter As Integer)
+            LocateFilter.Add(Filter)
+        End Sub
+
+        Public Sub Click(ByVal sButton As Short, ByVal dX As Double, ByVal dY As Double, Optional ByVal pGraphic As Object = Nothing)
+            RaiseEvent MouseClick(sButton, 0, dX, dY, 0, Nothing, 0, pGraphic)
+        End Sub
+
+        Public Sub Move(ByVal dX As Double, ByVal dY As Double)
+            If EnabledMove Then RaiseEvent MouseMove(0, 0, dX, dY, 0, Nothing, 0, Nothing)
+        End Sub
+    End Class
+
+    Public Class LinearStyle
+        Public Property Name As String = ""
+        Public Property Width As Double
+    End Class
+
+    ''' <summary>A document's line styles. Item and Active fail for a name that is not there, as in the host.</summary>
+    Public Class LinearStyles
+        Public ReadOnly Property Styles As New List(Of LinearStyle)
+        Private m_Active As String = ""
+
+        Public Property Active As String
+            Get
+                Return m_Active
+            End Get
+            Set(ByVal value As String)
+                m_Active = Item(value).Name
+            End Set
+        End Property
+
+        ''' <summary>By name, or by position from 1.</summary>
+        Public Function Item(ByVal Index As Object) As LinearStyle
+            If TypeOf Index Is String Then
+                For Each Style As LinearStyle In Styles
+                    If Style.Name = CStr(Index) Then Return Style
+                Next
+                Throw New ArgumentException("No linear style " & CStr(Index))
+            End If
+            Return Styles(CInt(Index) - 1)
+        End Function
+
+        ''' <summary>A new style with the width of the style named Parent (0 without one).</summary>
+        Public Function Add(ByVal Name As String, ByVal Parent As String) As LinearStyle
+            Dim Style As New LinearStyle With {.Name = Name}
+            For Each Other As LinearStyle In Styles
+                If Other.Name = Parent Then Style.Width = Other.Width
+            Next
+            Styles.Add(Style)
+            Return Style
+        End Function
+    End Class
+
+    ''' <summary>A document's units: distances are held in metres and typed and shown in mm.</summary>
+    Public Class UnitsOfMeasure
+        Public Function ParseUnit(ByVal UnitType As Integer, ByVal ParseInString As String) As Double
+            Dim Text As String = ParseInString.Trim()
+            If Text.EndsWith("mm") Then Text = Text.Substring(0, Text.Length - 2).Trim()
+            Return Double.Parse(Text) / 1000
+        End Function
+
+        Public Function FormatUnit(ByVal UnitType As Integer, ByVal Value As Double) As String
+            Return Math.Round(Value * 1000, 6).ToString() & " mm"
+        End Function
     End Class
 
 End Namespace
