@@ -1260,7 +1260,7 @@ Module SE_DrawBead
                 pTempEnd.x = dInRadius
                 pTempEnd.y = 0
                 pTempInEnd.x = dOutRadius
-                pTempInEnd.y = -dBeadHalfOver2 'Verfügbare Breite bis Linie
+                pTempInEnd.y = dBeadHalfOver2 'Verfügbare Breite bis Linie
 
                 ' Applies the margin. For sides 2 and 3 it is negative and is taken off the high
                 ' angle.
@@ -1310,7 +1310,7 @@ Module SE_DrawBead
             pTempEnd.x = dInRadius
             pTempEnd.y = 0
             pTempInEnd.x = dOutRadius
-            pTempInEnd.y = -dBeadHalfOver2 'Verfügbare Breite bis Linie
+            pTempInEnd.y = dBeadHalfOver2 'Verfügbare Breite bis Linie
 
             Dim pTempCurve As New cls2DArithmetik.Point2D
             Dim pTempEndCurve As New cls2DArithmetik.Point2D
