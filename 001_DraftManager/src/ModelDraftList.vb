@@ -1,6 +1,6 @@
 Imports SolidEdgeAssembly_PBU
-Imports SolidEdgeFramework_PBU
-Imports SolidEdgeConstants_PBU
+Imports SolidEdgeFramework_VALRETIA
+Imports SolidEdgeConstants_VALRETIA
 Imports System.Text
 Module ModelDraftList
     'Constants needed for the ListView
@@ -115,7 +115,7 @@ Module ModelDraftList
 
     'does touch all items in the model and fills the ListView with the results
     'returns the number of Levels found
-    Public Function ReadAllInfosAndList(ByVal SEAppl As SolidEdgeFramework_PBU.Application, ByVal oTC As SolidEdgeTCE, _
+    Public Function ReadAllInfosAndList(ByVal SEAppl As SolidEdgeFramework_VALRETIA.Application, ByVal oTC As SolidEdgeTCE, _
                                         ByVal ListV As ListView, ByVal Progress As ToolStripProgressBar, _
                                         ByRef EnableFunctions As Boolean) As Integer
         Dim IsAsmOK As Boolean
@@ -138,7 +138,7 @@ Module ModelDraftList
         EnableFunctions = False
 
         'drafts have no occurrence tree to traverse
-        If oModel.Type = SolidEdgeConstants_PBU.DocumentTypeConstants.igDraftDocument Then
+        If oModel.Type = SolidEdgeConstants_VALRETIA.DocumentTypeConstants.igDraftDocument Then
             ' Assigning False stores 0, so for a draft document the lists stay empty and the
             ' ListView is not filled.
             NumLevels = False
@@ -213,7 +213,7 @@ Module ModelDraftList
                         ' of the revision and adds one row per draft. Each row is added before the
                         ' draft columns are overwritten for the next match. A model without drafts
                         ' gets a single row with empty draft columns.
-                        If DftList.Keys(iSrt).StartsWith(CmpVal) Then
+                        If DftList.Keys(iSrt).StartsWith(CmpVal & "/") Then
                             DraftFound = True
                             Rowstrings(ListColIndex(LIST_COL_DRAFTNAME)) = DftList.Values(iSrt).DatasetName
                             Rowstrings(ListColIndex(LIST_COL_DRAFT_FILENAME)) = DftList.Values(iSrt).FileName
@@ -272,7 +272,7 @@ Module ModelDraftList
                 ' checked out, at the lite download level.
                 If IsDraftLineChecked(ListV, .ItemID, .RevID, .FileName) = True Then
                     If .InCache = False Then
-                        oTC.CheckOutDocumentsFromTeamCenterServer(.ItemID, .RevID, True, .FileName, SolidEdgeFramework_PBU.DocumentDownloadLevel.igDocumentDownloadLevel_Lite)
+                        oTC.CheckOutDocumentsFromTeamCenterServer(.ItemID, .RevID, True, .FileName, SolidEdgeFramework_VALRETIA.DocumentDownloadLevel.igDocumentDownloadLevel_Lite)
                     End If
                 End If
             End With
@@ -293,7 +293,7 @@ Module ModelDraftList
             With DftList.Values(iList)
                 If IsDraftLineChecked(ListV, .ItemID, .RevID, .FileName) = True Then
                     If .InCache = False Then
-                        oTC.CheckOutDocumentsFromTeamCenterServer(.ItemID, .RevID, True, .FileName, SolidEdgeFramework_PBU.DocumentDownloadLevel.igDocumentDownloadLevel_Lite)
+                        oTC.CheckOutDocumentsFromTeamCenterServer(.ItemID, .RevID, True, .FileName, SolidEdgeFramework_VALRETIA.DocumentDownloadLevel.igDocumentDownloadLevel_Lite)
                         ' Marking InCache lets a later FillListView color the row green without
                         ' looking at the disk again.
                         .InCache = True
@@ -307,14 +307,14 @@ Module ModelDraftList
 
     'this will hide all occurrences not marked by a CheckedListBox
     'first traverse the tree and list all occurrences with the needed infos
-    Public Sub ShowAllMarkedParts(ByVal SEAppl As SolidEdgeFramework_PBU.Application, ByVal ListV As ListView, ByVal Progress As ToolStripProgressBar)
+    Public Sub ShowAllMarkedParts(ByVal SEAppl As SolidEdgeFramework_VALRETIA.Application, ByVal ListV As ListView, ByVal Progress As ToolStripProgressBar)
         ' Any exception, including one from a non-assembly active document, ends in the empty
         ' Catch. AsmDoc is released outside the Try, so that happens in every case.
         Dim bDonotCare As Boolean
         Dim AsmDoc As AssemblyDocument = Nothing
         Try
             AsmDoc = SEAppl.ActiveDocument
-            If AsmDoc.Type = SolidEdgeFramework_PBU.DocumentTypeConstants.igAssemblyDocument Then
+            If AsmDoc.Type = SolidEdgeFramework_VALRETIA.DocumentTypeConstants.igAssemblyDocument Then
                 TraverseOccurrenceTree(TraverseFunction.ShowParts, True, 0, CurrentDisplayedAsmLevels, AsmDoc, Nothing, Nothing, _
                                    ListV, Progress, bDonotCare)
             End If
@@ -628,7 +628,7 @@ Module ModelDraftList
                         .IsCheckedOut = oTC.IsTeamCenterFileCheckedOut(.FullFileName)
                     End With
                     ' For item 100, revision A and file x.dft the key is "100/A/x.dft", which
-                    ' FillListView finds with the prefix "100/A".
+                    ' FillListView finds with the prefix "100/A/".
                     DftList.Add((ti.ItemID & "/" & ti.RevID & "/" & FileName), fi)
                 ElseIf vRe(iR).ToString.ToLower.EndsWith("pdf") Then
                     FileName = vRe(iR).ToString()

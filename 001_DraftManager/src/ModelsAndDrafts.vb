@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
-Imports SolidEdgeFramework_PBU
-Imports SolidEdgeConstant_PBU
+Imports SolidEdgeFramework_VALRETIA
+Imports SolidEdgeConstants_VALRETIA
 Imports SolidEdgeAssembly_PBU
 
 
@@ -15,10 +15,10 @@ Imports ToolBase
 ''' load-to-cache, show-marked and filter actions on the checked rows.
 ''' </summary>
 Public Class ModelsAndDrafts
-    Private m_oTc As SolidEdgeFramework_PBU.SolidEdgeTCE
+    Private m_oTc As SolidEdgeFramework_VALRETIA.SolidEdgeTCE
 
-    Private m_SEAppl As SolidEdgeFramework_PBU.Application
-    Private m_SECommand As SolidEdgeFramework_PBU.Command
+    Private m_SEAppl As SolidEdgeFramework_VALRETIA.Application
+    Private m_SECommand As SolidEdgeFramework_VALRETIA.Command
     Private m_IsTcOn As Boolean
     Private m_IsUserLoggedIn As Boolean
     Private m_FilterOn As Boolean = False
@@ -41,20 +41,20 @@ Public Class ModelsAndDrafts
 #End Region
 
 #Region "Properties"
-    Public Property [SEAppl]() As SolidEdgeFramework_PBU.Application
+    Public Property [SEAppl]() As SolidEdgeFramework_VALRETIA.Application
         Get
             Return m_SEAppl
         End Get
-        Set(ByVal value As SolidEdgeFramework_PBU.Application)
+        Set(ByVal value As SolidEdgeFramework_VALRETIA.Application)
             m_SEAppl = value
         End Set
     End Property
 
-    Public Property [SECmd]() As SolidEdgeFramework_PBU.Command
+    Public Property [SECmd]() As SolidEdgeFramework_VALRETIA.Command
         Get
             Return m_SECommand
         End Get
-        Set(ByVal value As SolidEdgeFramework_PBU.Command)
+        Set(ByVal value As SolidEdgeFramework_VALRETIA.Command)
             If value Is Nothing Then
                 m_SECommand = Nothing
             Else

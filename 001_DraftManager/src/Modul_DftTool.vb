@@ -109,7 +109,7 @@ End Sub
 ''' <summary>
 ''' Change is True when switching modes, so the current form position replaces the stored one.
 ''' </summary>
-Public Sub SetFormMode(ByRef ThisForm As Windows.Forms.Form, ByRef SEAppl As SolidEdgeFramework_PBU.Application, _
+Public Sub SetFormMode(ByRef ThisForm As Windows.Forms.Form, ByRef SEAppl As SolidEdgeFramework_VALRETIA.Application, _
                        ByVal Change As Boolean, ByVal FrmFloating As Boolean, ByRef FrmLeft As Integer, ByRef FrmTop As Integer)
 
         'set the form mode, floating or docked
@@ -258,7 +258,7 @@ End Sub
 ''' The tested point is the position plus 4 and 65, plus the window's top-left. For a window at 0,0
 ''' sized 1000 by 800, position 10,120 tests 14,185, which lies inside, so the position is kept.
 ''' </summary>
-Private Sub GetFormAppPosition(ByRef oApp As SolidEdgeFramework_PBU.Application, ByRef xPos As Integer, ByRef yPos As Integer)
+Private Sub GetFormAppPosition(ByRef oApp As SolidEdgeFramework_VALRETIA.Application, ByRef xPos As Integer, ByRef yPos As Integer)
     ' if the window is NOT on a screen make sure it is
     Dim winRect As Drawing.Rectangle
     Dim FormPos As Point
@@ -346,7 +346,7 @@ End Function
    
         ' Because the parameter is ByVal, clearing this only clears the local copy. The caller's
         ' variable still holds the released object and must not be used again.
-        If this IsNot Nothing Then
+        If this IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(this) Then
             Runtime.InteropServices.Marshal.ReleaseComObject(this)
             this = Nothing
         End If

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Imports SolidEdgeFramework_PBU
+Imports SolidEdgeFramework_VALRETIA
 Imports System.Runtime.InteropServices
 
 Module SEPropertyFunctions
@@ -101,9 +101,9 @@ Module SEPropertyFunctions
                                     ByVal PropCollection As String, _
                                     ByVal PropName As String) As String
 
-        Dim cNrm As SolidEdgeFramework_PBU.PropertySets = Nothing
-        Dim cLevelProps As SolidEdgeFramework_PBU.Properties = Nothing
-        Dim cLevelProp As SolidEdgeFramework_PBU.Property = Nothing
+        Dim cNrm As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
+        Dim cLevelProps As SolidEdgeFramework_VALRETIA.Properties = Nothing
+        Dim cLevelProp As SolidEdgeFramework_VALRETIA.Property = Nothing
         Dim sValue As String = ""
 
         ' Every IndentLog must be matched by UnindentLog on all exit paths, or later log lines
@@ -176,9 +176,9 @@ Module SEPropertyFunctions
     Public Function GetDocPropertyByID(ByRef SEDocument As Object, _
                                          ByVal PropID As epbuFileProperties, _
                                          ByRef Propname As String) As String
-        Dim cNrm As SolidEdgeFramework_PBU.PropertySets = Nothing
-        Dim cLevelProps As SolidEdgeFramework_PBU.Properties = Nothing
-        Dim cLevelProp As SolidEdgeFramework_PBU.Property = Nothing
+        Dim cNrm As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
+        Dim cLevelProps As SolidEdgeFramework_VALRETIA.Properties = Nothing
+        Dim cLevelProp As SolidEdgeFramework_VALRETIA.Property = Nothing
         Dim sValue As String = ""
 
         g_logging.IndentLog()
@@ -330,9 +330,9 @@ Module SEPropertyFunctions
     ''' <returns>String, value or nothing</returns>
     Public Function GetDocCustomProperty(ByRef SEDocument As Object, _
                                          ByRef PropName As String) As String
-        Dim cNrm As SolidEdgeFramework_PBU.PropertySets = Nothing
-        Dim cLevelProps As SolidEdgeFramework_PBU.Properties = Nothing
-        Dim cLevelProp As SolidEdgeFramework_PBU.Property = Nothing
+        Dim cNrm As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
+        Dim cLevelProps As SolidEdgeFramework_VALRETIA.Properties = Nothing
+        Dim cLevelProp As SolidEdgeFramework_VALRETIA.Property = Nothing
 
         GetDocCustomProperty = ""
 
@@ -383,9 +383,9 @@ Module SEPropertyFunctions
     ''' <returns>Boolean, False or True if available</returns>
     Public Function TestDocCustomPropertyExists(ByRef SEDocument As Object, _
                                       ByRef PropName As String) As Boolean
-        Dim cNrm As SolidEdgeFramework_PBU.PropertySets = Nothing
-        Dim cLevelProps As SolidEdgeFramework_PBU.Properties = Nothing
-        Dim cLevelProp As SolidEdgeFramework_PBU.Property = Nothing
+        Dim cNrm As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
+        Dim cLevelProps As SolidEdgeFramework_VALRETIA.Properties = Nothing
+        Dim cLevelProp As SolidEdgeFramework_VALRETIA.Property = Nothing
 
         TestDocCustomPropertyExists = False
 
@@ -432,9 +432,9 @@ Module SEPropertyFunctions
     ''' <param name="PropName">String, custom property name</param>
     Public Sub DeleteDocCustomProperty(ByRef SEDocument As Object, _
                                     ByRef PropName As String)
-        Dim cNrm As SolidEdgeFramework_PBU.PropertySets = Nothing
-        Dim cLevelProps As SolidEdgeFramework_PBU.Properties = Nothing
-        Dim cLevelProp As SolidEdgeFramework_PBU.Property = Nothing
+        Dim cNrm As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
+        Dim cLevelProps As SolidEdgeFramework_VALRETIA.Properties = Nothing
+        Dim cLevelProp As SolidEdgeFramework_VALRETIA.Property = Nothing
 
         ' A blank name exits before IndentLog, so no UnindentLog is needed on this path.
         If Trim(PropName) = "" Then Exit Sub
@@ -489,9 +489,9 @@ Module SEPropertyFunctions
     Public Function SetDocCustomProperty(ByRef SEDocument As Object, _
                                          ByRef PropName As String, _
                                          ByRef PropValue As Object) As Boolean
-        Dim cNrm As SolidEdgeFramework_PBU.PropertySets = Nothing
-        Dim cLevelProps As SolidEdgeFramework_PBU.Properties = Nothing
-        Dim cLevelProp As SolidEdgeFramework_PBU.Property = Nothing
+        Dim cNrm As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
+        Dim cLevelProps As SolidEdgeFramework_VALRETIA.Properties = Nothing
+        Dim cLevelProp As SolidEdgeFramework_VALRETIA.Property = Nothing
 
         Dim bChanged As Boolean = False
         Dim bRet As Boolean = False
@@ -703,8 +703,8 @@ Module SEPropertyFunctions
     ''' <param name="SEPropSets">Object(Solid Edge Object), PropertySets</param>
     ''' <param name="PropID">Integer, PropertyID (see epbuFileProperties)</param>
     ''' <returns>Object(Solid Edge Object), return the PropertySet for the given PropID</returns>
-    Private Function GetPropCollByID(ByVal SEPropSets As SolidEdgeFramework_PBU.PropertySets, _
-                                     ByVal PropID As epbuFileProperties) As SolidEdgeFramework_PBU.Properties
+    Private Function GetPropCollByID(ByVal SEPropSets As SolidEdgeFramework_VALRETIA.PropertySets, _
+                                     ByVal PropID As epbuFileProperties) As SolidEdgeFramework_VALRETIA.Properties
 
         ' Nothing means no set with that name exists in the document.
         GetPropCollByID = Nothing
@@ -754,7 +754,7 @@ Module SEPropertyFunctions
         End Select
 
         Dim iCounterLayerProps As Integer
-        Dim cLevelProps As SolidEdgeFramework_PBU.Properties = Nothing
+        Dim cLevelProps As SolidEdgeFramework_VALRETIA.Properties = Nothing
 
         ' The sets are indexed from 1. The scan returns the first set whose Name matches exactly,
         ' with case-sensitive comparison.
@@ -778,9 +778,13 @@ Module SEPropertyFunctions
     ''' obtained through it may be used after this call. Nothing is ignored.
     ''' </summary>
     Private Sub ReleaseCOM(ByVal this As Object)
-        If this IsNot Nothing Then
+        If this IsNot Nothing AndAlso Marshal.IsComObject(this) Then
             Marshal.ReleaseComObject(this)
         End If
     End Sub
+
+    Friend Enum MsgLogType
+        InfoVerbose
+    End Enum
 
 End Module

@@ -25,9 +25,9 @@ Module SE_Teamcenter
     ''' </summary>
     Dim _TCMode As TCMode = TCMode.NoTeamcenter
 
-    Friend Function GetTCState(ByVal oApp As SolidEdgeFramework_PBU.Application) As TCMode
+    Friend Function GetTCState(ByVal oApp As SolidEdgeFramework_VALRETIA.Application) As TCMode
 
-        Dim oTC As SolidEdgeFramework_PBU.SolidEdgeTCE = Nothing
+        Dim oTC As SolidEdgeFramework_VALRETIA.SolidEdgeTCE = Nothing
         Dim tcActive As Boolean
         _TCMode = TCMode.NoTeamcenter
 
@@ -66,7 +66,7 @@ Module SE_Teamcenter
 
     End Function
 
-    Friend Sub GetDocumentID(ByRef oTC As SolidEdgeFramework_PBU.SolidEdgeTCE, ByVal FilePath As String, ByRef ItemID As String, ByRef RevID As String)
+    Friend Sub GetDocumentID(ByRef oTC As SolidEdgeFramework_VALRETIA.SolidEdgeTCE, ByVal FilePath As String, ByRef ItemID As String, ByRef RevID As String)
         ' Both values are cleared first, so a Nothing oTC or a failed lookup leaves them as empty
         ' strings.
         ItemID = ""
@@ -80,7 +80,7 @@ Module SE_Teamcenter
         End Try
     End Sub
 
-    Friend Sub GetDatasetNameFromFilename(ByRef oTC As SolidEdgeFramework_PBU.SolidEdgeTCE, ByVal FilePath As String, ByRef DatasetName As String)
+    Friend Sub GetDatasetNameFromFilename(ByRef oTC As SolidEdgeFramework_VALRETIA.SolidEdgeTCE, ByVal FilePath As String, ByRef DatasetName As String)
         ' TCE is not correctly implemented
         DatasetName = ""
         Try
@@ -92,8 +92,8 @@ Module SE_Teamcenter
         End Try
     End Sub
 
-    Friend Function GetDatasetNamesOfLastRevision(ByVal oApp As SolidEdgeFramework_PBU.Application, ByVal ItemID As String, ByVal RevFormat As String, ByVal RevSeparator As String, ByRef FoundRevID As String) As ArrayList
-        Dim oTC As SolidEdgeFramework_PBU.SolidEdgeTCE = Nothing
+    Friend Function GetDatasetNamesOfLastRevision(ByVal oApp As SolidEdgeFramework_VALRETIA.Application, ByVal ItemID As String, ByVal RevFormat As String, ByVal RevSeparator As String, ByRef FoundRevID As String) As ArrayList
+        Dim oTC As SolidEdgeFramework_VALRETIA.SolidEdgeTCE = Nothing
 
         ' Returns Nothing unless GetTCState last reported UserLoggedIn, and also when the lookup
         ' fails.
@@ -111,8 +111,8 @@ Module SE_Teamcenter
         End If
     End Function
 
-    Friend Function LoadDatasetOfLastRevisionToCacheSE(ByVal oApp As SolidEdgeFramework_PBU.Application, ByVal ItemID As String, ByVal RevFormat As String, ByVal RevSeparator As String, ByVal Filename As String, ByRef FoundRevision As String) As String
-        Dim oTC As SolidEdgeFramework_PBU.SolidEdgeTCE = Nothing
+    Friend Function LoadDatasetOfLastRevisionToCacheSE(ByVal oApp As SolidEdgeFramework_VALRETIA.Application, ByVal ItemID As String, ByVal RevFormat As String, ByVal RevSeparator As String, ByVal Filename As String, ByRef FoundRevision As String) As String
+        Dim oTC As SolidEdgeFramework_VALRETIA.SolidEdgeTCE = Nothing
         Dim DSList As ArrayList = Nothing
         Dim RevOfLast As String = ""
         Dim DatasetPathName As String = ""
@@ -131,7 +131,7 @@ Module SE_Teamcenter
                     ' the user is not logged in.
                     DatasetPathName = CachePath & "\" & Filename
                     ' Open in tccache
-                    oTC.CheckOutDocumentsFromTeamCenterServer(ItemID, RevOfLast, True, Filename, CType(0, SolidEdgeFramework_PBU.DocumentDownloadLevel))
+                    oTC.CheckOutDocumentsFromTeamCenterServer(ItemID, RevOfLast, True, Filename, CType(0, SolidEdgeFramework_VALRETIA.DocumentDownloadLevel))
                 End If
 
             Catch ex As System.Exception
@@ -144,8 +144,8 @@ Module SE_Teamcenter
         Return DatasetPathName
     End Function
 
-    Friend Function LoadDatasetOfLastRevisionToCache(ByVal oApp As SolidEdgeFramework_PBU.Application, ByVal ItemID As String, ByVal RevFormat As String, ByVal RevSeparator As String, ByVal Filename As String, ByRef FoundRevision As String) As String
-        Dim oTC As SolidEdgeFramework_PBU.SolidEdgeTCE = Nothing
+    Friend Function LoadDatasetOfLastRevisionToCache(ByVal oApp As SolidEdgeFramework_VALRETIA.Application, ByVal ItemID As String, ByVal RevFormat As String, ByVal RevSeparator As String, ByVal Filename As String, ByRef FoundRevision As String) As String
+        Dim oTC As SolidEdgeFramework_VALRETIA.SolidEdgeTCE = Nothing
         Dim DSList As ArrayList = Nothing
         Dim RevOfLast As String = ""
         Dim DatasetPathName As String = ""
@@ -179,7 +179,7 @@ Module SE_Teamcenter
     ''' Returns the lowercased file names of the highest revision found, and puts that revision in
     ''' FoundRevID.
     ''' </summary>
-    Private Function _GetDatasetNamesOfLastRevision(ByVal oTC As SolidEdgeFramework_PBU.SolidEdgeTCE, ByVal ItemID As String, ByVal RevFormat As String, ByVal RevSeparator As String, ByRef FoundRevID As String) As ArrayList
+    Private Function _GetDatasetNamesOfLastRevision(ByVal oTC As SolidEdgeFramework_VALRETIA.SolidEdgeTCE, ByVal ItemID As String, ByVal RevFormat As String, ByVal RevSeparator As String, ByRef FoundRevID As String) As ArrayList
         Dim count As Long
         Dim files As Object = Nothing
         Dim RevLatest As String = ""

@@ -1,6 +1,6 @@
 Option Explicit On
 
-Imports SolidEdgeFramework_PBU
+Imports SolidEdgeFramework_VALRETIA
 
 ''' <summary>
 ''' Owns the running Solid Edge command and the list form for the single tool command.

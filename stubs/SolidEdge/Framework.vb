@@ -93,11 +93,197 @@ Namespace SolidEdgeFramework_VALRETIA
 
     Public Class SolidEdgeDocument
         Public Property Name As String = ""
+        Public Property FullName As String = ""
     End Class
 
     Public Class Application
         Public Property Version As String = "105.00.00.00"
         Public Property ActiveDocument As Object
+        Public Property WindowState As Integer
+        Public Property DisplayAlerts As Boolean = True
+        Public Property ScreenUpdating As Boolean = True
+        Public Property hWnd As Integer
+        ''' <summary>The PDM (Teamcenter) interface; set by the test or host example.</summary>
+        Public Property SolidEdgeTCE As SolidEdgeTCE
+        Public ReadOnly Property ApplicationEvents As Object = New ApplicationEvents()
+        Public ReadOnly Property Documents As New Documents(Me)
+        Private m_LastCommandID As Integer = 40000
+
+        Public Sub SetOLERequestPendingTimeout(ByVal Timeout As Integer)
+        End Sub
+
+        Public Sub SetOLEServerBusyTimeout(ByVal Timeout As Integer)
+        End Sub
+
+        ''' <summary>A new command with its own ID; the host raises BeforeCommandRun/AfterCommandRun around it.</summary>
+        Public Function CreateCommand(ByVal CmdFlags As Integer) As Command
+            m_LastCommandID += 1
+            Return New Command With {.Application = Me, .CommandID = m_LastCommandID}
+        End Function
+    End Class
+
+    ''' <summary>The application's events, as the add-in handles them.</summary>
+    Public Interface ISEApplicationEvents_Event
+        Event AfterActiveDocumentChange(ByVal theDocument As Object)
+        Event AfterDocumentOpen(ByVal theDocument As Object)
+        Event BeforeCommandRun(ByVal theCommandID As Integer)
+        Event AfterCommandRun(ByVal theCommandID As Integer)
+    End Interface
+
+    ''' <summary>The application's event source; the Raise methods are the host's part.</summary>
+    Public Class ApplicationEvents
+        Implements ISEApplicationEvents_Event
+        Public Event AfterActiveDocumentChange(ByVal theDocument As Object) Implements ISEApplicationEvents_Event.AfterActiveDocumentChange
+        Public Event AfterDocumentOpen(ByVal theDocument As Object) Implements ISEApplicationEvents_Event.AfterDocumentOpen
+        Public Event BeforeCommandRun(ByVal theCommandID As Integer) Implements ISEApplicationEvents_Event.BeforeCommandRun
+        Public Event AfterCommandRun(ByVal theCommandID As Integer) Implements ISEApplicationEvents_Event.AfterCommandRun
+
+        Public Sub RaiseAfterActiveDocumentChange(ByVal theDocument As Object)
+            RaiseEvent AfterActiveDocumentChange(theDocument)
+        End Sub
+        Public Sub RaiseAfterDocumentOpen(ByVal theDocument As Object)
+            RaiseEvent AfterDocumentOpen(theDocument)
+        End Sub
+        Public Sub RaiseBeforeCommandRun(ByVal theCommandID As Integer)
+            RaiseEvent BeforeCommandRun(theCommandID)
+        End Sub
+        Public Sub RaiseAfterCommandRun(ByVal theCommandID As Integer)
+            RaiseEvent AfterCommandRun(theCommandID)
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' The open documents (Items). Open makes a document of an existing file, makes it active and
+    ''' raises AfterDocumentOpen and AfterActiveDocumentChange, as the host does.
+    ''' </summary>
+    Public Class Documents
+        Public ReadOnly Items As New List(Of Object)
+        Private ReadOnly m_App As Application
+
+        Public Sub New(ByVal App As Application)
+            m_App = App
+        End Sub
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Items.Count
+            End Get
+        End Property
+
+        Public Function Open(ByVal Filename As String) As Object
+            If Not IO.File.Exists(Filename) Then Throw New IO.FileNotFoundException("Document not found", Filename)
+            Dim Doc As New SolidEdgeDocument With {.Name = IO.Path.GetFileName(Filename.Replace("\"c, "/"c)), .FullName = Filename}
+            Items.Add(Doc)
+            m_App.ActiveDocument = Doc
+            Dim Events = CType(m_App.ApplicationEvents, ApplicationEvents)
+            Events.RaiseAfterDocumentOpen(Doc)
+            Events.RaiseAfterActiveDocumentChange(Doc)
+            Return Doc
+        End Function
+    End Class
+
+    Public Interface DISECommand
+        Property Done As Boolean
+    End Interface
+
+    ''' <summary>
+    ''' A command made by Application.CreateCommand. Start raises the application's
+    ''' BeforeCommandRun and then Activate; Done = True (the first time) raises Terminate and then
+    ''' the application's AfterCommandRun, as the host does around a command.
+    ''' </summary>
+    Public Class Command
+        Implements DISECommand
+        Public Event Activate()
+        Public Event Deactivate()
+        Public Event Terminate()
+        Public Property Application As Application
+        Public Property CommandID As Integer
+        Private m_Done As Boolean
+
+        Public Sub Start()
+            If Application IsNot Nothing Then CType(Application.ApplicationEvents, ApplicationEvents).RaiseBeforeCommandRun(CommandID)
+            RaiseEvent Activate()
+        End Sub
+
+        Public Property Done As Boolean Implements DISECommand.Done
+            Get
+                Return m_Done
+            End Get
+            Set(ByVal value As Boolean)
+                If value AndAlso Not m_Done Then
+                    m_Done = True
+                    RaiseEvent Terminate()
+                    If Application IsNot Nothing Then CType(Application.ApplicationEvents, ApplicationEvents).RaiseAfterCommandRun(CommandID)
+                End If
+            End Set
+        End Property
+    End Class
+
+    Public Enum DocumentTypeConstants
+        igDraftDocument = 2
+        igAssemblyDocument = 3
+    End Enum
+
+    Public Enum DocumentDownloadLevel
+        igDocumentDownloadLevel_Lite = 1
+    End Enum
+
+    ''' <summary>A document's property sets (Item: 1-based index or name).</summary>
+    Public Class PropertySets
+        Public ReadOnly Sets As New List(Of Properties)
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Sets.Count
+            End Get
+        End Property
+
+        Default Public ReadOnly Property Item(ByVal Index As Object) As Properties
+            Get
+                If TypeOf Index Is String Then Return Sets.First(Function(p) p.Name = CStr(Index))
+                Return Sets(CInt(Index) - 1)
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>One property set (Item: 1-based index or name; a missing name throws).</summary>
+    Public Class Properties
+        Public Property Name As String = ""
+        Public ReadOnly Items As New List(Of [Property])
+
+        Default Public ReadOnly Property Item(ByVal Index As Object) As [Property]
+            Get
+                If TypeOf Index Is String Then Return Items.First(Function(p) p.Name = CStr(Index))
+                Return Items(CInt(Index) - 1)
+            End Get
+        End Property
+
+        Public Function PropertyByID(ByVal ID As Integer) As [Property]
+            Return Items.First(Function(p) p.ID = ID)
+        End Function
+
+        ''' <summary>Adds the property; one of the same name is replaced.</summary>
+        Public Function Add(ByVal Name As String, ByVal Value As Object) As [Property]
+            Items.RemoveAll(Function(p) p.Name = Name)
+            Dim NewProp As New [Property] With {.Name = Name, .Value = Value, .Parent = Me}
+            Items.Add(NewProp)
+            Return NewProp
+        End Function
+
+        Public Sub Save()
+        End Sub
+    End Class
+
+    Public Class [Property]
+        Public Property Name As String = ""
+        Public Property Value As Object
+        Public Property ID As Integer
+        Public Property Type As Integer
+        Public Property Parent As Properties
+
+        Public Sub Delete()
+            Parent.Items.Remove(Me)
+        End Sub
     End Class
 
 End Namespace

@@ -26,8 +26,8 @@ Imports System.IO
 ' 05.08.2015  Default Language standardisiert
 '*****************************************************************************************
 
-Public Class PBUToolInfo
-    Implements Global.PBUTool.PBUToolInterfaces.IPBUToolInfo
+Public Class VALRETIAToolInfo
+    Implements Global.VALRETIATool.VALRETIAToolInterfaces.IPBUToolInfo
 
 #Region "local declarations"
     ''' <summary>
@@ -48,7 +48,7 @@ Public Class PBUToolInfo
     ''' The first call loads the default language. Later calls return the cached culture, which may
     ''' be empty after a failed load.
     ''' </summary>
-    Public Function GetLanguage() As String Implements Global.PBUTool.PBUToolInterfaces.IPBUToolInfo.GetLanguage
+    Public Function GetLanguage() As String Implements Global.VALRETIATool.VALRETIAToolInterfaces.IPBUToolInfo.GetLanguage
         If m_Nls Is Nothing Then
             m_Nls = New NLS
             m_culture = SetMyLanguage(ToolBase.MY_TOOL_DEFAULT_LANGUAGE)
@@ -57,7 +57,7 @@ Public Class PBUToolInfo
         Return m_culture
     End Function
 
-    Public Sub SetLanguage(Language As String) Implements Global.PBUTool.PBUToolInterfaces.IPBUToolInfo.SetLanguage
+    Public Sub SetLanguage(Language As String) Implements Global.VALRETIATool.VALRETIAToolInterfaces.IPBUToolInfo.SetLanguage
         If m_Nls Is Nothing Then
             m_Nls = New NLS
         End If
@@ -66,28 +66,28 @@ Public Class PBUToolInfo
     End Sub
 
 
-    Public Function GetToolShortName() As String Implements Global.PBUTool.PBUToolInterfaces.IPBUToolInfo.GetToolShortName
+    Public Function GetToolShortName() As String Implements Global.VALRETIATool.VALRETIAToolInterfaces.IPBUToolInfo.GetToolShortName
         Return ToolBase.MY_SHORT_NAME
     End Function
 
-    Public Function GetToolName() As String Implements Global.PBUTool.PBUToolInterfaces.IPBUToolInfo.GetToolName
+    Public Function GetToolName() As String Implements Global.VALRETIATool.VALRETIAToolInterfaces.IPBUToolInfo.GetToolName
         Return m_ToolName
     End Function
 
-    Public Function GetToolDescription() As String Implements Global.PBUTool.PBUToolInterfaces.IPBUToolInfo.GetToolDescription
+    Public Function GetToolDescription() As String Implements Global.VALRETIATool.VALRETIAToolInterfaces.IPBUToolInfo.GetToolDescription
         Return m_ToolDescription
     End Function
 
-    Public Function GetToolIndex() As Integer Implements Global.PBUTool.PBUToolInterfaces.IPBUToolInfo.GetToolIndex
+    Public Function GetToolIndex() As Integer Implements Global.VALRETIATool.VALRETIAToolInterfaces.IPBUToolInfo.GetToolIndex
         'Version/OldName/Toolindex
         Return ToolBase.MY_TOOL_INDEX
     End Function
 
-    Public Function GetToolKey() As String Implements Global.PBUTool.PBUToolInterfaces.IPBUToolInfo.GetToolKey
+    Public Function GetToolKey() As String Implements Global.VALRETIATool.VALRETIAToolInterfaces.IPBUToolInfo.GetToolKey
         Return ToolBase.MY_TOOL_UID
     End Function
 
-    Public Function GetToolSEVersion() As Integer Implements Global.PBUTool.PBUToolInterfaces.IPBUToolInfo.GetToolSEVersion
+    Public Function GetToolSEVersion() As Integer Implements Global.VALRETIATool.VALRETIAToolInterfaces.IPBUToolInfo.GetToolSEVersion
         Return ToolBase.MY_SE_VERSION
     End Function
 

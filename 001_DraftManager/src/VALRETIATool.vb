@@ -1,7 +1,7 @@
 Option Explicit On
 
-Imports SolidEdgeFramework_PBU
-Imports PBUTool.PBUToolInterfaces
+Imports SolidEdgeFramework_VALRETIA
+Imports VALRETIATool.VALRETIAToolInterfaces
 
 '*****************************************************************************************
 '
@@ -10,7 +10,7 @@ Imports PBUTool.PBUToolInterfaces
 '
 '*****************************************************************************************
 
-Public Class PBUTool
+Public Class VALRETIATool
     Implements IPBUTool
 
 #Region "local declarations"
@@ -45,7 +45,7 @@ Public Class PBUTool
     Friend LanguagesPath As String
     Friend m_ToolOptions As ClsOptions
 
-    Private m_SEApplication As SolidEdgeFramework_PBU.Application
+    Private m_SEApplication As SolidEdgeFramework_VALRETIA.Application
     Private m_TCConnection As SE_Teamcenter.TCMode
 #End Region
 
@@ -61,7 +61,7 @@ Public Class PBUTool
         Dim RC As Integer
 
         Try
-            m_SEApplication = CType(SEAppl, SolidEdgeFramework_PBU.Application)
+            m_SEApplication = CType(SEAppl, SolidEdgeFramework_VALRETIA.Application)
             m_SEApplication.SetOLERequestPendingTimeout(60000)
             m_SEApplication.SetOLEServerBusyTimeout(60000)
         Catch ex As Exception
@@ -279,7 +279,7 @@ Public Class PBUTool
 
 #End Region
 
-    Private Function CheckSEVersion(ByVal Application As SolidEdgeFramework_PBU.Application, ByVal TestVersion As Integer) As Boolean
+    Private Function CheckSEVersion(ByVal Application As SolidEdgeFramework_VALRETIA.Application, ByVal TestVersion As Integer) As Boolean
         Dim result As Boolean = False
 
         ' A TestVersion of 0 always fails. Only the part before the first dot counts, so "105.0.0"
@@ -300,7 +300,7 @@ Public Class PBUTool
     End Function
 
     ''' <summary>
-    ''' Unlike the PBUToolInfo version, this falls back to the default language without a message
+    ''' Unlike the VALRETIAToolInfo version, this falls back to the default language without a message
     ''' and returns whatever NLS reports as its language afterwards.
     ''' </summary>
     Private Function SetMyLanguage(ByVal Culture As String) As String
