@@ -754,10 +754,10 @@ Module ModelDraftList
     Private Sub SplitFullPath(ByVal FullPath As String, _
                     ByRef DirOnly As String, ByRef FileOnly As String)
         ' InStrRev is 1-based. For "C:\a\b.par", slashPos is 5, DirOnly is "C:\a\" with its
-        ' trailing backslash, and FileOnly is "b.par". Without a backslash, the whole string is
+        ' trailing backslash, and FileOnly is "b.par". Without a separator, the whole string is
         ' the file name.
         Dim slashPos As Integer
-        slashPos = InStrRev(FullPath, "\")
+        slashPos = InStrRev(FullPath, IO.Path.DirectorySeparatorChar)
         If slashPos = 0 Then
             DirOnly = ""
             FileOnly = FullPath
