@@ -178,7 +178,14 @@ Public Class DftMgrTests
         Assert.Equal(4, Checked(F).Length)
         F.ListMenuAllOff.PerformClick()
         Assert.Empty(Checked(F))
-        ' Back to one level.
+        ' A typed number of levels is taken when the box is left; then back to one level.
+        F.TSComboLevels.SelectedIndex = -1
+        F.TSComboLevels.Text = "5"
+        GetType(ToolStripControlHost).GetMethod("OnLeave", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F.TSComboLevels, {EventArgs.Empty})
+        Assert.True(F.TSBReread.Enabled)
+        F.TSBReread.PerformClick()
+        Assert.Equal(5, ModelDraftList.CurrentDisplayedAsmLevels)
+        Assert.Equal(4, F.ListView1.Items.Count)
         SetLevels(F, 0)
         Assert.Equal(3, F.ListView1.Items.Count)
     End Sub
