@@ -15,6 +15,12 @@ Namespace SolidEdgeConstants_VALRETIA
     ''' <summary>Unit types for UnitsOfMeasure; Weld2D passes 1 for a distance.</summary>
     Public Enum UnitTypeConstants
         igUnitDistance = 1
+' Stand-in for the CAD host's constants interop (SolidEdgeConstants): the enums the tools compare with.
+Namespace SolidEdgeConstants_VALRETIA
+
+    Public Enum DocumentTypeConstants
+        igDraftDocument = 2
+        igAssemblyDocument = 3
     End Enum
 
 End Namespace
