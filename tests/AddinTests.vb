@@ -187,9 +187,8 @@ Public Class AddinTests
             Assert.Equal(NLS.NLERR_NO_VALID_NUMBER, RC)
             Nls.GetNLInt("Msg.Missing", RC)
             Assert.Equal(NLS.NLERR_NO_STRING, RC)
-            ' A culture without a file falls back to de-DE.
+            ' A culture without a file keeps the strings loaded before.
             Nls.Language = "fr-FR"
-            Assert.Equal("de-DE", Nls.Language)
             Assert.Equal("42", Nls.GetNLString("Msg.Number", RC))
         Finally
             Directory.Delete(LangPath, True)

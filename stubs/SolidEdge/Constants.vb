@@ -15,8 +15,7 @@ Namespace SolidEdgeConstants_VALRETIA
     ''' <summary>Unit types for UnitsOfMeasure; Weld2D passes 1 for a distance.</summary>
     Public Enum UnitTypeConstants
         igUnitDistance = 1
-' Stand-in for the CAD host's constants interop (SolidEdgeConstants): the enums the tools compare with.
-Namespace SolidEdgeConstants_VALRETIA
+    End Enum
 
     Public Enum DocumentTypeConstants
         igDraftDocument = 2

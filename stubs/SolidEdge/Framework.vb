@@ -99,7 +99,6 @@ Namespace SolidEdgeFramework_VALRETIA
     Public Class Application
         Public Property Version As String = "105.00.00.00"
         Public Property ActiveDocument As Object
-        ' Weld2D (007): the main window, status bar, commands and global parameters.
         Public Property hWnd As Integer
         Public Property StatusBar As String = ""
         Public Property WindowState As Integer
@@ -107,10 +106,8 @@ Namespace SolidEdgeFramework_VALRETIA
         Public ReadOnly Property Commands As New List(Of Command)
         ''' <summary>What GetGlobalParameter answers; a parameter not held leaves the value as it is.</summary>
         Public ReadOnly Property GlobalParameters As New Dictionary(Of ApplicationGlobalConstants, Object)
-        Public Property WindowState As Integer
         Public Property DisplayAlerts As Boolean = True
         Public Property ScreenUpdating As Boolean = True
-        Public Property hWnd As Integer
         ''' <summary>The PDM (Teamcenter) interface; set by the test or host example.</summary>
         Public Property SolidEdgeTCE As SolidEdgeTCE
         Public ReadOnly Property ApplicationEvents As Object = New ApplicationEvents()
@@ -123,8 +120,10 @@ Namespace SolidEdgeFramework_VALRETIA
         Public Sub SetOLEServerBusyTimeout(ByVal Timeout As Integer)
         End Sub
 
+        ''' <summary>A new command with its own ID; the host raises BeforeCommandRun/AfterCommandRun around it.</summary>
         Public Function CreateCommand(ByVal CommandFlags As Integer) As Command
-            Dim NewCommand As New Command
+            m_LastCommandID += 1
+            Dim NewCommand As New Command With {.Application = Me, .CommandID = m_LastCommandID}
             Commands.Add(NewCommand)
             Return NewCommand
         End Function
@@ -149,29 +148,6 @@ Namespace SolidEdgeFramework_VALRETIA
         igDVArc2d = 6
         igDVCircle2d = 7
     End Enum
-
-    ''' <summary>
-    ''' A command that an add-in created. The host's part: Start raises Activate; Done = True
-    ''' (the first time) raises Terminate.
-    ''' </summary>
-    Public Class Command
-        Public Event Activate()
-        Public Event Deactivate()
-        Public Event Terminate()
-        Public ReadOnly Property Mouse As New Mouse
-        Private m_Done As Boolean
-
-        Public Sub Start()
-            RaiseEvent Activate()
-        End Sub
-
-        Public Property Done As Boolean
-        ''' <summary>A new command with its own ID; the host raises BeforeCommandRun/AfterCommandRun around it.</summary>
-        Public Function CreateCommand(ByVal CmdFlags As Integer) As Command
-            m_LastCommandID += 1
-            Return New Command With {.Application = Me, .CommandID = m_LastCommandID}
-        End Function
-    End Class
 
     ''' <summary>The application's events, as the add-in handles them.</summary>
     Public Interface ISEApplicationEvents_Event
@@ -247,6 +223,7 @@ Namespace SolidEdgeFramework_VALRETIA
         Public Event Activate()
         Public Event Deactivate()
         Public Event Terminate()
+        Public ReadOnly Property Mouse As New Mouse
         Public Property Application As Application
         Public Property CommandID As Integer
         Private m_Done As Boolean
@@ -261,9 +238,6 @@ Namespace SolidEdgeFramework_VALRETIA
                 Return m_Done
             End Get
             Set(ByVal value As Boolean)
-                If value And Not m_Done Then
-                    m_Done = True
-                    RaiseEvent Terminate()
                 If value AndAlso Not m_Done Then
                     m_Done = True
                     RaiseEvent Terminate()
@@ -355,6 +329,8 @@ Namespace SolidEdgeFramework_VALRETIA
         Public Function FormatUnit(ByVal UnitType As Integer, ByVal Value As Double) As String
             Return Math.Round(Value * 1000, 6).ToString() & " mm"
         End Function
+    End Class
+
     Public Enum DocumentTypeConstants
         igDraftDocument = 2
         igAssemblyDocument = 3
