@@ -39,7 +39,7 @@ Module ToolBase
     ''' switched, so the current position is taken from the form. FrmLeft/FrmTop are handed back to
     ''' the caller.
     ''' </summary>
-    Public Sub SetFormMode(ByRef ThisForm As Form, ByRef SEAppl As SolidEdgeFramework_PBU.Application, ByVal Change As Boolean, ByVal FrmFloating As Boolean, ByRef FrmLeft As Integer, ByRef FrmTop As Integer)
+    Public Sub SetFormMode(ByRef ThisForm As Form, ByRef SEAppl As SolidEdgeFramework_VALRETIA.Application, ByVal Change As Boolean, ByVal FrmFloating As Boolean, ByRef FrmLeft As Integer, ByRef FrmTop As Integer)
         If FrmFloating Then
             'remove SE relation if Change = True
             If Change Then
@@ -142,7 +142,7 @@ Module ToolBase
     ''' window at 0,0 of size 1000x800 with xPos 990 gives x 994, outside 0..989, so both values are
     ''' reset to 0.
     ''' </summary>
-    Private Sub GetFormAppPosition(ByRef oApp As SolidEdgeFramework_PBU.Application, ByRef xPos As Integer, ByRef yPos As Integer)
+    Private Sub GetFormAppPosition(ByRef oApp As SolidEdgeFramework_VALRETIA.Application, ByRef xPos As Integer, ByRef yPos As Integer)
         Dim FormLocation As Point
         Dim MainWindowSize As Rectangle
 
@@ -198,7 +198,7 @@ Module ToolBase
     ''' </summary>
     Friend Sub ReleaseCOM(ByVal this As Object)
         If Not (this Is Nothing) Then
-            Runtime.InteropServices.Marshal.ReleaseComObject(this)
+            If Runtime.InteropServices.Marshal.IsComObject(this) Then Runtime.InteropServices.Marshal.ReleaseComObject(this)
             this = Nothing
         End If
     End Sub

@@ -7,19 +7,19 @@ Option Explicit On
 ''' command's Activate, Deactivate and Terminate events control the form's lifetime.
 ''' </summary>
 Friend Class ToolCommands
-    Private m_SEAppl As SolidEdgeFramework_PBU.Application
+    Private m_SEAppl As SolidEdgeFramework_VALRETIA.Application
     Friend m_NLS As NLS
     Friend m_config As ConfigFile
     Private m_CommandID As Integer = -1
-    Private WithEvents m_SECommand As SolidEdgeFramework_PBU.Command
+    Private WithEvents m_SECommand As SolidEdgeFramework_VALRETIA.Command
     Private m_CForm As frmMain
     Private m_GForm As frmMainGroups
 
-    Public Property SEApplication() As SolidEdgeFramework_PBU.Application
+    Public Property SEApplication() As SolidEdgeFramework_VALRETIA.Application
         Get
             Return m_SEAppl
         End Get
-        Set(ByVal value As SolidEdgeFramework_PBU.Application)
+        Set(ByVal value As SolidEdgeFramework_VALRETIA.Application)
             m_SEAppl = value
         End Set
     End Property
@@ -33,7 +33,7 @@ Friend Class ToolCommands
             m_CommandID = -1
         Else
             m_CommandID = CmdID
-            m_SECommand = m_SEAppl.CreateCommand(SolidEdgeFramework_PBU.SeExecutionType.igCmdExecutionTransparent)
+            m_SECommand = m_SEAppl.CreateCommand(SolidEdgeFramework_VALRETIA.SeExecutionType.igCmdExecutionTransparent)
             m_SECommand.Start()
         End If
 

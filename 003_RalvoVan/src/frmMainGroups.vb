@@ -443,7 +443,7 @@ Friend Class frmMainGroups
 
 #Region "Tolerance Drop Down"
 
-    Private Sub DropDwnToleranceDisplay_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DropDwnToleranceDisplay_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DropDwnToleranceDisplay.SelectionChangeCommitted
         If LastFunction = DimFunctions.DimValueTolerance Then
             LastTolFunction = DropDwnToleranceDisplay.SelectedIndex
         ElseIf LastFunction = DimFunctions.DimValueTolClass Then
@@ -973,7 +973,7 @@ Friend Class frmMainGroups
             Case DimFunctions.DiameterBent, DimFunctions.DiameterNotBent
                 _SEAppl.StatusBar = ThisSelect & ", " & MainNLS.GetNLString("MessageText.SelectRadiusOrDiameterDim", ErrNum)
 
-            Case DimFunctions.RadiusLineNotConnect, DimFunctions.RadiusLineConnect, DimFunctions.RadiusLineConnInside, DimFunctions.PreX4
+            Case DimFunctions.RadiusLineNotConnect, DimFunctions.RadiusLineConnect, DimFunctions.RadiusLineConnInside, DimFunctions.PrefixSphereRadius
                 _SEAppl.StatusBar = ThisSelect & ", " & MainNLS.GetNLString("MessageText.SelectRadiusDim", ErrNum)
 
             Case DimFunctions.PrefixArcLength

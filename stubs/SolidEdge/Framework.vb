@@ -98,6 +98,118 @@ Namespace SolidEdgeFramework_VALRETIA
     Public Class Application
         Public Property Version As String = "105.00.00.00"
         Public Property ActiveDocument As Object
+        Public Property ActiveEnvironment As String = ""
+        Public Property ActiveWindow As Object = New Window()
+        Public Property WindowState As SeWindowState = SeWindowState.igWindowNormal
+        Public Property hWnd As Integer
+        Public Property StatusBar As String = ""
+        ''' <summary>The commands CreateCommand made, in order.</summary>
+        Public ReadOnly Property Commands As New List(Of Command)
+
+        Public Function CreateCommand(ByVal ExecutionType As SeExecutionType) As Command
+            Dim NewCommand As New Command With {.ExecutionType = ExecutionType}
+            Commands.Add(NewCommand)
+            Return NewCommand
+        End Function
+    End Class
+
+End Namespace
+
+' Commands, the mouse and windows (what the dimension editor calls).
+Namespace SolidEdgeFramework_VALRETIA
+
+    Public Enum SeExecutionType
+        igCmdExecutionTransparent = 1
+    End Enum
+
+    Public Enum SeWindowState
+        igWindowNormal = 0
+        igWindowMinimized = 1
+    End Enum
+
+    Public Enum ObjectType
+        igDimension = 1
+        igTextBox = 2
+    End Enum
+
+    Public Interface DISECommand
+        ReadOnly Property Mouse As Mouse
+        Property Done As Boolean
+        Sub Start()
+    End Interface
+
+    ''' <summary>A command: Start raises Activate; Done = True ends it and raises Terminate once.</summary>
+    Public Class Command
+        Implements DISECommand
+        Public Event Activate()
+        Public Event Deactivate()
+        Public Event Terminate()
+        Private m_Done As Boolean
+        Public Property ExecutionType As SeExecutionType
+        Public ReadOnly Property Mouse As Mouse = New Mouse() Implements DISECommand.Mouse
+
+        Public Sub Start() Implements DISECommand.Start
+            RaiseEvent Activate()
+        End Sub
+
+        Public Property Done As Boolean Implements DISECommand.Done
+            Get
+                Return m_Done
+            End Get
+            Set(ByVal Value As Boolean)
+                Dim Ending As Boolean = Value And Not m_Done
+                m_Done = Value
+                If Ending Then RaiseEvent Terminate()
+            End Set
+        End Property
+    End Class
+
+    Public Interface DISEMouse
+        Property WindowTypes As Integer
+        Property LocateMode As Integer
+        Sub ClearLocateFilter()
+        Sub AddToLocateFilter(ByVal Filter As Integer)
+    End Interface
+
+    ''' <summary>A command's mouse: the host's part (the user pressing a button over a located object) is RaiseMouseDown.</summary>
+    Public Class Mouse
+        Implements DISEMouse
+        Public Event MouseDown(ByVal sButton As Short, ByVal sShift As Short, ByVal dX As Double, ByVal dY As Double, ByVal dZ As Double, ByVal pWindowDispatch As Object, ByVal lKeyPointType As Integer, ByVal pGraphicDispatch As Object)
+        Public Property WindowTypes As Integer Implements DISEMouse.WindowTypes
+        Public Property LocateMode As Integer Implements DISEMouse.LocateMode
+        Public ReadOnly Property LocateFilter As New List(Of Integer)
+
+        Public Sub ClearLocateFilter() Implements DISEMouse.ClearLocateFilter
+            LocateFilter.Clear()
+        End Sub
+
+        Public Sub AddToLocateFilter(ByVal Filter As Integer) Implements DISEMouse.AddToLocateFilter
+            LocateFilter.Add(Filter)
+        End Sub
+
+        ''' <summary>The user presses the left button at (X, Y) over Graphic (Nothing: over nothing).</summary>
+        Public Sub RaiseMouseDown(ByVal Graphic As Object, ByVal X As Double, ByVal Y As Double)
+            RaiseEvent MouseDown(1, 0, X, Y, 0, Nothing, 0, Graphic)
+        End Sub
+    End Class
+
+    Public Class Window
+        Public ReadOnly Property SelectSet As New SelectSet
+    End Class
+
+    ''' <summary>The selected objects; Item counts from 1.</summary>
+    Public Class SelectSet
+        Public ReadOnly Property Items As New List(Of Object)
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Items.Count
+            End Get
+        End Property
+
+        Public Function Item(ByVal Index As Integer) As Object
+            Return Items(Index - 1)
+        End Function
     End Class
 
 End Namespace

@@ -1,12 +1,12 @@
 Option Strict On
 Option Explicit On
 
-Imports PBUTool.PBUToolInterfaces
+Imports VALRETIATool.VALRETIAToolInterfaces
 ''' <summary>
 ''' Host interface for a single command, index 0. The command is offered in the environments listed
 ''' in InitializeTool and runs only when the host's major version equals MY_SE_VERSION.
 ''' </summary>
-Public Class PBUTool
+Public Class VALRETIATool
     Implements IPBUTool
 
     ''' <summary>
@@ -34,7 +34,7 @@ Public Class PBUTool
     Private m_Nls As NLS
     Private m_culture As String
     Friend LanguagesPath As String
-    Private m_SEApplication As SolidEdgeFramework_PBU.Application
+    Private m_SEApplication As SolidEdgeFramework_VALRETIA.Application
     Private Const WM_ERASEBKGND As Long = 20
     Private Const WM_SETFOCUS As Long = 7
 
@@ -58,7 +58,7 @@ Public Class PBUTool
         Try
             ' A failed cast leaves m_SEApplication Nothing; CheckSEVersion then returns False and
             ' the commands stay locked.
-            m_SEApplication = CType(SEAppl, SolidEdgeFramework_PBU.Application)
+            m_SEApplication = CType(SEAppl, SolidEdgeFramework_VALRETIA.Application)
         Catch ex As Exception
             'Könnte z. B. daran liegen, dass SE nicht läuft
         End Try
@@ -244,7 +244,7 @@ Public Class PBUTool
         If Not m_MyCommand Is Nothing Then
             ' m_MyCommand exists only after a start with the commands unlocked, which requires a
             ' non-null application, so m_SEApplication is set here.
-            If m_SEApplication.WindowState = SolidEdgeFramework_PBU.SeWindowState.igWindowMinimized Then
+            If m_SEApplication.WindowState = SolidEdgeFramework_VALRETIA.SeWindowState.igWindowMinimized Then
                 'all forms set Tool to top
                 m_MyCommand.FormToTop(True)
             Else
@@ -283,7 +283,7 @@ Public Class PBUTool
     ''' Compares only the major part of Version. Example: "105.2.0" splits to "105", which matches
     ''' 105. TestVersion 0 or no application gives False; a non-numeric first part makes CInt throw.
     ''' </summary>
-    Private Function CheckSEVersion(ByVal Application As SolidEdgeFramework_PBU.Application, ByVal TestVersion As Integer) As Boolean
+    Private Function CheckSEVersion(ByVal Application As SolidEdgeFramework_VALRETIA.Application, ByVal TestVersion As Integer) As Boolean
         Dim Versions() As String
         Dim Result As Boolean = False
 

@@ -1,12 +1,12 @@
 Option Strict On
 Option Explicit On
 
-Imports PBUTool.PBUToolInterfaces
+Imports VALRETIATool.VALRETIAToolInterfaces
 ''' <summary>
 ''' Supplies the host with name, description, key, index and version. Name and description start as
 ''' the constants and are replaced only when a language loads without error.
 ''' </summary>
-Public Class PBUToolInfo
+Public Class VALRETIAToolInfo
     Implements IPBUToolInfo
 
     Private m_ToolName As String = MY_NAME
