@@ -101,7 +101,9 @@ Namespace SolidEdgeFramework_VALRETIA
         Public Property ActiveDocument As Object
         Public Property hWnd As Integer
         Public Property StatusBar As String = ""
-        Public Property WindowState As Integer
+        Public Property WindowState As SeWindowState = SeWindowState.igWindowNormal
+        Public Property ActiveEnvironment As String = ""
+        Public Property ActiveWindow As Object = New Window()
         ''' <summary>The commands CreateCommand made, in order: the host's part reaches them here.</summary>
         Public ReadOnly Property Commands As New List(Of Command)
         ''' <summary>What GetGlobalParameter answers; a parameter not held leaves the value as it is.</summary>
@@ -121,9 +123,9 @@ Namespace SolidEdgeFramework_VALRETIA
         End Sub
 
         ''' <summary>A new command with its own ID; the host raises BeforeCommandRun/AfterCommandRun around it.</summary>
-        Public Function CreateCommand(ByVal CommandFlags As Integer) As Command
+        Public Function CreateCommand(ByVal ExecutionType As SeExecutionType) As Command
             m_LastCommandID += 1
-            Dim NewCommand As New Command With {.Application = Me, .CommandID = m_LastCommandID}
+            Dim NewCommand As New Command With {.Application = Me, .CommandID = m_LastCommandID, .ExecutionType = ExecutionType}
             Commands.Add(NewCommand)
             Return NewCommand
         End Function
@@ -147,6 +149,17 @@ Namespace SolidEdgeFramework_VALRETIA
         igDVLine2d = 5
         igDVArc2d = 6
         igDVCircle2d = 7
+        igDimension = 8
+        igTextBox = 9
+    End Enum
+
+    Public Enum SeExecutionType
+        igCmdExecutionTransparent = 1
+    End Enum
+
+    Public Enum SeWindowState
+        igWindowNormal = 0
+        igWindowMinimized = 1
     End Enum
 
     ''' <summary>The application's events, as the add-in handles them.</summary>
@@ -210,7 +223,9 @@ Namespace SolidEdgeFramework_VALRETIA
     End Class
 
     Public Interface DISECommand
+        ReadOnly Property Mouse As Mouse
         Property Done As Boolean
+        Sub Start()
     End Interface
 
     ''' <summary>
@@ -223,12 +238,13 @@ Namespace SolidEdgeFramework_VALRETIA
         Public Event Activate()
         Public Event Deactivate()
         Public Event Terminate()
-        Public ReadOnly Property Mouse As New Mouse
+        Public ReadOnly Property Mouse As Mouse = New Mouse() Implements DISECommand.Mouse
         Public Property Application As Application
         Public Property CommandID As Integer
+        Public Property ExecutionType As SeExecutionType
         Private m_Done As Boolean
 
-        Public Sub Start()
+        Public Sub Start() Implements DISECommand.Start
             If Application IsNot Nothing Then CType(Application.ApplicationEvents, ApplicationEvents).RaiseBeforeCommandRun(CommandID)
             RaiseEvent Activate()
         End Sub
@@ -247,24 +263,33 @@ Namespace SolidEdgeFramework_VALRETIA
         End Property
     End Class
 
+    Public Interface DISEMouse
+        Property WindowTypes As Integer
+        Property LocateMode As Integer
+        Sub ClearLocateFilter()
+        Sub AddToLocateFilter(ByVal Filter As Integer)
+    End Interface
+
     ''' <summary>
-    ''' A command's mouse. The host's part: Click raises MouseClick with the picked object;
-    ''' Move raises MouseMove, only while EnabledMove is set, as the host does.
+    ''' A command's mouse. The host's part: Click raises MouseClick and RaiseMouseDown raises
+    ''' MouseDown with the picked object; Move raises MouseMove, only while EnabledMove is set.
     ''' </summary>
     Public Class Mouse
+        Implements DISEMouse
         Public Event MouseClick(ByVal sButton As Short, ByVal sShift As Short, ByVal dX As Double, ByVal dY As Double, ByVal dZ As Double, ByVal pWindowDispatch As Object, ByVal lKeyPointType As Integer, ByVal pGraphicDispatch As Object)
         Public Event MouseMove(ByVal sButton As Short, ByVal sShift As Short, ByVal dX As Double, ByVal dY As Double, ByVal dZ As Double, ByVal pWindowDispatch As Object, ByVal lKeyPointType As Integer, ByVal pGraphicDispatch As Object)
+        Public Event MouseDown(ByVal sButton As Short, ByVal sShift As Short, ByVal dX As Double, ByVal dY As Double, ByVal dZ As Double, ByVal pWindowDispatch As Object, ByVal lKeyPointType As Integer, ByVal pGraphicDispatch As Object)
         Public Property EnabledMove As Boolean
         Public Property EnabledDrag As Boolean
-        Public Property WindowTypes As Integer
-        Public Property LocateMode As Integer
+        Public Property WindowTypes As Integer Implements DISEMouse.WindowTypes
+        Public Property LocateMode As Integer Implements DISEMouse.LocateMode
         Public ReadOnly Property LocateFilter As New List(Of Integer)
 
-        Public Sub ClearLocateFilter()
+        Public Sub ClearLocateFilter() Implements DISEMouse.ClearLocateFilter
             LocateFilter.Clear()
         End Sub
 
-        Public Sub AddToLocateFilter(ByVal Filter As Integer)
+        Public Sub AddToLocateFilter(ByVal Filter As Integer) Implements DISEMouse.AddToLocateFilter
             LocateFilter.Add(Filter)
         End Sub
 
@@ -274,6 +299,11 @@ Namespace SolidEdgeFramework_VALRETIA
 
         Public Sub Move(ByVal dX As Double, ByVal dY As Double)
             If EnabledMove Then RaiseEvent MouseMove(0, 0, dX, dY, 0, Nothing, 0, Nothing)
+        End Sub
+
+        ''' <summary>The user presses the left button at (X, Y) over Graphic (Nothing: over nothing).</summary>
+        Public Sub RaiseMouseDown(ByVal Graphic As Object, ByVal X As Double, ByVal Y As Double)
+            RaiseEvent MouseDown(1, 0, X, Y, 0, Nothing, 0, Graphic)
         End Sub
     End Class
 
@@ -396,6 +426,25 @@ Namespace SolidEdgeFramework_VALRETIA
         Public Sub Delete()
             Parent.Items.Remove(Me)
         End Sub
+    End Class
+
+    Public Class Window
+        Public ReadOnly Property SelectSet As New SelectSet
+    End Class
+
+    ''' <summary>The selected objects; Item counts from 1.</summary>
+    Public Class SelectSet
+        Public ReadOnly Property Items As New List(Of Object)
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Items.Count
+            End Get
+        End Property
+
+        Public Function Item(ByVal Index As Integer) As Object
+            Return Items(Index - 1)
+        End Function
     End Class
 
 End Namespace
