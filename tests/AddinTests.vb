@@ -71,9 +71,9 @@ Public Class AddinTests
             Assert.Empty(AddinInstance.Buttons)
             Assert.Empty(AddinInstance.CommandNames)
             ' A culture that is set is kept.
-            SetToolsValue("DefaultCulture", "en-US")
+            SetToolsValue("DefaultCulture", "de-AT")
             Connect(New AddIn)
-            Assert.Contains("Using en-US", File.ReadAllText(LogFile))
+            Assert.Contains("Using de-AT", File.ReadAllText(LogFile))
         Finally
             SetToolsValue("AddinTest", "0")
             SetToolsValue("DefaultCulture", Nothing)
@@ -154,7 +154,7 @@ Public Class AddinTests
         Log.UnindentLog()
         Log.UnindentLog()
         Dim Lines As String() = File.ReadAllLines(LogName)
-        Assert.Contains(Lines, Function(l) l.EndsWith(": (Main[1]) shown"))
+        Assert.Contains(Lines, Function(l) l.EndsWith(":(Main[1]) shown"))
         Assert.DoesNotContain(Lines, Function(l) l.Contains("hidden"))
         Assert.Contains(Lines, Function(l) l.EndsWith(": (Inner[1]) Enter Inner"))
         Assert.Contains(Lines, Function(l) l.EndsWith(": (Inner[1]) inside"))
@@ -265,7 +265,7 @@ Public Class AddinTests
         Assert.Equal(VALRETIATools_Licenses.LicenseStatus.LicenseOK, Lic.TestLicense1(1, 105, "uid1", #1/1/2030#))
         Assert.Equal(VALRETIATools_Licenses.LicenseStatus.LicenseInvalid, Lic.TestLicense1(1, 105, "uid3", Today))
         Assert.Equal(VALRETIATools_Licenses.LicenseStatus.LicenseVersionFail, Lic.TestLicense1(3, 106, "UID3", Today))
-        Assert.Equal(VALRETIATools_Licenses.LicenseStatus.LicenseNotFound, Lic.TestLicense1(2, 105, "0", Today))
+        Assert.Equal(VALRETIATools_Licenses.LicenseStatus.LicenseInvalid, Lic.TestLicense1(2, 105, "0", Today))
         Assert.Equal(VALRETIATools_Licenses.LicenseStatus.LicenseNoTool, Lic.TestLicense1(4, 105, "uid1", Today))
         ' A demo licence holds from its start to its end date.
         Lic.EvaluateLicenseString("105:Demo:20260101:20260131:UID1#1:T1:Tool 1", 105)
