@@ -1,4 +1,3 @@
-Imports interop = SolidEdgeFrameworkSupport
 Imports SolidEdgeDraft
 Imports SolidEdgeFramework
 Imports System.Linq
@@ -23,7 +22,7 @@ Friend Class DimTolList
       Try
         ' A trailing non-digit is cut off and the rest parsed.
         If Char.IsDigit(.DimDisplayValue.Last) Then
-          dblDimVal = .DimValue
+          dblDimVal = .DimValue * 1000
         Else
           dblDimVal = CSng(.DimDisplayValue.Substring(0, .DimDisplayValue.Length - 1))
         End If

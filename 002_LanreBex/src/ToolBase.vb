@@ -293,7 +293,7 @@ Module ToolBase
         End If
 
         ''Object freigeben
-        Marshal.ReleaseComObject(this)
+        If Marshal.IsComObject(this) Then Marshal.ReleaseComObject(this)
 
         ''Referenz löschen
         this = Nothing

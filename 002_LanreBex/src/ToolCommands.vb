@@ -58,7 +58,7 @@ Class ToolCommands
         End If
     End Sub
 
-    Private Sub Cmd_Activate()
+    Private Sub Cmd_Activate() Handles m_SECommand.Activate
         Try
 
             If m_Form Is Nothing Then
@@ -77,11 +77,11 @@ Class ToolCommands
 
     End Sub
 
-    Private Sub Cmd_Deactivate()
+    Private Sub Cmd_Deactivate() Handles m_SECommand.Deactivate
         m_Form.Hide()
     End Sub
 
-    Private Sub Cmd_Terminate()
+    Private Sub Cmd_Terminate() Handles m_SECommand.Terminate
         ' References are cleared after Close and before Dispose. m_Form is then Nothing, so the
         ' next activation builds a new form.
         m_Form.Close()

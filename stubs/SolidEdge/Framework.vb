@@ -98,6 +98,129 @@ Namespace SolidEdgeFramework_VALRETIA
     Public Class Application
         Public Property Version As String = "105.00.00.00"
         Public Property ActiveDocument As Object
+        Public Property hWnd As Integer
+        Public Property WindowState As Integer
+        Public Property ScreenUpdating As Boolean = True
+        ''' <summary>The host's global parameters; 99 is the path of the host's fits file (ClassFits.txt beside this assembly).</summary>
+        Public ReadOnly Property GlobalParameters As New Dictionary(Of ApplicationGlobalConstants, Object) From {
+            {ApplicationGlobalConstants.seApplicationGlobalClassFitsFile, IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Application).Assembly.Location), "ClassFits.txt")}}
+
+        Public Sub SetOLERequestPendingTimeout(ByVal Timeout As Integer)
+        End Sub
+
+        Public Sub SetOLEServerBusyTimeout(ByVal Timeout As Integer)
+        End Sub
+
+        Public Function CreateCommand(ByVal CmdFlags As Integer) As Command
+            Return New Command()
+        End Function
+
+        Public Sub GetGlobalParameter(ByVal Parameter As ApplicationGlobalConstants, ByRef Value As Object)
+            If GlobalParameters.ContainsKey(Parameter) Then Value = GlobalParameters(Parameter)
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace SolidEdgeFramework_VALRETIA
+
+    Public Enum ApplicationGlobalConstants
+        seApplicationGlobalClassFitsFile = 99
+    End Enum
+
+    ''' <summary>
+    ''' A command of the host. The host's part is public: Start raises Activate, Done = True raises
+    ''' Terminate (once, as the host ends a command once), Deactivate raises Deactivate.
+    ''' </summary>
+    Public Class Command
+        Public Event Activate()
+        Public Event Deactivate()
+        Public Event Terminate()
+        Private m_Done As Boolean
+
+        Public Sub Start()
+            RaiseEvent Activate()
+        End Sub
+
+        Public Sub DoDeactivate()
+            RaiseEvent Deactivate()
+        End Sub
+
+        Public Property Done As Boolean
+            Get
+                Return m_Done
+            End Get
+            Set(ByVal value As Boolean)
+                Dim Ends As Boolean = value And Not m_Done
+                m_Done = value
+                If Ends Then RaiseEvent Terminate()
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>Units of a document: the distance unit is millimetres, values are kept in metres.</summary>
+    Public Class UnitsOfMeasure
+        Private ReadOnly m_Units As New Dictionary(Of Integer, UnitOfMeasure)
+
+        Public Function Item(ByVal UnitType As Integer) As UnitOfMeasure
+            If Not m_Units.ContainsKey(UnitType) Then m_Units(UnitType) = New UnitOfMeasure()
+            Return m_Units(UnitType)
+        End Function
+
+        Public Function FormatUnit(ByVal UnitType As Integer, ByVal Value As Double) As Object
+            Return (Value * 1000).ToString("0.###", Globalization.CultureInfo.InvariantCulture) & " mm"
+        End Function
+
+        ''' <summary>Throws on text that is no number, as the host does.</summary>
+        Public Function ParseUnit(ByVal UnitType As Integer, ByVal Text As String) As Object
+            Return Double.Parse(Text.Replace("mm", "").Trim(), Globalization.CultureInfo.InvariantCulture) / 1000
+        End Function
+    End Class
+
+    Public Class UnitOfMeasure
+        Public Property Units As Integer
+    End Class
+
+    ''' <summary>The layers of a sheet; Add makes the new layer the active one.</summary>
+    Public Class Layers
+        Public ReadOnly Items As New List(Of Layer)
+        Public Property ActiveLayer As Layer
+        ''' <summary>The sheet the layers belong to (its text boxes tell whether a layer is empty).</summary>
+        Public Property Sheet As SolidEdgeDraft_VALRETIA.Sheet
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Items.Count
+            End Get
+        End Property
+
+        Public Function Item(ByVal Index As Integer) As Layer
+            Return Items(Index - 1)
+        End Function
+
+        Public Function Add(ByVal Name As String) As Layer
+            Dim NewLayer As New Layer With {.Name = Name, .Parent = Me}
+            Items.Add(NewLayer)
+            ActiveLayer = NewLayer
+            Return NewLayer
+        End Function
+    End Class
+
+    Public Class Layer
+        Public Property Name As String = ""
+        Public Property Show As Boolean = True
+        Public Property Locatable As Boolean = True
+        Public Property Parent As Layers
+
+        Public Sub Activate()
+            Parent.ActiveLayer = Me
+        End Sub
+
+        Public ReadOnly Property IsEmpty As Boolean
+            Get
+                Return Not Parent.Sheet.TextBoxes.Items.Any(Function(Box) Box.Layer = Name)
+            End Get
+        End Property
     End Class
 
 End Namespace

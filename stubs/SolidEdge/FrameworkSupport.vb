@@ -1,0 +1,165 @@
+' Stand-in for the CAD host's framework support interop (SolidEdgeFrameworkSupport): text boxes,
+' dimensions with their style and display data, and their enums, as plain in-memory objects.
+Namespace SolidEdgeFrameworkSupport_VALRETIA
+
+    Public Enum TextHorizontalAlignmentConstants
+        igTextHzAlignLeft = 0
+        igTextHzAlignCenter = 1
+        igTextHzAlignRight = 2
+    End Enum
+
+    Public Enum DimDispTypeConstants
+        igDimDispDimension = 0
+        igDimDispBasic = 1
+        igDimDispReference = 2
+        igDimDispBlank = 3
+        igDimDispLinear = 4
+        igDimDispUpperLower = 5
+        igDimDispPrimaryDiscrete2 = 6
+        igDimDispClassfit = 7
+        igDimDispClasfitAndTolerance = 8
+        igDimDispClassfitAndNominal = 9
+        igDimDispHoleAndShaftClassfit = 10
+        igDimDispClassfitHoleShaftAndTolerance = 11
+        igDimDispClassfitHoleAndShaftTolerance = 12
+    End Enum
+
+    Public Enum DimTypeConstants
+        igLinear = 1
+        igRadius = 2
+        igDiameter = 3
+        igAngular = 4
+        igOrdinate = 5
+        igCommon = 6
+        igAutoLine = 7
+        igClassfit = 8
+        igPowerfit = 9
+        igHoleshaft = 10
+        igLimit = 11
+    End Enum
+
+    Public Enum DimAngularUnitConstants
+        igAngularUnitDegree = 0
+        igAngularUnitRadian = 1
+    End Enum
+
+    ''' <summary>The text boxes of a sheet; a new box lies on the sheet's active layer.</summary>
+    Public Class TextBoxes
+        Public ReadOnly Items As New List(Of TextBox)
+        Public Property Layers As SolidEdgeFramework_VALRETIA.Layers
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Items.Count
+            End Get
+        End Property
+
+        Public Function Item(ByVal Index As Integer) As TextBox
+            Return Items(Index - 1)
+        End Function
+
+        Public Function Add(ByVal x As Double, ByVal y As Double, ByVal z As Double) As TextBox
+            Return AddByTwoPoints(x, y, z, x, y, z)
+        End Function
+
+        Public Function AddByTwoPoints(ByVal x1 As Double, ByVal y1 As Double, ByVal z1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal z2 As Double) As TextBox
+            Dim Box As New TextBox With {.Parent = Me, .X = x1, .Y = y1, .Width = x2 - x1, .Height = y2 - y1, .Layer = Layers.ActiveLayer.Name}
+            Items.Add(Box)
+            Return Box
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' A text box at X, Y (lower left). PlacementType 2 (fit) sizes it to its text: 0.6 of the text
+    ''' size per character of the longest line, one text size per line.
+    ''' </summary>
+    Public Class TextBox
+        Public Property Parent As TextBoxes
+        Public Property X As Double
+        Public Property Y As Double
+        Public Property Width As Double
+        Public Property Height As Double
+        Public Property Text As String = ""
+        Public Property Layer As String = ""
+        Public Property Edit As New TextEdit
+        Public Property BorderOffset As Double
+        Public Property BorderLineStyle As String = ""
+        Public Property BorderLineWidth As Double
+        Public Property BorderType As Integer
+        Private m_PlacementType As Integer
+
+        Public Property PlacementType As Integer
+            Get
+                Return m_PlacementType
+            End Get
+            Set(ByVal value As Integer)
+                m_PlacementType = value
+                If value = 2 Then
+                    Dim Lines() As String = Text.Split(ChrW(10))
+                    Width = Lines.Max(Function(Line) Line.Length) * Edit.TextSize * 0.6
+                    Height = Lines.Length * Edit.TextSize
+                End If
+            End Set
+        End Property
+
+        Public Sub Delete()
+            Parent.Items.Remove(Me)
+        End Sub
+    End Class
+
+    Public Class TextEdit
+        Public Property Font As String = ""
+        Public Property TextSize As Double
+        Public Property HorizontalAlignment As TextHorizontalAlignmentConstants
+    End Class
+
+    Public Class Dimensions
+        Public ReadOnly Items As New List(Of Dimension)
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Items.Count
+            End Get
+        End Property
+
+        Public Function Item(ByVal Index As Integer) As Dimension
+            Return Items(Index - 1)
+        End Function
+    End Class
+
+    ''' <summary>A dimension: value in metres, tolerance strings in millimetres, as the user set them.</summary>
+    Public Class Dimension
+        Public Property Document As Object
+        Public Property Value As Double
+        Public Property DimensionType As DimTypeConstants = DimTypeConstants.igLinear
+        Public Property DisplayType As DimDispTypeConstants = DimDispTypeConstants.igDimDispDimension
+        Public Property UseStandardLimitAndFitTolerance As Boolean
+        Public Property PrimaryToleranceSymbol As String = ""
+        Public Property HoleClassString As String = ""
+        Public Property ShaftClassString As String = ""
+        Public Property PrimaryUpperTolerance As String = ""
+        Public Property PrimaryLowerTolerance As String = ""
+        Public Property Style As New DimStyle
+        Public Property DisplayData As New DisplayData
+
+        Public Function GetDisplayData() As DisplayData
+            Return DisplayData
+        End Function
+    End Class
+
+    Public Class DimStyle
+        Public Property AutoSuppressDiameter As Boolean
+        Public Property AngularUnits As DimAngularUnitConstants
+    End Class
+
+    ''' <summary>The texts a dimension shows, by index.</summary>
+    Public Class DisplayData
+        Public ReadOnly Texts As New List(Of String)
+
+        Public Sub GetTextAtIndex(ByVal Index As Integer, ByRef Text As String, ByRef Value As Double, ByRef UpperTolerance As Double, ByRef LowerTolerance As Double,
+                                  ByRef Param1 As Object, ByRef Param2 As Object, ByRef Param3 As Object, ByRef Param4 As Object, ByRef Param5 As Object, ByRef Param6 As Object)
+            Text = Texts(Index)
+        End Sub
+    End Class
+
+End Namespace
