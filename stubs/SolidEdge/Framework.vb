@@ -101,9 +101,9 @@ Namespace SolidEdgeFramework_VALRETIA
         Public Property hWnd As Integer
         Public Property WindowState As Integer
         Public Property ScreenUpdating As Boolean = True
-        ''' <summary>The host's global parameters; 99 is the path of the host's fits file (ClassFits.txt beside this assembly).</summary>
+        ''' <summary>The host's global parameters; 99 is the path of the host's fits file (ClassFits.txt in the program's folder).</summary>
         Public ReadOnly Property GlobalParameters As New Dictionary(Of ApplicationGlobalConstants, Object) From {
-            {ApplicationGlobalConstants.seApplicationGlobalClassFitsFile, IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Application).Assembly.Location), "ClassFits.txt")}}
+            {ApplicationGlobalConstants.seApplicationGlobalClassFitsFile, IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ClassFits.txt")}}
 
         Public Sub SetOLERequestPendingTimeout(ByVal Timeout As Integer)
         End Sub
