@@ -15,6 +15,7 @@ Namespace SolidEdgeConstants_VALRETIA
     ''' <summary>Unit types for UnitsOfMeasure; Weld2D passes 1 for a distance.</summary>
     Public Enum UnitTypeConstants
         igUnitDistance = 1
+        igDistanceUnit = 1
     End Enum
 
     Public Enum DocumentTypeConstants

@@ -8,13 +8,13 @@ Namespace SolidEdgeDraft_VALRETIA
         Public Property Name As String = ""
         Public Property Application As SolidEdgeFramework_VALRETIA.Application
         Public ReadOnly Property LinearStyles As New SolidEdgeFramework_VALRETIA.LinearStyles
-        Public ReadOnly Property UnitsOfMeasure As New SolidEdgeFramework_VALRETIA.UnitsOfMeasure
+        Public Property UnitsOfMeasure As New SolidEdgeFramework_VALRETIA.UnitsOfMeasure
         Public Property ActiveSheet As Sheet = New Sheet With {.Document = Me}
     End Class
 
     ''' <summary>
-    ''' A sheet, or a drawing view's own sheet. New elements take the document's active linear
-    ''' style, as in the host.
+    ''' A sheet (A4 upright unless set), or a drawing view's own sheet, with one layer "Default",
+    ''' active. New elements take the document's active linear style, as in the host.
     ''' </summary>
     Public Class Sheet
         Public Property Document As DraftDocument
@@ -22,6 +22,18 @@ Namespace SolidEdgeDraft_VALRETIA
         Public ReadOnly Property Arcs2d As New Arcs2d With {.Parent = Me}
         Public ReadOnly Property Circles2d As New Circles2d With {.Parent = Me}
         Public ReadOnly Property Groups As New Groups
+        Public Property Name As String = ""
+        Public Property Layers As New SolidEdgeFramework_VALRETIA.Layers
+        Public Property TextBoxes As New SolidEdgeFrameworkSupport_VALRETIA.TextBoxes
+        Public Property Dimensions As New SolidEdgeFrameworkSupport_VALRETIA.Dimensions
+        Public Property SheetSetup As New SheetSetup
+        Public Property Background As Sheet
+
+        Public Sub New()
+            Layers.Sheet = Me
+            Layers.Add("Default")
+            TextBoxes.Layers = Layers
+        End Sub
 
         Public ReadOnly Property Application As SolidEdgeFramework_VALRETIA.Application
             Get
@@ -274,6 +286,12 @@ Namespace SolidEdgeDraft_VALRETIA
                 Return ObjectType.igDVCircle2d
             End Get
         End Property
+    End Class
+
+    ''' <summary>Sheet size in metres.</summary>
+    Public Class SheetSetup
+        Public Property SheetWidth As Double = 0.21
+        Public Property SheetHeight As Double = 0.297
     End Class
 
 End Namespace

@@ -106,8 +106,9 @@ Namespace SolidEdgeFramework_VALRETIA
         Public Property ActiveWindow As Object = New Window()
         ''' <summary>The commands CreateCommand made, in order: the host's part reaches them here.</summary>
         Public ReadOnly Property Commands As New List(Of Command)
-        ''' <summary>What GetGlobalParameter answers; a parameter not held leaves the value as it is.</summary>
-        Public ReadOnly Property GlobalParameters As New Dictionary(Of ApplicationGlobalConstants, Object)
+        ''' <summary>What GetGlobalParameter answers (99: the host's fits file, ClassFits.txt in the program's folder); a parameter not held leaves the value as it is.</summary>
+        Public ReadOnly Property GlobalParameters As New Dictionary(Of ApplicationGlobalConstants, Object) From {
+            {ApplicationGlobalConstants.seApplicationGlobalClassFitsFile, IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ClassFits.txt")}}
         Public Property DisplayAlerts As Boolean = True
         Public Property ScreenUpdating As Boolean = True
         ''' <summary>The PDM (Teamcenter) interface; set by the test or host example.</summary>
@@ -138,6 +139,7 @@ Namespace SolidEdgeFramework_VALRETIA
     Public Enum ApplicationGlobalConstants
         seApplicationGlobalSelectedElementColor = 1
         seApplicationGlobalHighlightedElementColor = 2
+        seApplicationGlobalClassFitsFile = 99
     End Enum
 
     ''' <summary>The kinds of object (the Type property); the same values as SolidEdgeConstants_VALRETIA.ObjectType.</summary>
@@ -249,6 +251,10 @@ Namespace SolidEdgeFramework_VALRETIA
             RaiseEvent Activate()
         End Sub
 
+        Public Sub DoDeactivate()
+            RaiseEvent Deactivate()
+        End Sub
+
         Public Property Done As Boolean Implements DISECommand.Done
             Get
                 Return m_Done
@@ -348,17 +354,69 @@ Namespace SolidEdgeFramework_VALRETIA
         End Function
     End Class
 
-    ''' <summary>A document's units: distances are held in metres and typed and shown in mm.</summary>
+    ''' <summary>Units of a document: the distance unit is millimetres, values are kept in metres.</summary>
     Public Class UnitsOfMeasure
-        Public Function ParseUnit(ByVal UnitType As Integer, ByVal ParseInString As String) As Double
-            Dim Text As String = ParseInString.Trim()
-            If Text.EndsWith("mm") Then Text = Text.Substring(0, Text.Length - 2).Trim()
-            Return Double.Parse(Text) / 1000
+        Private ReadOnly m_Units As New Dictionary(Of Integer, UnitOfMeasure)
+
+        Public Function Item(ByVal UnitType As Integer) As UnitOfMeasure
+            If Not m_Units.ContainsKey(UnitType) Then m_Units(UnitType) = New UnitOfMeasure()
+            Return m_Units(UnitType)
         End Function
 
-        Public Function FormatUnit(ByVal UnitType As Integer, ByVal Value As Double) As String
-            Return Math.Round(Value * 1000, 6).ToString() & " mm"
+        Public Function FormatUnit(ByVal UnitType As Integer, ByVal Value As Double) As Object
+            Return (Value * 1000).ToString("0.###", Globalization.CultureInfo.InvariantCulture) & " mm"
         End Function
+
+        ''' <summary>Throws on text that is no number, as the host does.</summary>
+        Public Function ParseUnit(ByVal UnitType As Integer, ByVal Text As String) As Object
+            Return Double.Parse(Text.Replace("mm", "").Trim(), Globalization.CultureInfo.InvariantCulture) / 1000
+        End Function
+    End Class
+
+    Public Class UnitOfMeasure
+        Public Property Units As Integer
+    End Class
+
+    ''' <summary>The layers of a sheet; Add makes the new layer the active one.</summary>
+    Public Class Layers
+        Public ReadOnly Items As New List(Of Layer)
+        Public Property ActiveLayer As Layer
+        ''' <summary>The sheet the layers belong to (its text boxes tell whether a layer is empty).</summary>
+        Public Property Sheet As SolidEdgeDraft_VALRETIA.Sheet
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Items.Count
+            End Get
+        End Property
+
+        Public Function Item(ByVal Index As Integer) As Layer
+            Return Items(Index - 1)
+        End Function
+
+        Public Function Add(ByVal Name As String) As Layer
+            Dim NewLayer As New Layer With {.Name = Name, .Parent = Me}
+            Items.Add(NewLayer)
+            ActiveLayer = NewLayer
+            Return NewLayer
+        End Function
+    End Class
+
+    Public Class Layer
+        Public Property Name As String = ""
+        Public Property Show As Boolean = True
+        Public Property Locatable As Boolean = True
+        Public Property Parent As Layers
+
+        Public Sub Activate()
+            Parent.ActiveLayer = Me
+        End Sub
+
+        Public ReadOnly Property IsEmpty As Boolean
+            Get
+                Return Not Parent.Sheet.TextBoxes.Items.Any(Function(Box) Box.Layer = Name)
+            End Get
+        End Property
     End Class
 
     Public Enum DocumentTypeConstants
