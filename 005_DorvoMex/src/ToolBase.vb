@@ -96,7 +96,7 @@ Public Const MY_TOOL_DEFAULT_LANGUAGE As String = "de-DE"
         ' Nothing is skipped. Setting "this" to Nothing only clears the ByVal copy, so callers
         ' must clear their own variable as well.
         If Not this Is Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(this)
+            If System.Runtime.InteropServices.Marshal.IsComObject(this) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(this)
             this = Nothing
         End If
     End Sub

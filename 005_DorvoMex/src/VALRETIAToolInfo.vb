@@ -3,7 +3,7 @@
 ''' loads successfully.
 ''' </summary>
 Public Class VALRETIAToolInfo
-    Implements VALRETIATool.VALRETIAToolInterfaces.IPBUToolInfo
+    Implements Global.VALRETIATool.VALRETIAToolInterfaces.IPBUToolInfo
 
     Private m_ToolName As String = "Rundungstangenten"
     Private m_ToolDescription As String = "Generate tangent lines at round corners"
