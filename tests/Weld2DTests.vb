@@ -69,7 +69,7 @@ Public Class Weld2DTests
             Dim Form As frmSchweissnaht = StartJob()
             Dim Sheet As Sheet = Doc.ActiveSheet
             ' A 50 mm line: pick it, move above it (its left side), click: 7 beads above it.
-            Dim Line As Line2d = Sheet.Lines2d.AddBy2Points(0.01, 0.02, 0.06, 0.02)
+            Dim Line As SolidEdgeFrameworkSupport_VALRETIA.Line2d = Sheet.Lines2d.AddBy2Points(0.01, 0.02, 0.06, 0.02)
             Cmd.Mouse.Click(1, 0.03, 0.02, Line)
             Assert.Equal(Weld2D.CommandStep.STEP_DIRECTION, Weld2D.gState)
             Cmd.Mouse.Move(0.035, 0.03)
@@ -123,7 +123,7 @@ Public Class Weld2DTests
             Dim View As New DrawingView With {.Parent = Sheet, .ScaleFactor = 0.5, .OriginX = 0.1, .OriginY = 0.2}
             View.Sheet.Document = Doc
             Dim ViewLine As New DVLine2d With {.X1 = 0, .Y1 = 0, .X2 = 0.1, .Y2 = 0}
-            Cmd.Mouse.Click(1, 0.125, 0.2, New Reference With {.Object = ViewLine, .ImmediateParent = View})
+            Cmd.Mouse.Click(1, 0.125, 0.2, New SolidEdgeFramework_VALRETIA.Reference With {.Object = ViewLine, .ImmediateParent = View})
             Cmd.Mouse.Move(0.125, 0.205)
             Cmd.Mouse.Click(1, 0.125, 0.205)
             AssertBeads(View.Sheet.Arcs2d, 14, Function(x, y) Within(x, 0, 0.1) And Within(y, 0, Bead))
@@ -159,7 +159,7 @@ Public Class Weld2DTests
             Assert.Equal("Die Nahtgröße muss mindestens 0,1 mm betragen.", Message)
 
             ' A 3 mm line has room for no 5 mm bead: the message, and the pick is refused.
-            Dim Line As Line2d = Doc.ActiveSheet.Lines2d.AddBy2Points(0, 0, 0.003, 0)
+            Dim Line As SolidEdgeFrameworkSupport_VALRETIA.Line2d = Doc.ActiveSheet.Lines2d.AddBy2Points(0, 0, 0.003, 0)
             Cmd.Mouse.Click(1, 0.001, 0, Line)
             Assert.Equal(Weld2D.CommandStep.STEP_START, Weld2D.gState)
             Assert.Equal(New String() {"Das Element ist zu kurz für eine Schweißnaht dieser Größe."}, Boxes.Texts)
@@ -172,7 +172,7 @@ Public Class Weld2DTests
     Public Sub RightClickAbandonsTheSeam()
         Using Boxes As New MessageBoxes()
             StartJob()
-            Dim Line As Line2d = Doc.ActiveSheet.Lines2d.AddBy2Points(0.01, 0.02, 0.06, 0.02)
+            Dim Line As SolidEdgeFrameworkSupport_VALRETIA.Line2d = Doc.ActiveSheet.Lines2d.AddBy2Points(0.01, 0.02, 0.06, 0.02)
             Cmd.Mouse.Click(1, 0.03, 0.02, Line)
             Cmd.Mouse.Move(0.035, 0.03)
             Assert.Equal(3, Doc.ActiveSheet.Lines2d.Count)
@@ -192,7 +192,7 @@ Public Class Weld2DTests
     Public Sub HiddenSeamGetsHiddenStyleAndCommandEndRestoresTheStyle()
         Using Boxes As New MessageBoxes()
             StartJob().chkHidden.Checked = True
-            Dim Line As Line2d = Doc.ActiveSheet.Lines2d.AddBy2Points(0.01, 0.02, 0.06, 0.02)
+            Dim Line As SolidEdgeFrameworkSupport_VALRETIA.Line2d = Doc.ActiveSheet.Lines2d.AddBy2Points(0.01, 0.02, 0.06, 0.02)
             Cmd.Mouse.Click(1, 0.03, 0.02, Line)
             Cmd.Mouse.Move(0.035, 0.01)
             Cmd.Mouse.Click(1, 0.035, 0.01)

@@ -18,6 +18,12 @@ Namespace SolidEdgeConstants_VALRETIA
         igDistanceUnit = 1
     End Enum
 
+    ''' <summary>What a command's mouse may pick (Mouse.AddToLocateFilter).</summary>
+    Public Enum seLocateFilterConstants
+        seLocateLine2d = 1
+        seLocateDVLine2d = 2
+    End Enum
+
     Public Enum DocumentTypeConstants
         igDraftDocument = 2
         igAssemblyDocument = 3

@@ -1,11 +1,11 @@
 ' Stand-in for the CAD host's draft interop (SolidEdgeDraft): draft documents, sheets, their 2D
-' elements, groups and drawing views, held in memory so that a tool's result can be read back.
+' elements, groups, layers, text boxes and dimensions, relations and drawing views, held in memory so that a tool's result can be read back.
 Imports SolidEdgeConstants_VALRETIA
 
 Namespace SolidEdgeDraft_VALRETIA
 
     Public Class DraftDocument
-        Public Property Name As String = ""
+        Inherits SolidEdgeFramework_VALRETIA.SolidEdgeDocument
         Public Property Application As SolidEdgeFramework_VALRETIA.Application
         Public ReadOnly Property LinearStyles As New SolidEdgeFramework_VALRETIA.LinearStyles
         Public Property UnitsOfMeasure As New SolidEdgeFramework_VALRETIA.UnitsOfMeasure
@@ -18,7 +18,7 @@ Namespace SolidEdgeDraft_VALRETIA
     ''' </summary>
     Public Class Sheet
         Public Property Document As DraftDocument
-        Public ReadOnly Property Lines2d As New Lines2d With {.Parent = Me}
+        Public ReadOnly Property Lines2d As New SolidEdgeFrameworkSupport_VALRETIA.Lines2d With {.Parent = Me}
         Public ReadOnly Property Arcs2d As New Arcs2d With {.Parent = Me}
         Public ReadOnly Property Circles2d As New Circles2d With {.Parent = Me}
         Public ReadOnly Property Groups As New Groups
@@ -29,10 +29,17 @@ Namespace SolidEdgeDraft_VALRETIA
         Public Property SheetSetup As New SheetSetup
         Public Property Background As Sheet
 
+        Public ReadOnly Property Relations2d As New SolidEdgeFrameworkSupport_VALRETIA.Relations2d
+
         Public Sub New()
             Layers.Sheet = Me
             Layers.Add("Default")
             TextBoxes.Layers = Layers
+        End Sub
+
+        ''' <summary>Makes it the document's active sheet.</summary>
+        Public Sub Activate()
+            If Document IsNot Nothing Then Document.ActiveSheet = Me
         End Sub
 
         Public ReadOnly Property Application As SolidEdgeFramework_VALRETIA.Application
@@ -52,62 +59,6 @@ Namespace SolidEdgeDraft_VALRETIA
         Public Property Width As Double
         ''' <summary>The name of the linear style the element was drawn in.</summary>
         Public Property LinearStyle As String = ""
-    End Class
-
-    Public Class Lines2d
-        Inherits List(Of Line2d)
-        Public Property Parent As Sheet
-
-        Public Function AddBy2Points(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double) As Line2d
-            Dim Line As New Line2d With {.Parent = Parent, .X1 = x1, .Y1 = y1, .X2 = x2, .Y2 = y2, .Style = Parent.NewStyle()}
-            Add(Line)
-            Return Line
-        End Function
-    End Class
-
-    Public Class Line2d
-        Public Property Parent As Sheet
-        Public Property Style As GeometryStyle2d = New GeometryStyle2d
-        Public Property X1 As Double
-        Public Property Y1 As Double
-        Public Property X2 As Double
-        Public Property Y2 As Double
-
-        Public Overridable ReadOnly Property Type As ObjectType
-            Get
-                Return ObjectType.igLine2d
-            End Get
-        End Property
-
-        Public ReadOnly Property Length As Double
-            Get
-                Return Math.Sqrt((X2 - X1) * (X2 - X1) + (Y2 - Y1) * (Y2 - Y1))
-            End Get
-        End Property
-
-        Public Sub GetStartPoint(ByRef x As Double, ByRef y As Double)
-            x = X1
-            y = Y1
-        End Sub
-
-        Public Sub GetEndPoint(ByRef x As Double, ByRef y As Double)
-            x = X2
-            y = Y2
-        End Sub
-
-        Public Sub SetStartPoint(ByVal x As Double, ByVal y As Double)
-            X1 = x
-            Y1 = y
-        End Sub
-
-        Public Sub SetEndPoint(ByVal x As Double, ByVal y As Double)
-            X2 = x
-            Y2 = y
-        End Sub
-
-        Public Sub Delete()
-            Parent.Lines2d.Remove(Me)
-        End Sub
     End Class
 
     ''' <summary>AddByCenterStartEnd draws counter-clockwise from the start point to the end point.</summary>
@@ -231,7 +182,10 @@ Namespace SolidEdgeDraft_VALRETIA
     ''' A drawing view on the sheet Parent. Its elements live on its own Sheet in view space; a view
     ''' point p lies on the sheet at Origin + p * ScaleFactor.
     ''' </summary>
+    ''' <summary>A drawing view with its own sheet; Update counts the updates.</summary>
     Public Class DrawingView
+        Public Property Name As String = ""
+        Public Property UpdateCount As Integer
         Public Property Parent As Sheet
         Public Property Sheet As Sheet = New Sheet
         Public Property ScaleFactor As Double = 1
@@ -247,22 +201,16 @@ Namespace SolidEdgeDraft_VALRETIA
             xSheet = OriginX + xView * ScaleFactor
             ySheet = OriginY + yView * ScaleFactor
         End Sub
+
+        Public Sub Update()
+            UpdateCount += 1
+        End Sub
     End Class
 
-    ''' <summary>What a pick inside a drawing view gives: the element (Object) and its view (ImmediateParent).</summary>
-    Public Class Reference
-        Public Property [Object] As Object
-        Public Property ImmediateParent As Object
-
-        Public ReadOnly Property Type As ObjectType
-            Get
-                Return ObjectType.igReference
-            End Get
-        End Property
-    End Class
-
+    ''' <summary>A line of a drawing view; a highlight reaches it through its Reference.</summary>
     Public Class DVLine2d
-        Inherits Line2d
+        Inherits SolidEdgeFrameworkSupport_VALRETIA.Line2d
+        Public Property Reference As SolidEdgeFramework_VALRETIA.Reference
         Public Overrides ReadOnly Property Type As ObjectType
             Get
                 Return ObjectType.igDVLine2d

@@ -93,6 +93,7 @@ Namespace SolidEdgeFramework_VALRETIA
 
     Public Class SolidEdgeDocument
         Public Property Name As String = ""
+        Public ReadOnly Property HighlightSets As New HighlightSets
         Public Property FullName As String = ""
     End Class
 
@@ -140,6 +141,7 @@ Namespace SolidEdgeFramework_VALRETIA
         seApplicationGlobalSelectedElementColor = 1
         seApplicationGlobalHighlightedElementColor = 2
         seApplicationGlobalClassFitsFile = 99
+        seHighLightedItemColor = 3
     End Enum
 
     ''' <summary>The kinds of object (the Type property); the same values as SolidEdgeConstants_VALRETIA.ObjectType.</summary>
@@ -251,8 +253,13 @@ Namespace SolidEdgeFramework_VALRETIA
             RaiseEvent Activate()
         End Sub
 
-        Public Sub DoDeactivate()
+        ''' <summary>Another command runs in between: Interrupt raises Deactivate, Resume Activate again.</summary>
+        Public Sub Interrupt()
             RaiseEvent Deactivate()
+        End Sub
+
+        Public Sub [Resume]()
+            RaiseEvent Activate()
         End Sub
 
         Public Property Done As Boolean Implements DISECommand.Done
@@ -299,8 +306,10 @@ Namespace SolidEdgeFramework_VALRETIA
             LocateFilter.Add(Filter)
         End Sub
 
-        Public Sub Click(ByVal sButton As Short, ByVal dX As Double, ByVal dY As Double, Optional ByVal pGraphic As Object = Nothing)
-            RaiseEvent MouseClick(sButton, 0, dX, dY, 0, Nothing, 0, pGraphic)
+        ''' <summary>Raises MouseDown, then MouseClick, as a click does in the host.</summary>
+        Public Sub Click(ByVal sButton As Short, ByVal dX As Double, ByVal dY As Double, Optional ByVal pGraphic As Object = Nothing, Optional ByVal sShift As Short = 0, Optional ByVal lKeyPointType As Integer = 0)
+            RaiseEvent MouseDown(sButton, sShift, dX, dY, 0, Nothing, lKeyPointType, pGraphic)
+            RaiseEvent MouseClick(sButton, sShift, dX, dY, 0, Nothing, lKeyPointType, pGraphic)
         End Sub
 
         Public Sub Move(ByVal dX As Double, ByVal dY As Double)
@@ -318,10 +327,10 @@ Namespace SolidEdgeFramework_VALRETIA
         Public Property Width As Double
     End Class
 
-    ''' <summary>A document's line styles. Item and Active fail for a name that is not there, as in the host.</summary>
+    ''' <summary>A document's line styles, starting with "Normal". Item and Active fail for a name that is not there, as in the host.</summary>
     Public Class LinearStyles
-        Public ReadOnly Property Styles As New List(Of LinearStyle)
-        Private m_Active As String = ""
+        Public ReadOnly Property Styles As New List(Of LinearStyle) From {New LinearStyle With {.Name = "Normal", .Width = 0.00025}}
+        Private m_Active As String = "Normal"
 
         Public Property Active As String
             Get
@@ -344,7 +353,7 @@ Namespace SolidEdgeFramework_VALRETIA
         End Function
 
         ''' <summary>A new style with the width of the style named Parent (0 without one).</summary>
-        Public Function Add(ByVal Name As String, ByVal Parent As String) As LinearStyle
+        Public Function Add(ByVal Name As String, Optional ByVal Parent As String = "") As LinearStyle
             Dim Style As New LinearStyle With {.Name = Name}
             For Each Other As LinearStyle In Styles
                 If Other.Name = Parent Then Style.Width = Other.Width
@@ -502,6 +511,61 @@ Namespace SolidEdgeFramework_VALRETIA
 
         Public Function Item(ByVal Index As Integer) As Object
             Return Items(Index - 1)
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' A pick inside a drawing view: the element (Object) in its view (ImmediateParent). Type is
+    ''' igReference unless set: the host hands a reference typed as the located element when the
+    ''' command locates view elements.
+    ''' </summary>
+    Public Class Reference
+        Public Property [Object] As Object
+        Public Property ImmediateParent As Object
+        Public Property Type As ObjectType = ObjectType.igReference
+    End Class
+
+    ''' <summary>Highlighted elements: Draw shows them, Delete hides and clears them.</summary>
+    Public Class HighlightSet
+        Public Property Color As Integer
+        Public Property Drawn As Boolean
+        Public ReadOnly Property Items As New List(Of Object)
+
+        Public Sub AddItem(ByVal Item As Object)
+            Items.Add(Item)
+        End Sub
+
+        Public Sub RemoveAll()
+            Items.Clear()
+        End Sub
+
+        Public Sub Draw()
+            Drawn = True
+        End Sub
+
+        Public Sub Delete()
+            Items.Clear()
+            Drawn = False
+        End Sub
+    End Class
+
+    Public Class HighlightSets
+        Public ReadOnly Property Sets As New List(Of HighlightSet)
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Sets.Count
+            End Get
+        End Property
+
+        Public Function Add() As HighlightSet
+            Sets.Add(New HighlightSet)
+            Return Sets(Sets.Count - 1)
+        End Function
+
+        ''' <summary>1-based, as the host counts.</summary>
+        Public Function Item(ByVal Index As Integer) As HighlightSet
+            Return Sets(Index - 1)
         End Function
     End Class
 

@@ -1,5 +1,6 @@
 ' Stand-in for the CAD host's framework support interop (SolidEdgeFrameworkSupport): text boxes,
-' dimensions with their style and display data, and their enums, as plain in-memory objects.
+' dimensions with their style and display data, 2D lines and relations, and their enums, as plain
+' in-memory objects.
 Namespace SolidEdgeFrameworkSupport_VALRETIA
 
     Public Enum TextHorizontalAlignmentConstants
@@ -198,6 +199,89 @@ Namespace SolidEdgeFrameworkSupport_VALRETIA
             X = Terminators(Index)(0)
             Y = Terminators(Index)(1)
         End Sub
+    End Class
+
+    ''' <summary>The lines of one sheet, in the order they were added.</summary>
+    Public Class Lines2d
+        Inherits List(Of Line2d)
+        Public Property Parent As SolidEdgeDraft_VALRETIA.Sheet
+
+        Public Function AddBy2Points(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double) As Line2d
+            Dim Line As New Line2d With {.Name = "Line2d_" & (Count + 1), .Parent = Parent, .X1 = x1, .Y1 = y1, .X2 = x2, .Y2 = y2, .Style = Parent.NewStyle()}
+            Add(Line)
+            Return Line
+        End Function
+    End Class
+
+    ''' <summary>A 2D line; Style.LinearStyle names the line style it was drawn in.</summary>
+    Public Class Line2d
+        Public Property Name As String = ""
+        Public Property Parent As SolidEdgeDraft_VALRETIA.Sheet
+        Public Property Style As SolidEdgeDraft_VALRETIA.GeometryStyle2d = New SolidEdgeDraft_VALRETIA.GeometryStyle2d
+        Public Property X1 As Double
+        Public Property Y1 As Double
+        Public Property X2 As Double
+        Public Property Y2 As Double
+
+        Public Overridable ReadOnly Property Type As SolidEdgeConstants_VALRETIA.ObjectType
+            Get
+                Return SolidEdgeConstants_VALRETIA.ObjectType.igLine2d
+            End Get
+        End Property
+
+        Public ReadOnly Property Length As Double
+            Get
+                Return Math.Sqrt((X2 - X1) * (X2 - X1) + (Y2 - Y1) * (Y2 - Y1))
+            End Get
+        End Property
+
+        Public Sub GetStartPoint(ByRef x As Double, ByRef y As Double)
+            x = X1
+            y = Y1
+        End Sub
+
+        Public Sub GetEndPoint(ByRef x As Double, ByRef y As Double)
+            x = X2
+            y = Y2
+        End Sub
+
+        Public Sub SetStartPoint(ByVal x As Double, ByVal y As Double)
+            X1 = x
+            Y1 = y
+        End Sub
+
+        Public Sub SetEndPoint(ByVal x As Double, ByVal y As Double)
+            X2 = x
+            Y2 = y
+        End Sub
+
+        Public Sub Delete()
+            Parent.Lines2d.Remove(Me)
+        End Sub
+    End Class
+
+    ''' <summary>A relation: Kind "Keypoint" (with both keypoint indexes) or "Colinear".</summary>
+    Public Class Relation2d
+        Public Property Kind As String = ""
+        Public Property Object1 As Object
+        Public Property KeyPoint1 As Integer
+        Public Property Object2 As Object
+        Public Property KeyPoint2 As Integer
+    End Class
+
+    ''' <summary>The relations of one sheet, in the order they were added.</summary>
+    Public Class Relations2d
+        Public ReadOnly Property Items As New List(Of Relation2d)
+
+        Public Function AddKeypoint(ByVal Object1 As Object, ByVal KeyPoint1 As Integer, ByVal Object2 As Object, ByVal KeyPoint2 As Integer) As Relation2d
+            Items.Add(New Relation2d With {.Kind = "Keypoint", .Object1 = Object1, .KeyPoint1 = KeyPoint1, .Object2 = Object2, .KeyPoint2 = KeyPoint2})
+            Return Items(Items.Count - 1)
+        End Function
+
+        Public Function AddColinear(ByVal Object1 As Object, ByVal Object2 As Object) As Relation2d
+            Items.Add(New Relation2d With {.Kind = "Colinear", .Object1 = Object1, .Object2 = Object2})
+            Return Items(Items.Count - 1)
+        End Function
     End Class
 
 End Namespace
