@@ -309,7 +309,7 @@ Public Class frmMain
             labInstalledSEVersion.Text = MyNLS.GetNLString("MainForm.ComputerInfoSEUnknown", NLSErr, My.Computer.Name)          'SE-Version
         End Try
         If Not SEICD Is Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(SEICD)
+            If System.Runtime.InteropServices.Marshal.IsComObject(SEICD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(SEICD)
             SEICD = Nothing
         End If
     End Function
@@ -865,7 +865,7 @@ Public Class frmMain
             SystemLanguage = System.Globalization.CultureInfo.GetCultureInfo(SEICD.GetLanguageID).Name
 
             If Not SEICD Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(SEICD)
+                If System.Runtime.InteropServices.Marshal.IsComObject(SEICD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(SEICD)
             End If
         End If
 
