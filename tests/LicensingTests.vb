@@ -24,16 +24,19 @@ Public Class LicensingTests
     Private Shared ReadOnly RunnerDir As String = Path.GetDirectoryName(GetType(LicensingTests).Assembly.Location)
     Private ReadOnly Saved As New Dictionary(Of String, Object)
     Private ReadOnly TempDir As String = Path.Combine(Path.GetTempPath(), "LicensingTests_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly LicDir As String = Path.Combine(TempDir, "Lizenzen")
     Private ReadOnly Forms As New List(Of Form)
     Private ReadOnly Boxes As New MessageBoxes()
 
     Public Sub New()
-        ' The form keeps the language and the last licence folder for the user: both are put back.
+        ' The form keeps the language and the last licence folder for the user: both are put back. Each
+        ' test starts in German and with an existing folder for the file dialog.
         For Each Name In {"DefaultCulture", "LastUsedLicPath"}
             Saved(Name) = Registry.GetValue("HKEY_CURRENT_USER\" & USER_KEY, Name, Nothing)
         Next
+        Directory.CreateDirectory(LicDir)
         SetUserValue("DefaultCulture", "de-DE")
-        Directory.CreateDirectory(TempDir)
+        SetUserValue("LastUsedLicPath", TempDir)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -88,15 +91,15 @@ Public Class LicensingTests
     End Function
 
     Private Function LicenceFile(ParamArray Lines() As String) As String
-        Dim FileName As String = Path.Combine(TempDir, "Lizenz.lic")
+        Dim FileName As String = Path.Combine(LicDir, "Lizenz.lic")
         File.WriteAllLines(FileName, Lines)
         Return FileName
     End Function
 
     ''' <summary>
     ''' Clicks the file button and, from a helper thread, works the program's file dialog as the user
-    ''' does: types FileName and presses Open, or presses Cancel for Nothing. Returns the folder the
-    ''' dialog started in.
+    ''' does: types FileName and presses Open, or presses Cancel for Nothing (also when Open does not
+    ''' close the dialog within 10 s). Returns the folder the dialog started in.
     ''' </summary>
     Private Shared Function OpenFile(F As frmMain, FileName As String) As String
         Dim Dialog = CType(GetType(frmMain).GetProperty("OpenFileDialog", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F), OpenFileDialog)
@@ -109,15 +112,17 @@ Public Class LicensingTests
                     DialogForm = CType(Field(Dialog, "form", GetType(FileDialog)), Form)
                 Loop Until Application.OpenForms.Cast(Of Form).Contains(DialogForm)
                 StartDir = Dialog.InitialDirectory
-                DialogForm.BeginInvoke(New MethodInvoker(
-                    Sub()
-                        If FileName Is Nothing Then
-                            CType(Field(Dialog, "cancelButton", GetType(FileDialog)), Button).PerformClick()
-                        Else
+                Dim Cancel As New MethodInvoker(Sub() CType(Field(Dialog, "cancelButton", GetType(FileDialog)), Button).PerformClick())
+                If FileName Is Nothing Then
+                    DialogForm.BeginInvoke(Cancel)
+                Else
+                    DialogForm.BeginInvoke(New MethodInvoker(
+                        Sub()
                             CType(Field(Dialog, "fileNameComboBox", GetType(FileDialog)), ComboBox).Text = FileName
                             CType(Field(Dialog, "openSaveButton", GetType(FileDialog)), Button).PerformClick()
-                        End If
-                    End Sub))
+                        End Sub))
+                    If Not SpinWait.SpinUntil(Function() Not Application.OpenForms.Cast(Of Form).Contains(DialogForm), 10000) Then DialogForm.BeginInvoke(Cancel)
+                End If
             End Sub) With {.IsBackground = True}
         Driver.Start()
         F.btnOpenFile.PerformClick()
@@ -184,16 +189,16 @@ Public Class LicensingTests
                      F.lvwProducts.Items.Cast(Of ListViewItem).Select(Function(R) R.Text))
         Assert.False(F.btnSave.Enabled)
         Assert.True(F.btnReread.Enabled)
-        Assert.Equal(TempDir, UserValue("LastUsedLicPath"))
+        Assert.Equal(LicDir, UserValue("LastUsedLicPath"))
         Assert.Empty(Boxes.Texts)
     End Sub
 
     <Fact>
     Public Sub TheNextStartOpensInTheRememberedFolderAndCancelChangesNothing()
-        SetUserValue("LastUsedLicPath", TempDir)
+        SetUserValue("LastUsedLicPath", LicDir)
         Dim F = Start()
         Dim Before = Rows(F)
-        Assert.Equal(TempDir, OpenFile(F, Nothing))
+        Assert.Equal(LicDir, OpenFile(F, Nothing))
         Assert.Equal(NO_FILE, F.txtInputFile.Text)
         Assert.Equal(Before, Rows(F))
         Assert.False(F.btnReread.Enabled)
