@@ -256,6 +256,7 @@ Public Class LicensingTests
             ' Save is enabled by ticking a row that a licence allows; without one the test runs the
             ' Save button's handler. Save reads the registry back itself.
             F.GetType().GetMethod("ButtonSave_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(F, {F.btnSave, EventArgs.Empty})
+            Assert.Empty(Boxes.Texts)
 
             For Each Pair In ToolList
                 Dim Stored = Registry.GetValue("HKEY_LOCAL_MACHINE\" & TOOLS_KEY & Pair.Value.ShortName, "Enabled", Nothing)
