@@ -264,6 +264,8 @@ Public Class DimEdTests
         Assert.Equal(DimFunctions.PostX2, CType(Favorite.Tag, DimFunctions))
         ContextMenuClick(Favorite, Form.RemoveToolStripMenuItem)
         Assert.Empty(Buttons(Group(Form, 0)))
+        ' The removed button is gone with its window, not left to paint without its form's images.
+        Assert.True(Favorite.IsDisposed)
         Finish()
         Assert.Equal("", Setting("Favorites"))
     End Sub

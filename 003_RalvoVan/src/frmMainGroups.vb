@@ -560,6 +560,7 @@ Friend Class frmMainGroups
             For Each aButton In FavFlowLayout.Controls
                 If aButton.Tag = iCmd Then
                     FavFlowLayout.Controls.Remove(aButton)
+                    aButton.Dispose()
                     Exit For
                 End If
             Next
