@@ -169,7 +169,7 @@ Public Class AddinTests
         Dim LangPath As String = Path.Combine(Path.GetTempPath(), "AddinTests_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(LangPath)
         File.WriteAllLines(Path.Combine(LangPath, "App_lan_de-DE.txt"), {"; comment", "Top=before any group",
-            "[Msg]", "Text=A\nB\sC\tD\(0) und \(1)\*rest", "Number=42", "NoNumber=4x2"})
+            "[Msg]", "Text=A\nB\sC\tD\(0) und \(1)\*rest", "Number=42", "NoNumber=4x2", "Eq=a=b"})
         Try
             ' Culture fallback: de-AT finds App_lan_de-DE.txt.
             Dim Nls As New NLS("App", "de-AT", LangPath)
@@ -187,8 +187,10 @@ Public Class AddinTests
             Assert.Equal(NLS.NLERR_NO_VALID_NUMBER, RC)
             Nls.GetNLInt("Msg.Missing", RC)
             Assert.Equal(NLS.NLERR_NO_STRING, RC)
-            ' A culture without a file keeps the strings loaded before.
+            Assert.Equal("a=b", Nls.GetNLString("Msg.Eq", RC))
+            ' A culture without a file falls back to the default language.
             Nls.Language = "fr-FR"
+            Assert.Equal("de-DE", Nls.Language)
             Assert.Equal("42", Nls.GetNLString("Msg.Number", RC))
         Finally
             Directory.Delete(LangPath, True)

@@ -71,7 +71,7 @@ Friend Class NLS
         Set(ByVal Value As String)
             sLastError = ""
             sLanguage = Value
-            If BuildLangFileName() = Nothing Then
+            If BuildLangFileName() Is Nothing Then
                 nStringCount = -1
             Else
                 ' With no path only the language is stored, and nothing is reloaded.
@@ -310,6 +310,7 @@ Friend Class NLS
                         sLastError = "No file found, looking for:" & vbNewLine & lanString & " or " & LangSearchFileString(Appl, Culture) & vbNewLine & "in" & vbNewLine & Path
                     End If
                 Catch ex As Exception
+                    sLastError = ex.Message
                 End Try
             End If
 
@@ -336,7 +337,7 @@ Friend Class NLS
             ' Only the first ")" ends the index; everything after it is kept as text.
             sParts = Split(sData, ")")
             If sParts(0) = "" Then
-                getInsert = "(?)" & sData.Substring(2)
+                getInsert = "(?)" & sData.Substring(1)
                 RC = NLERR_NO_INSERT_VALUE
                 Exit Function
             Else
@@ -362,6 +363,7 @@ Friend Class NLS
 
         Catch ex As Exception
             getInsert = "Fehler in Method getInsert(): " & Err.Description
+            RC = NLERR_NO_INSERT_VALUE
             Exit Function
         End Try
     End Function
@@ -394,9 +396,8 @@ Friend Class NLS
 
                     With TFP
                         .TextFieldType = Microsoft.VisualBasic.FileIO.FieldType.Delimited
-                        ' Each line splits at "=" and only the first two fields are used, so
-                        ' anything after a second delimiter is dropped. Lines starting with '
-                        ' or ; are comments.
+                        ' Each line splits at "=": the first field is the key, the rest (joined
+                        ' again at "=") the text. Lines starting with ' or ; are comments.
                         .SetDelimiters("=")
                         .CommentTokens = New String() {"'", ";"}
                     End With
@@ -423,7 +424,7 @@ Friend Class NLS
                                 End If
                             ElseIf currentRow.Length > 1 Then
                                 sKey = currentRow(0).ToLower
-                                sMsg = currentRow(1)
+                                sMsg = String.Join("=", currentRow, 1, currentRow.Length - 1)
 
                                 Try
                                     ' A repeated group.key throws here. The first value stays,

@@ -18,7 +18,7 @@ Public Class PBUAddin
 
     Const LOG_FILE_NAME As String = "PBU_SE_TOOLS"
 
-    Public ResourceHandle As Integer ' handle to the dll resources
+    Public ResourceHandle As IntPtr ' handle to the dll resources
 
 
     ' Delegates for All Addins to implement
@@ -115,7 +115,7 @@ Public Class PBUAddin
 
             ' The add-in's own DLL is loaded to get a module handle for its resources, which is
             ' passed to SetAddInInfo. LoadLibrary returns 0 on failure.
-            ResourceHandle = api_LoadLibrary(sPath)
+            If ResourceHandle = IntPtr.Zero Then ResourceHandle = api_LoadLibrary(sPath)
 
             ' The lookup is keyed by the lower-case category ID, so the keys in SeEnvInfos must be
             ' stored in lower case.
@@ -253,16 +253,16 @@ Public Class PBUAddin
                 oSummary.Close()
             End If
 
-            mainKey.CreateSubKey("Implemented Categories\{26B1D2D1-2B03-11d2-B589-080036E8B802}")
+            mainKey.CreateSubKey("Implemented Categories\{26B1D2D1-2B03-11d2-B589-080036E8B802}").Close()
 
             ' One subkey per environment category in myCollection. An environment missing from
             ' this list is not registered for the add-in.
             For Each env As String In myCollection
-                mainKey.CreateSubKey("Environment Categories\" & env)
+                mainKey.CreateSubKey("Environment Categories\" & env).Close()
             Next
 
         Catch ex As Exception
-
+            Throw
         Finally
             ' This closes the keys on every path, including after an exception.
             If Not (oSummary Is Nothing) Then
@@ -294,7 +294,7 @@ End Class
 
 Module Win32
     Public Declare Ansi Function api_LoadLibrary Lib "kernel32" Alias "LoadLibraryA" _
-    (ByVal lpLibFileName As String) As Integer
+    (ByVal lpLibFileName As String) As IntPtr
 End Module
 
 #End Region

@@ -104,6 +104,7 @@ Class ConfigFile
                 End If
 
         End Select
+        Return Me.m_Mode = Mode
     End Function
 
     Public Function GetConfigString(ByVal Section As String, ByVal Key As String, Optional ByVal DefaultValue As Object = "") As String
@@ -167,6 +168,7 @@ Class ConfigFile
                             regKeySection = regKeyRoot.CreateSubKey(Section)
                         End If
                     Catch e As Exception
+                        regKeyRoot.Close()
                         Exit Select
                     End Try
 
@@ -185,6 +187,7 @@ Class ConfigFile
                                 ' The section is reopened writable here because it was opened
                                 ' read-only above. If that fails, for example under a
                                 ' read-only machine root, RetValue stays "".
+                                regKeySection.Close()
                                 regKeySection = regKeyRoot.OpenSubKey(Section, True)
                                 regKeySection.SetValue(Key, DefaultValue.ToString, RegistryValueKind.String)
                                 RetValue = DefaultValue.ToString
@@ -241,6 +244,7 @@ Class ConfigFile
                         regKeySection.Close()
                         RetValue = True
                     Catch e As Exception
+                        If Not regKeySection Is Nothing Then regKeySection.Close()
                     End Try
 
                     If Not regKeyRoot Is Nothing Then
@@ -523,10 +527,10 @@ Public Class CLS_Logging
             mLogModuleStack.Clear()
             mLogLevelStack.Clear()
             mLogEnterLevelStack.Clear()
+            ' FreeFile returns a file number not in use, so this handle does not clash
+            ' with other open files.
+            Dim nFile As Integer = FreeFile()
             Try
-                ' FreeFile returns a file number not in use, so this handle does not clash
-                ' with other open files.
-                Dim nFile As Integer = FreeFile()
                 FileOpen(nFile, mLogFileName, OpenMode.Output, OpenAccess.[Default], OpenShare.[Default], -1)
                 PrintLine(nFile, TimeOfDay + ": ***Start Logging Level " & mLogLevelMax & " ***")
                 PrintLine(nFile, Today)
@@ -536,11 +540,11 @@ Public Class CLS_Logging
                 PrintLine(nFile, "")
                 FileClose(nFile)
             Catch ex As System.Exception
-
+                FileClose(nFile)
             End Try
         Else
+            Dim nFile As Integer = FreeFile()
             Try
-                Dim nFile As Integer = FreeFile()
                 FileOpen(nFile, mLogFileName, OpenMode.Output, OpenAccess.[Default], OpenShare.[Default], -1)
                 PrintLine(nFile, TimeOfDay + ": ***Logging OFF ***")
                 PrintLine(nFile, Today)
@@ -549,6 +553,7 @@ Public Class CLS_Logging
                 PrintLine(nFile, "-------------------------------------------------------")
                 FileClose(nFile)
             Catch ex As System.Exception
+                FileClose(nFile)
             End Try
         End If
     End Sub
@@ -575,6 +580,7 @@ Public Class CLS_Logging
                 PrintLine(nFile, TimeOfDay + ":" + StrDup(nIndent, mLogIndentChar) + "(" + sModule + "[" & CStr(nLevel) & "]) " + sText)
                 FileClose(nFile)
             Catch ex2 As System.Exception
+                FileClose(nFile)
             End Try
         End If
     End Sub

@@ -155,7 +155,7 @@ Friend Class cGroupInfo
     ''' </summary>
     Public Sub CommandByIndex(Index As Integer, ByRef ToolIndex As Integer, ByRef ToolCommandIndex As Short)
 
-        If Index > CmdList.Count Then
+        If Index >= CmdList.Count Then
             ToolIndex = 0
             ToolCommandIndex = 0
         Else

@@ -442,7 +442,7 @@ Module mod_Commands
                                     m_CurrentGrp = m_Environments.SeEnvInfos(m_CurrentEnv.ToLower).AddGroupByKey(m_GrpOrder, param(0))
                                     m_Environments.SeEnvInfos(m_CurrentEnv.ToLower).Groups(m_CurrentGrp).AddCommandByKey(m_CurSubMenu, m_ToolIndex, m_CmdArt)
                                 Catch ex As Exception
-
+                                    If m_TestMode = True Then m_Logging.WriteLog("", 1, "Command group of tool " & m_ToolIndex & " command " & m_CmdArt & ": " & ex.Message)
                                 End Try
                                 m_ToolObject = Nothing
                             Next m_CmdArt

@@ -48,7 +48,7 @@ Namespace SolidEdgeFramework_VALRETIA
         ''' <summary>The buttons added, per environment, in the order they were added.</summary>
         Public ReadOnly Property Buttons As New Dictionary(Of String, List(Of CommandBarButton))
 
-        Public Sub SetAddInInfo(ByVal ResourceHandle As Integer, ByVal EnvironmentCatID As String, ByVal CategoryName As String,
+        Public Sub SetAddInInfo(ByVal ResourceHandle As IntPtr, ByVal EnvironmentCatID As String, ByVal CategoryName As String,
                                 Optional ByVal IDColorBitmapMedium As Integer = -1, Optional ByVal IDColorBitmapLarge As Integer = -1,
                                 Optional ByVal IDMonochromeBitmapMedium As Integer = -1, Optional ByVal IDMonochromeBitmapLarge As Integer = -1,
                                 Optional ByVal NumberOfCommands As Integer = 0, Optional ByRef CommandNames As Object = Nothing,

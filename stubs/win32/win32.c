@@ -10,4 +10,4 @@ int GetWindowRect(long hwnd, RECT *rect) { (void)hwnd; if (rect) memset(rect, 0,
 long GetDC(long hwnd) { (void)hwnd; return 0; }
 int ReleaseDC(long hwnd, long hdc) { (void)hwnd; (void)hdc; return 1; }
 int GetDeviceCaps(long hdc, int index) { (void)hdc; (void)index; return 96; }
-int LoadLibraryA(const char *name) { (void)name; return 0; }
+void *LoadLibraryA(const char *name) { (void)name; return 0; }
