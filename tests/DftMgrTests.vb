@@ -223,4 +223,50 @@ Public Class DftMgrTests
         Assert.StartsWith("150,", CStr(Options.GetOption(ClsOptions.UOPT_LIST_COL_WIDTH)))
         Assert.Equal("0,2,3,4,5,1", Options.GetOption(ClsOptions.UOPT_LIST_COL_SEQUENCE))
     End Sub
+
+    <Fact>
+    Public Sub OpenRestoresAlertsWhenACheckedDrawingIsGone()
+        Dim F = Start()
+        CheckRows(F, "1002/A")
+        IO.File.Delete(IO.Path.Combine(Cache, "sub.dft"))
+        F.TSBOpenDraft.PerformClick()
+        Assert.Null(OpenForm())
+        Assert.True(App.DisplayAlerts)
+        Assert.Equal(0, ToolBase.gMyId)
+    End Sub
+
+    <Fact>
+    Public Sub GlobalOptionsFileNamedInTheUserFileIsRead()
+        Dim GlobalFile = IO.Path.Combine(Folder("net"), "global.xml")
+        IO.File.WriteAllText(GlobalFile, "<profile><section name='Filters'><entry name='ExcludeTypes'>Part</entry></section></profile>")
+        IO.File.WriteAllText(IO.Path.Combine(Folder("config", "VALRETIA", "VALRETIA_Tools"), "DftMgr.xml"),
+                             $"<profile><section name='Globals'><entry name='GlobalOptionsFile'>{GlobalFile}</entry></section></profile>")
+        Assert.Equal("Part", New ClsOptions().GetOption(ClsOptions.GOPT_TCTypesExclude))
+    End Sub
+
+    <Fact>
+    Public Sub LatestRevisionFoundWhenRevisionsRunToThePatternsLastValue()
+        For R = 1 To 9
+            IO.File.WriteAllText(IO.Path.Combine(Folder("server", "1005", CStr(R)), "p5.par"), "model")
+        Next
+        Assert.Equal(SE_Teamcenter.TCMode.UserLoggedIn, SE_Teamcenter.GetTCState(App))
+        Dim Found = ""
+        Assert.Equal({"p5.par"}, SE_Teamcenter.GetDatasetNamesOfLastRevision(App, "1005", "1N", "", Found).Cast(Of String)())
+        Assert.Equal("9", Found)
+    End Sub
+
+    <Fact>
+    Public Sub MaterialReadByIdAndRetypedCustomPropertySaved()
+        Dim Doc As New SE.SolidEdgeDocument
+        Dim Mech As New SE.Properties With {.Name = "MechanicalModeling"}, Custom As New SE.Properties With {.Name = "Custom"}
+        Mech.Items.Add(New SE.Property With {.Name = "Material", .ID = 3, .Value = "Steel"})
+        Custom.Items.Add(New SE.Property With {.Name = "Count", .Type = SEPropertyFunctions.SE_Proptype_String, .Value = "5", .Parent = Custom})
+        Doc.Properties.Sets.AddRange({Mech, Custom})
+        Dim DocObj As Object = Doc, Name = ""
+        Assert.Equal("Steel", SEPropertyFunctions.GetDocPropertyByID(DocObj, SEPropertyFunctions.epbuFileProperties.sePropsMaterial, Name))
+        ' An integer value for a text property: the property is made again with the number and saved.
+        Assert.True(SEPropertyFunctions.SetDocCustomProperty(DocObj, "Count", 5))
+        Assert.IsType(Of Integer)(Custom("Count").Value)
+        Assert.True(Custom.Saved)
+    End Sub
 End Class

@@ -183,8 +183,8 @@ Public Class ClsOptions
                 Try
                     Result = TheProfile.GetValue(ProfileSect, ProfileEntry, DefaultValue)
                 Catch ex As Exception
-                    ' if an error we already set Result to "" or the right cast of the default value
-                    ' so do not alter result here
+                    ' text that cannot be converted gives the default value
+                    Result = DefaultValue
                 End Try
 
             Case "System.Double"
@@ -321,7 +321,7 @@ Public Class ClsOptions
         End If
 
         If Temp <> "" Then
-            _GlobalProfile = New AMS.Profile.Xml(Temp & "\" & PRIVATE_CONFIG_FILE_SUB_PATH & "\" & GLOBAL_CONFIG_FILE_Name)
+            _GlobalProfile = New AMS.Profile.Xml(If(ConfigFileStPath <> "", ConfigFileStPath, Temp & "\" & PRIVATE_CONFIG_FILE_SUB_PATH & "\" & GLOBAL_CONFIG_FILE_Name))
 
             ' The global defaults must be generated before the profile is made read-only, or they
             ' could not be written.

@@ -51,13 +51,13 @@ Module SEPropertyFunctions
 
     'Type names for PropValues
     Public Const TYPE_NAME_Long As String = "Long"
-    Public Const TYPE_NAME_Short As String = "Short"
-    Public Const TYPE_NAME_Integer As String = "Integer"
+    Public Const TYPE_NAME_Short As String = "Int16"
+    Public Const TYPE_NAME_Integer As String = "Int32"
     Public Const TYPE_NAME_Double As String = "Double"
     Public Const TYPE_NAME_Single As String = "Single"
     Public Const TYPE_NAME_Boolean As String = "Boolean"
     Public Const TYPE_NAME_String As String = "String"
-    Public Const TYPE_NAME_Date As String = "Date"
+    Public Const TYPE_NAME_Date As String = "DateTime"
 
 
     ' <summary>
@@ -540,7 +540,7 @@ Module SEPropertyFunctions
                     cLevelProp = cLevelProps.Add(PropName, PropValue)
                     cLevelProps.Save()
                     bChanged = True
-                Else
+                ElseIf Not cLevelProp Is Nothing Then
                     'Property found! does it have the correct type?
                     bRet = False
                     ' The check compares the CLR type name of PropValue (for example "String" or
@@ -563,7 +563,7 @@ Module SEPropertyFunctions
                             bRet = True
                         End If
                     ElseIf typInst.Name = TYPE_NAME_Date Then
-                        If cLevelProp.Type <> SE_Proptype_String Then
+                        If cLevelProp.Type <> SE_Proptype_Date Then
                             bRet = True
                         End If
                     ElseIf typInst.Name = TYPE_NAME_Boolean Then
@@ -575,9 +575,13 @@ Module SEPropertyFunctions
                     If bRet Then
                         'Property has wrong type! delete and create one...
                         cLevelProp.Delete()
+                        ReleaseCOM(cLevelProp)
                         cLevelProp = cLevelProps.Add(PropName, PropValue)
+                        bChanged = True
+                        cLevelProps.Save()
                     ElseIf (cLevelProp.Value.ToString <> PropValue.ToString) Then
                         'Property is available, but the value is different
+                        ReleaseCOM(cLevelProp)
                         cLevelProp = cLevelProps.Add(PropName, PropValue)
                         bChanged = True
                         cLevelProps.Save()
@@ -727,7 +731,7 @@ Module SEPropertyFunctions
                 sName = "ExtendedSummaryInformation"
 
             Case epbuFileProperties.sePropsMaterial
-                sName = "MechanicalModelling"
+                sName = MECHANICAL_COLLECTION
 
             Case epbuFileProperties.sePropsDocumentNumber, _
                 epbuFileProperties.sePropsRevision, _
@@ -765,7 +769,7 @@ Module SEPropertyFunctions
                 ' released inside the loop.
                 Return cLevelProps
             End If
-            ReleaseCOM(cLevelProps)
+            ReleaseCOM(cLevelProps) : cLevelProps = Nothing
         Next
 
         ReleaseCOM(cLevelProps)

@@ -126,12 +126,12 @@ Module SE_Teamcenter
                 DSList = _GetDatasetNamesOfLastRevision(oTC, ItemID, RevFormat, RevSeparator, RevOfLast)
                 If DSList.Contains(Filename.ToLower) Then
                     FoundRevision = RevOfLast
-                    ' The path is set before the download call, so it is returned even if that
-                    ' call throws. An empty result means the file is not in the latest revision or
-                    ' the user is not logged in.
-                    DatasetPathName = CachePath & "\" & Filename
                     ' Open in tccache
                     oTC.CheckOutDocumentsFromTeamCenterServer(ItemID, RevOfLast, True, Filename, CType(0, SolidEdgeFramework_VALRETIA.DocumentDownloadLevel))
+                    ' The path is set after the download call, so it is not returned if that call
+                    ' throws. An empty result means the file is not in the latest revision, the
+                    ' download failed or the user is not logged in.
+                    DatasetPathName = CachePath & "\" & Filename
                 End If
 
             Catch ex As System.Exception
@@ -159,11 +159,11 @@ Module SE_Teamcenter
                 DSList = _GetDatasetNamesOfLastRevision(oTC, ItemID, RevFormat, RevSeparator, RevOfLast)
                 If DSList.Contains(Filename.ToLower) Then
                     FoundRevision = RevOfLast
-                    ' As in LoadDatasetOfLastRevisionToCacheSE, the path is set before the
-                    ' download and is built from the CachePath that GetTCState filled.
-                    DatasetPathName = CachePath & "\" & Filename
                     Dim errors(,) As Object = New Object(0, 0) {}
                     oTC.DownladDocumentsFromServerWithOptions(ItemID, RevOfLast, Filename, DoNotShowUnableToExportDlg, "", True, False, 0, errors)
+                    ' As in LoadDatasetOfLastRevisionToCacheSE, the path is set after the
+                    ' download and is built from the CachePath that GetTCState filled.
+                    DatasetPathName = CachePath & "\" & Filename
                 End If
             Catch ex As System.Exception
 
@@ -194,15 +194,19 @@ Module SE_Teamcenter
             revisions.Init()
             ' Revisions are probed in order from the pattern's first value, and the loop stops at
             ' the first one with no files. A gap in the numbering therefore hides every later
-            ' revision. Running past the pattern's last value throws OverflowException, and this
-            ' function then returns Nothing.
+            ' revision. Running past the pattern's last value throws OverflowException, which ends
+            ' the probing after the last value.
             Do
                 oTC.GetListOfFilesFromTeamcenterServer(ItemID, revisions.Revision, files, count)
                 If count > 0 Then
                     RevLatest = revisions.Revision
                 End If
                 files = Nothing
-                revisions.NextRev()
+                Try
+                    revisions.NextRev()
+                Catch ex As OverflowException
+                    Exit Do
+                End Try
             Loop While count <> 0
 
             FoundRevID = RevLatest
@@ -465,7 +469,7 @@ Module SE_Teamcenter
                             Throw New OverflowException()
                         End If
                     Case "AA"
-                        If _Counter2 >= 701 Then
+                        If _Counter2 > 701 Then
                             _Counter2 = 701
                             Throw New OverflowException()
                         End If

@@ -373,13 +373,16 @@ Public Class VALRETIATool
                 ' Alerts are off while opening so that alert dialogs do not stop the loop.
                 m_MyCommand.SEApplication.DisplayAlerts = False
 
-                'Open the drafts selected in the list
-                For Each DraftName In ToolBase.gDraftsToOpen
-                    oDocs.Open(DraftName)
-                Next
-
-                ToolBase.ReleaseCOM(oDocs)
-                m_MyCommand.SEApplication.DisplayAlerts = True
+                Try
+                    'Open the drafts selected in the list
+                    For Each DraftName In ToolBase.gDraftsToOpen
+                        oDocs.Open(DraftName)
+                    Next
+                Finally
+                    ToolBase.ReleaseCOM(oDocs)
+                    m_MyCommand.SEApplication.DisplayAlerts = True
+                    ToolBase.gMyId = 0
+                End Try
             End If
 
             ToolBase.gMyId = 0

@@ -95,6 +95,7 @@ Namespace SolidEdgeFramework_VALRETIA
         Public Property Name As String = ""
         Public ReadOnly Property HighlightSets As New HighlightSets
         Public Property FullName As String = ""
+        Public ReadOnly Property Properties As New PropertySets
     End Class
 
     Public Class Application
@@ -479,7 +480,11 @@ Namespace SolidEdgeFramework_VALRETIA
             Return NewProp
         End Function
 
+        ''' <summary>True once Save wrote the set to the document.</summary>
+        Public Property Saved As Boolean
+
         Public Sub Save()
+            Saved = True
         End Sub
     End Class
 
