@@ -182,6 +182,38 @@ Public Class ClsTabTests
         Assert.Equal("+0.015", UpperTol)
         Assert.True(Read(Fit(10.01, "H7")))
         Assert.Equal("+0.018", UpperTol)
+        ' A lower tolerance that is no number is not read as 0.
+        Assert.True(Read(Tol(35, "0.02", "abc")))
+        Assert.Equal({"?", "?"}, {UpperTol, LowerTol})
+        ' A class-fit dimension is a length, read from the drawing's text or not: no angle, no degree sign.
+        Dim ClassFit As Dimension = Fit(20, "H7")
+        ClassFit.DimensionType = DimTypeConstants.igClassfit
+        ClassFit.DisplayData.Texts.Add("20 H7")
+        Assert.True(Read(ClassFit))
+        Assert.Equal({"20.00", "+0.021", "20.021"}, {Value, UpperTol, UpperLim})
+        Assert.True(SE_Dimensions.GetDimTolStrings2(ClassFit, SE_Dimensions.DimFilterSelection.TolerancesAndClasses, SE_Dimensions.ToleranceClassReadMode.ReadTolOrHole,
+                                                    "", Value, True, TolClass, UpperTol, LowerTol, UpperLim, LowerLim, 2, 3, 3))
+        Assert.Equal({"20 H7", "+0.021", "20.021"}, {Value, UpperTol, UpperLim})
+    End Sub
+
+    <Fact>
+    Public Sub InitializeAfterTerminateOffersTheCommandAgain()
+        Dim Tool As New LanreBex.VALRETIATool
+        Dim App As New SolidEdgeFramework_VALRETIA.Application
+        Assert.True(Tool.InitializeTool("de-DE", App))
+        Dim Text As String = Tool.GetCommandText(0)
+        Assert.True(Tool.TerminateTool())
+        Assert.True(Tool.InitializeTool("de-DE", App))
+        Assert.Equal(Text, Tool.GetCommandText(0))
+    End Sub
+
+    <Fact>
+    Public Sub LanguageFileValueKeepsItsEqualsSignsAndAnEmptyPathReadsEmpty()
+        Assert.Equal("", New LanreBex.NLS().LangFilePath)
+        Dim Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "ClsTabNLS")
+        IO.Directory.CreateDirectory(Folder)
+        IO.File.WriteAllText(IO.Path.Combine(Folder, "T_lan_de-DE.txt"), "[Msg]" & vbLf & "Formel=a=b+c" & vbLf)
+        Assert.Equal("a=b+c", New LanreBex.NLS("T", "de-DE", Folder).GetNLString("Msg.Formel", 0))
     End Sub
 
     <Fact>

@@ -17,14 +17,14 @@ Friend Class DimTolList
       Exit Sub
     End If
     With TolInfo
-      Dim dblDimVal As Single
+      Dim dblDimVal As Double
       Dim ResKey As String
       Try
         ' A trailing non-digit is cut off and the rest parsed.
         If Char.IsDigit(.DimDisplayValue.Last) Then
           dblDimVal = .DimValue * 1000
         Else
-          dblDimVal = CSng(.DimDisplayValue.Substring(0, .DimDisplayValue.Length - 1))
+          dblDimVal = CDbl(.DimDisplayValue.Substring(0, .DimDisplayValue.Length - 1))
         End If
       Catch ex As Exception
         dblDimVal = .DimValue * 1000

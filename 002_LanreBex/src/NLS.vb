@@ -82,7 +82,8 @@ Friend Class NLS
   End Property
   Public Property LangFilePath() As String
     Get
-      ' Strips the "\" that the setter appends.
+      ' Strips the "\" that the setter appends; an empty path stays empty.
+      If sLanFilePath = "" Then Return sLanFilePath
       LangFilePath = sLanFilePath.Substring(0, sLanFilePath.Length - 1)
     End Get
     Set(ByVal value As String)
@@ -275,7 +276,7 @@ Friend Class NLS
       Dim KeyParts As String() = Split(sData, ")", , vbBinaryCompare)
       Dim s As String = KeyParts(0)
       If s = "" Then
-        Res = "(?)" & sData.Substring(2)
+        Res = "(?)" & sData.Substring(1)
         RC = NLERR_NO_INSERT_VALUE
       Else
         Try
@@ -318,7 +319,7 @@ Friend Class NLS
           MyReader.SetDelimiters("=")
           ' Lines starting with ' or ; are comments.
           MyReader.CommentTokens = {"'", ";"}
-          CurrentTag = "Msg"
+          CurrentTag = "msg"
           nStringCount = 0
           If MyStrings.Count > 0 Then
             MyStrings.Clear()
@@ -338,7 +339,7 @@ Friend Class NLS
                 End If
               ElseIf sData.Length > 1 Then
                 Key = sData(0).ToLower()
-                Value = sData(1) ' application data may contain "="
+                Value = String.Join("=", sData, 1, sData.Length - 1) ' application data may contain "="
                 Try
                   ' A duplicate key throws here; the first value is kept and the line is logged in
                   ' sLastError.

@@ -64,7 +64,7 @@ Module SE_Dimensions
                                       ByRef LowerLimit As String, ByVal DecValue As Integer, _
                                       ByVal DecTol As Integer, ByVal DecLimit As Integer) As Boolean
         'Default edit mode 
-        Return GetDimTolStrings2(SEDim, DimFilter, ToleranceClassReadMode.ReadTolOrHole, ConvertMessage, DimValue, False, TolClass, _
+        Return GetDimTolStrings2(SEDim, DimFilter, ToleranceClassReadMode.ReadTolOrHole, ConvertMessage, DimValue, UseDisplayValue, TolClass, _
                                  UpperTolerance, LowerTolerance, UpperLimit, LowerLimit, DecValue, DecTol, DecLimit)
 
     End Function
@@ -117,9 +117,9 @@ Module SE_Dimensions
             DimHasTolerance = (SEDim.Value <> 0)
 
         ElseIf SEDim.DimensionType = SolidEdgeFrameworkSupport_VALRETIA.DimTypeConstants.igClassfit Then
-            ' Class-fit dimensions follow the angular path from here: angular tolerance read and a
-            ' degree sign on formatted values.
-            AngleDim = True
+            ' Class-fit dimensions are lengths: they keep the linear tolerance read and no degree
+            ' sign.
+            AngleDim = False
 
         ElseIf SEDim.DimensionType = SolidEdgeFrameworkSupport_VALRETIA.DimTypeConstants.igLimit Then
             DimHasTolerance = (SEDim.Value <> 0)
@@ -159,7 +159,7 @@ Module SE_Dimensions
                             SEDimDisplayData.GetTextAtIndex(0, DimValue, NomVal, UpTol, LowTol, 0, 0, 0, 0, 0, 0)
                         End If
                     Case SolidEdgeFrameworkSupport_VALRETIA.DimTypeConstants.igClassfit, SolidEdgeFrameworkSupport_VALRETIA.DimTypeConstants.igPowerfit
-                        AngleDim = True '' Man kunne også bruge SE DimDispTypeConstants.igDimDispClassFit.
+                        AngleDim = False '' Man kunne også bruge SE DimDispTypeConstants.igDimDispClassFit.
                         SEDimDisplayData.GetTextAtIndex(0, DimValue, NomVal, UpTol, LowTol, 0, 0, 0, 0, 0, 0)
 
                     Case SolidEdgeFrameworkSupport_VALRETIA.DimTypeConstants.igAngular
@@ -231,8 +231,8 @@ Module SE_Dimensions
 
             Case DimFilterSelection.TolerancesAndClasses
                 If AngleDim = True Then
-                    ' Angular and class-fit dimensions count here only for these three display
-                    ' types. All others return False.
+                    ' Angular dimensions count here only for these three display types. All
+                    ' others return False.
                     If (SEDim.DisplayType = SolidEdgeFrameworkSupport_VALRETIA.DimDispTypeConstants.igDimDispUpperLower Or _
                          SEDim.DisplayType = SolidEdgeFrameworkSupport_VALRETIA.DimDispTypeConstants.igDimDispLinear Or _
                          SEDim.DisplayType = SolidEdgeFrameworkSupport_VALRETIA.DimDispTypeConstants.igDimDispPrimaryDiscrete2) Then
@@ -646,7 +646,7 @@ Module SE_Dimensions
             End If
 
             ' Convert the string to a double, using the en-US culture.
-            If ErrHit = False Or Double.TryParse(StrTol, System.Globalization.NumberStyles.Number, _
+            If ErrHit = False And Double.TryParse(StrTol, System.Globalization.NumberStyles.Number, _
             cultureInfo, testresult) Then
                 LowerValue = testresult
             Else

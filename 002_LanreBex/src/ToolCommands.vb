@@ -41,6 +41,7 @@ Class ToolCommands
         ' Done is set only when a command exists, and ReleaseCOM ignores Nothing.
         If Not m_SECommand Is Nothing Then m_SECommand.Done = True
         ReleaseCOM(m_SECommand)
+        m_SECommand = Nothing
     End Sub
 
     Public Sub FormToTop(ByVal Hide As Boolean)

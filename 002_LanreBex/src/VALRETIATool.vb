@@ -94,7 +94,12 @@ Public Class VALRETIATool
             LanguageError = True
         End If
 
-        ' Command 1 (initialize the toolbar commands)
+        ' Command 1 (initialize the toolbar commands); TerminateTool left the arrays Nothing.
+        m_CommandTexts = New String(MY_TOOL_COMMAND_COUNT - 1) {}
+        m_CommandDescriptions = New String(MY_TOOL_COMMAND_COUNT - 1) {}
+        m_CommandGroups = New String(MY_TOOL_COMMAND_COUNT - 1) {}
+        m_CommandIcons = New String(MY_TOOL_COMMAND_COUNT - 1) {}
+        m_CommandStyles = New Integer(MY_TOOL_COMMAND_COUNT - 1) {}
         m_CommandTexts(0) = m_Nls.GetNLString("Cmd1.CmdText", lRc)
         ' lRc is reused for every lookup, so each return code must be checked before the next
         ' call.

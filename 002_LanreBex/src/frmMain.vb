@@ -465,7 +465,7 @@ Public Class frmMain
         'Simply recalculate
         Dim dblValue As Double = ParseLength(oUOM, cboLineWidth.SelectedItem.ToString)
 
-        ' ParseLength returns 0 for text it cannot parse, so the > 0 test also rejects unreadable
+        ' ParseLength returns -1 for text it cannot parse, so the > 0 test also rejects unreadable
         ' input.
         If dblValue > 0 Then
             cboLineWidth.Text = FormatLength(oUOM, dblValue)
@@ -1323,7 +1323,7 @@ Public Class frmMain
         End Try
     End Function
     ''' <summary>
-    ''' Any parse error leaves the function without a Return, so it yields 0, the Double default.
+    ''' Any parse error returns -1, which every check refuses.
     ''' </summary>
     Private Function ParseLength(ByRef UOM As SolidEdgeFramework_VALRETIA.UnitsOfMeasure, ByVal Text As String) As Double
         Try
@@ -1331,6 +1331,7 @@ Public Class frmMain
             Tmp = CDbl(UOM.ParseUnit(SolidEdgeConstants_VALRETIA.UnitTypeConstants.igDistanceUnit, Text))
             Return Tmp
         Catch ex As Exception
+            Return -1
         End Try
 
     End Function
