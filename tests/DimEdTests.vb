@@ -219,6 +219,15 @@ Public Class DimEdTests
     ' ---- rules and error paths ----
 
     <Fact>
+    Public Sub InitializeAfterTerminate_OffersTheCommandAgain()
+        Dim Tool As New RalvoVan.VALRETIATool()
+        Assert.True(Tool.InitializeTool("de-DE", App))
+        Tool.TerminateTool()
+        Assert.True(Tool.InitializeTool("de-DE", App))
+        Assert.Equal(1, Tool.GetCommandCount())
+    End Sub
+
+    <Fact>
     Public Sub StatusBar_AsksForARadiusOnlyForTheRadiusFunctions()
         Dim Form = Open(Of frmMainGroups)()
         FunctionButton(Form, DimFunctions.PreX4).PerformClick()

@@ -922,6 +922,7 @@ Public Module DimEdFunctions
 
     Private Declare Function GetDC Lib "user32" (ByVal hwnd As Integer) As Integer
     Private Declare Function GetDeviceCaps Lib "gdi32" (ByVal hdc As Integer, ByVal nIndex As Integer) As Integer
+    Private Declare Function ReleaseDC Lib "user32" (ByVal hwnd As Integer, ByVal hdc As Integer) As Integer
     Const LOGPIXELSX As Integer = 88
     Const LOGPIXELSY As Integer = 90
 
@@ -935,6 +936,7 @@ Public Module DimEdFunctions
         ' screen.
         Hdc = GetDC(hwnd)                       ' Get the device context for the screen.
         Width = GetDeviceCaps(Hdc, LOGPIXELSX)  ' Get the horizontal resolution in pixels/inch.
+        ReleaseDC(hwnd, Hdc)                    ' Give the screen's device context back.
         Return Width
     End Function
 End Module

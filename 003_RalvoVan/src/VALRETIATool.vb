@@ -83,6 +83,12 @@ Public Class VALRETIATool
         ' after the fallback.
         If SetMyLanguage(m_culture) = "" Then InitErr = True
 
+        ' TerminateTool drops the arrays, so each initialisation makes them anew.
+        ReDim m_CommandTexts(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandDescriptions(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandGroups(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandIcons(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandStyles(MY_TOOL_COMMAND_COUNT - 1)
         'neu mit Fehlerbehandlung 02.10.13
         m_CommandTexts(0) = m_Nls.GetNLString("Cmd1.CmdText", RC)
         ShowLangFileError(RC, "Cmd1.CmdText", InitErr)
