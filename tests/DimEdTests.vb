@@ -14,6 +14,7 @@ Public Class DimEdTests
     Implements IDisposable
     Private Const REG_PATH As String = "SOFTWARE\PBU\SE Tools\Version 105\Tools\DimEd"
     Private ReadOnly App As New SE.Application()
+    Private Tool As RalvoVan.VALRETIATool
 
     ''' <summary>Every test starts from the same user settings: groups form, function 0, no favourites.</summary>
     Public Sub New()
@@ -46,7 +47,7 @@ Public Class DimEdTests
 
     ''' <summary>Initialises and starts the tool as the add-in does; returns the palette the tool opened.</summary>
     Private Function Open(Of TForm As Form)() As TForm
-        Dim Tool As New RalvoVan.VALRETIATool()
+        Tool = New RalvoVan.VALRETIATool()
         Assert.True(Tool.InitializeTool("de-DE", App))
         Tool.StartCommand(0, New SE.SolidEdgeDocument())
         Return Application.OpenForms.OfType(Of TForm)().Single()
@@ -220,11 +221,23 @@ Public Class DimEdTests
 
     <Fact>
     Public Sub InitializeAfterTerminate_OffersTheCommandAgain()
-        Dim Tool As New RalvoVan.VALRETIATool()
+        Tool = New RalvoVan.VALRETIATool()
         Assert.True(Tool.InitializeTool("de-DE", App))
         Tool.TerminateTool()
         Assert.True(Tool.InitializeTool("de-DE", App))
         Assert.Equal(1, Tool.GetCommandCount())
+    End Sub
+
+    <Fact>
+    Public Sub FloatingPalette_StaysHiddenWhileTheCommandIsDeactivated()
+        SetSettings("FormFloat", "1")
+        Dim Form = Open(Of frmMainGroups)()
+        App.Commands.Last().Interrupt()
+        Tool.GetUpdatedUICommand(0)
+        Assert.False(Form.Visible)
+        App.Commands.Last().Resume()
+        Assert.True(Form.Visible)
+        Finish()
     End Sub
 
     <Fact>

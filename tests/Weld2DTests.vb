@@ -15,12 +15,13 @@ Public Class Weld2DTests
     Private App As SE.Application
     Private Doc As DraftDocument
     Private Cmd As SE.Command
+    Private Tool As GardaZo.VALRETIATool
 
     ''' <summary>
-    ''' A draft with the usual line styles, the user's bead size 5 mm, the tool initialised and its
-    ''' command started.
+    ''' A draft with the usual line styles, the user's bead size 5 mm, the form docked unless Floating,
+    ''' the tool initialised and its command started.
     ''' </summary>
-    Private Function StartJob() As frmSchweissnaht
+    Private Function StartJob(Optional ByVal Floating As Boolean = False) As frmSchweissnaht
         App = New SE.Application
         Doc = New DraftDocument With {.Application = App}
         Doc.LinearStyles.Add("Sichtbar", "").Width = 0.0005
@@ -28,9 +29,9 @@ Public Class Weld2DTests
         Doc.LinearStyles.Active = "Sichtbar"
         App.ActiveDocument = Doc
         Weld2D.BeadSize = 5
-        Weld2D.FormFloating = False
+        Weld2D.FormFloating = Floating
         Weld2D.SaveUserSettings()
-        Dim Tool As New GardaZo.VALRETIATool
+        Tool = New GardaZo.VALRETIATool
         Assert.True(Tool.InitializeTool("de-DE", App))
         Tool.StartCommand(0, Doc)
         Cmd = App.Commands.Last()
@@ -230,6 +231,43 @@ Public Class Weld2DTests
             Weld2D.SaveUserSettings()
             Assert.Empty(Boxes.Texts)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub AFloatingFormHiddenByDeactivationStaysHiddenUntilTheCommandResumes()
+        Using Boxes As New MessageBoxes()
+            Dim Form As frmSchweissnaht = StartJob(True)
+            Cmd.Interrupt()
+            Tool.GetUpdatedUICommand(0)
+            Assert.False(Form.Visible)
+            Cmd.Resume()
+            Assert.True(Form.Visible)
+            Cmd.Done = True
+            Assert.Empty(Boxes.Texts)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeactivationAfterAFailedActivationOnlyShowsTheError()
+        Using Boxes As New MessageBoxes()
+            ' No active document: the activation fails before the form is made.
+            App = New SE.Application
+            Tool = New GardaZo.VALRETIATool
+            Assert.True(Tool.InitializeTool("de-DE", App))
+            Tool.StartCommand(0, New DraftDocument)
+            App.Commands.Last().Interrupt()
+            Assert.Single(Boxes.Texts)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub InitializeAfterTerminateOffersTheCommandAgain()
+        App = New SE.Application
+        Tool = New GardaZo.VALRETIATool
+        Assert.True(Tool.InitializeTool("de-DE", App))
+        Tool.TerminateTool()
+        Assert.True(Tool.InitializeTool("de-DE", App))
+        Assert.Equal(1, Tool.GetCommandCount())
     End Sub
 
 End Class

@@ -14,6 +14,8 @@ Friend Class ToolCommands
     Private WithEvents m_SECommand As SolidEdgeFramework_VALRETIA.Command
     Private m_CForm As frmMain
     Private m_GForm As frmMainGroups
+    ' True from Deactivate until the next Activate: the form stays hidden meanwhile.
+    Private m_Deactivated As Boolean
 
     Public Property SEApplication() As SolidEdgeFramework_VALRETIA.Application
         Get
@@ -48,7 +50,9 @@ Friend Class ToolCommands
     End Sub
     Public Sub FormToTop(ByVal Hide As Boolean)
 
-        ' Only a floating form is hidden or raised; a docked form is left alone.
+        ' Only a floating form of an active command is hidden or raised; a docked form is left
+        ' alone.
+        If m_Deactivated Then Exit Sub
         If m_CForm IsNot Nothing And FormFloating Then
             If Hide Then
                 m_CForm.Hide()
@@ -70,6 +74,7 @@ Friend Class ToolCommands
 
     End Sub
     Private Sub Cmd_Activate() Handles m_SECommand.Activate
+        m_Deactivated = False
         'Hier soll die Form gestartet resp. für den Start vorbereitet werden.
         Try
 
@@ -101,6 +106,7 @@ Friend Class ToolCommands
         End Try
     End Sub
     Private Sub Cmd_Deactivate() Handles m_SECommand.Deactivate
+        m_Deactivated = True
 
         ' FormType must not change between Activate and these handlers. Otherwise the other form
         ' field is used, and it may be Nothing.

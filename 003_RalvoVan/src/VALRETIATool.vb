@@ -241,7 +241,7 @@ Public Class VALRETIATool
     End Sub
     ''' <summary>
     ''' Besides returning 1 when unlocked and 0 otherwise, this hides floating forms while the host
-    ''' is minimized and brings them back otherwise.
+    ''' is minimized and brings them back otherwise, while the command is active.
     ''' </summary>
     Public Function GetUpdatedUICommand(ByVal i As Short) As Integer Implements IPBUTool.GetUpdatedUICommand
         ' Return MF_CHECKED = True

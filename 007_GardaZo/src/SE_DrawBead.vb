@@ -1326,6 +1326,7 @@ Module SE_DrawBead
 
                 oArc2d(0) = oArcs2d.AddByCenterStartEnd(m_pCenter.x + pTempInEndCurve.x, m_pCenter.y + pTempInEndCurve.y, m_pCenter.x + pTempCurve.x, m_pCenter.y + pTempCurve.y, m_pCenter.x + pTempEndCurve.x, m_pCenter.y + pTempEndCurve.y)
                 oGroup(0).AddToGroup(1, oArc2d)
+                ToolBase.ReleaseCOM(oArc2d(0))
             Next nBeadCounter
             oGroup(0).UserDefinedName = "Schweißung " & goUom.FormatUnit(UnitDistance, Weld2D.BeadSize / 1000)
         End If

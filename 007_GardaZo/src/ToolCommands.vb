@@ -9,6 +9,8 @@ Friend Class ToolCommands
     Private WithEvents m_SECommand As SolidEdgeFramework_VALRETIA.Command
 
     Friend m_Form As frmSchweissnaht
+    ' True from Deactivate until the next Activate: the form stays hidden meanwhile.
+    Private m_Deactivated As Boolean
 
     Public Property ToolApplication() As SolidEdgeFramework_VALRETIA.Application
         Get
@@ -40,11 +42,11 @@ Friend Class ToolCommands
     End Sub
 
     ''' <summary>
-    ''' Only a floating form is hidden or shown here. Setting TopMost to True and back to False
-    ''' brings the form to the front without keeping it on top.
+    ''' Only a floating form of an active command is hidden or shown here. Setting TopMost to True
+    ''' and back to False brings the form to the front without keeping it on top.
     ''' </summary>
     Public Sub FormToTop(ByVal Hide As Boolean)
-        If m_Form Is Nothing = False And Weld2D.FormFloating = True Then
+        If m_Form Is Nothing = False And Weld2D.FormFloating = True And m_Deactivated = False Then
             If Hide = True Then
                 m_Form.Hide()
             Else
@@ -56,6 +58,7 @@ Friend Class ToolCommands
     End Sub
 
     Private Sub Cmd_Activate() Handles m_SECommand.Activate
+        m_Deactivated = False
         Try
             ' gCmdNLS is assigned first because the text lookups in Weld2D read it. Settings and
             ' InitCommand run before the form is created.
@@ -77,7 +80,8 @@ Friend Class ToolCommands
 
     Private Sub Cmd_Deactivate() Handles m_SECommand.Deactivate
         Weld2D.DeactivateCommand(m_SEAppl)
-        m_Form.Hide()
+        m_Deactivated = True
+        If m_Form Is Nothing = False Then m_Form.Hide()
     End Sub
 
     ''' <summary>

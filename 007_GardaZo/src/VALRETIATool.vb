@@ -63,6 +63,13 @@ Public Class VALRETIATool
         If SetMyLanguage(m_culture) = "" Then LangFileError = True
         Dim LangError As Integer
 
+        ' TerminateTool drops the arrays, so each initialisation makes them anew.
+        ReDim m_CommandTexts(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandDescriptions(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandGroups(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandIcons(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandStyles(MY_TOOL_COMMAND_COUNT - 1)
+
         ' Every key is read even after an earlier failure, so each missing text gets its own
         ' message before InitializeTool returns False.
         m_CommandTexts(0) = m_Nls.GetNLString("Cmd1.CmdText", LangError)
@@ -167,7 +174,7 @@ Public Class VALRETIATool
 
     ''' <summary>
     ''' The host polls this. It is also used to hide the floating form while WindowState is 1 and to
-    ''' show it otherwise.
+    ''' show it otherwise, while the command is active.
     ''' </summary>
     Public Function GetUpdatedUICommand(ByVal i As Short) As Integer Implements IPBUTool.GetUpdatedUICommand
         If m_MyCommand Is Nothing = False Then
