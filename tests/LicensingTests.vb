@@ -174,6 +174,36 @@ Public Class LicensingTests
         Assert.Equal("Abbrechen", F.btnAbbrechen.Text)
     End Sub
 
+    <Fact>
+    Public Sub StartLanguageIsTheStoredOneAlsoWhenItIsTheHostsButNotTheOsLanguage()
+        ' Stored and host language de-DE, OS language en-US.
+        Dim Os = Thread.CurrentThread.CurrentUICulture
+        Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo("en-US")
+        Try
+            Assert.Equal("de-DE", GetType(frmMain).GetMethod("GetLanguage", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Start(), Nothing))
+        Finally
+            Thread.CurrentThread.CurrentUICulture = Os
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WithoutTheHostTheProgramStartsInTheStoredLanguageAndOffersNoToolInfo()
+        ' No host install data on this computer; the stored language de-DE is not the OS language.
+        SolidEdgeInstallData_VALRETIA.SEInstallData.Installed = False
+        Dim Os = Thread.CurrentThread.CurrentUICulture
+        Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo("en-US")
+        Try
+            Dim F = Start()
+            Assert.Equal("Rechner: " & Environment.MachineName & ", keine Solid Edge Installation gefunden", F.labInstalledSEVersion.Text)
+            F.btnInfo.PerformClick()
+            Assert.False(F.btnInfo.Enabled)
+            Assert.Empty(Boxes.Texts)
+        Finally
+            SolidEdgeInstallData_VALRETIA.SEInstallData.Installed = True
+            Thread.CurrentThread.CurrentUICulture = Os
+        End Try
+    End Sub
+
     ' ---- Job 2: open a licence file ----
 
     <Fact>

@@ -398,9 +398,10 @@ Public Class frmMain
         TextBoxError.Text = MyNLS.GetNLString("MainForm.ListLegendError", NLSErr)           'Error
         TextBoxError.BackColor = Color.LightPink
         ' Without an installed SE version no licence file can be checked, so opening one is
-        ' blocked.
+        ' blocked, and no tools are read, so there is no tool info.
         If m_CurrentSEVersion = 0 Then
             btnOpenFile.Enabled = False
+            btnInfo.Enabled = False
             labInstalledSEVersion.ForeColor = Color.DarkRed
         End If
     End Sub
@@ -860,9 +861,13 @@ Public Class frmMain
         ' from the OS interface language.
         If LanguageIni = "" Or LanguageIni <> LanguageFromBS Then
             Dim SEICD As SEInstallData = Nothing
-            SEICD = New SEInstallData()
-            ' Turns the language ID into a culture name, e.g. 1031 gives "de-DE".
-            SystemLanguage = System.Globalization.CultureInfo.GetCultureInfo(SEICD.GetLanguageID).Name
+            ' Without the SE install data (no SE on this computer) SystemLanguage stays "".
+            Try
+                SEICD = New SEInstallData()
+                ' Turns the language ID into a culture name, e.g. 1031 gives "de-DE".
+                SystemLanguage = System.Globalization.CultureInfo.GetCultureInfo(SEICD.GetLanguageID).Name
+            Catch ex As Exception
+            End Try
 
             If Not SEICD Is Nothing Then
                 If System.Runtime.InteropServices.Marshal.IsComObject(SEICD) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(SEICD)
@@ -881,9 +886,9 @@ Public Class frmMain
             ConfigFile.SetConfigString(Path, REG_STD_CULTURE, SystemLanguage)
             TheLanguage = SystemLanguage
 
-        ElseIf LanguageIni <> SystemLanguage Then 'Sonderfall SystemLanguage nicht gefunden
+        Else 'Sonderfall SystemLanguage nicht gefunden
 
-            ' A stored language that differs from the SE language takes precedence.
+            ' A stored language is used, whether or not it equals the SE language.
             TheLanguage = LanguageIni
         End If
 

@@ -3,6 +3,13 @@
 Namespace SolidEdgeInstallData_VALRETIA
 
     Public Class SEInstallData
+        ''' <summary>False stands for a computer without the host: creating the install data then fails.</summary>
+        Public Shared Property Installed As Boolean = True
+
+        Public Sub New()
+            If Not Installed Then Throw New Runtime.InteropServices.COMException("Class not registered", &H80040154)
+        End Sub
+
         Public Function GetMajorVersion() As Integer
             Return 105
         End Function
