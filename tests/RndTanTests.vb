@@ -215,4 +215,13 @@ Public Class RndTanTests
         Assert.Equal(4, Sheet.Lines2d.Count)
         Assert.Equal(1, Doc2.HighlightSets.Count)
     End Sub
+
+    <Fact>
+    Public Sub InitializeAfterTerminateOffersTheCommandAgain()
+        Dim Tool As New DorvoMex.VALRETIATool
+        Assert.True(Tool.InitializeTool("de-DE", App))
+        Tool.TerminateTool()
+        Assert.True(Tool.InitializeTool("de-DE", App))
+        Assert.Equal(1, Tool.GetCommandCount())
+    End Sub
 End Class

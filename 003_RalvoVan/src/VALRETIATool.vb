@@ -192,6 +192,7 @@ Public Class VALRETIATool
         m_Nls = Nothing
         m_SEApplication = Nothing
         m_MyCommand = Nothing
+        Return True
     End Function
     Public Function GetCommandCount() As Integer Implements IPBUTool.GetCommandCount
         ' The array is Nothing after TerminateTool, so the host sees no commands.

@@ -87,8 +87,7 @@ Public Class VALRETIAToolInfo
         ' If the requested culture is already the default and fails, no retry is made and this
         ' read-back value is returned.
         lastLanguage = m_Nls.Language
-        ' On an error the Else branch is skipped, so name and description stay unchanged even when
-        ' the fallback language loads.
+        ' Name and description are read when the requested or the fallback language loaded.
         If m_Nls.LastError <> "" Then
             'Sprache konnte nicht instanziert werden
             'stimmt der Pfad?
@@ -104,7 +103,8 @@ Public Class VALRETIAToolInfo
                     lastLanguage = MY_TOOL_DEFAULT_LANGUAGE
                 End If
             End If
-        Else
+        End If
+        If m_Nls.LastError = "" Then
             ' RC > 0 means the key lookup failed, and the constant is kept instead.
             m_ToolName = m_Nls.GetNLString("PBUTool.ToolName", RC) : If RC > 0 Then m_ToolName = MY_NAME
             m_ToolDescription = m_Nls.GetNLString("PBUTool.ToolDesc", RC) : If RC > 0 Then m_ToolDescription = MY_DESC

@@ -64,6 +64,13 @@ Public Class VALRETIATool
             FoundError = True
         End If
 
+        ' TerminateTool erases the arrays, so each initialisation makes them anew.
+        ReDim m_CommandTexts(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandDescriptions(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandGroups(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandIcons(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandStyles(MY_TOOL_COMMAND_COUNT - 1)
+
         ' get all strings
         m_CommandTexts(0) = m_Nls.GetNLString("Cmd1.CmdText", RC)
         ' FoundError is never set back to False, so one bad key makes InitializeTool return False.
@@ -116,6 +123,7 @@ Public Class VALRETIATool
 
         m_SEApplication = Nothing
         m_MyCommand = Nothing
+        TerminateTool = True
     End Function
 
 

@@ -95,9 +95,9 @@ Public Class VALRETIAToolInfo
                     Setculture = "de-DE"
                 End If
             End If
-        Else
-            ' Reached only when the requested culture loaded. After a fallback, name and
-            ' description keep their previous values.
+        End If
+        If m_Nls.LastError = "" Then
+            ' Reached when the requested culture or the "de-DE" fallback loaded.
             m_ToolName = m_Nls.GetNLString("VALRETIATool.ToolName", isDef)
             If isDef > 0 Then m_ToolName = MY_NAME
             m_ToolDescription = m_Nls.GetNLString("VALRETIATool.ToolDesc", isDef)

@@ -95,7 +95,7 @@ Public Class VALRETIATool
     End Function
 
     ''' <summary>
-    ''' Drops all references and always returns False. Afterwards GetCommandCount reports 0.
+    ''' Drops all references and returns True. Afterwards GetCommandCount reports 0.
     ''' </summary>
     Public Function TerminateTool() As Boolean Implements IPBUTool.TerminateTool
         m_CommandTexts = Nothing
@@ -115,7 +115,7 @@ Public Class VALRETIATool
         m_MyCommand = Nothing
 
 
-        Return (False)
+        Return (True)
     End Function
 
 

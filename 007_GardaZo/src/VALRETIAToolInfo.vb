@@ -52,8 +52,8 @@ Public Class VALRETIAToolInfo
 
     ''' <summary>
     ''' Returns the culture actually loaded: the requested one, the default as fallback, or "" when
-    ''' the fallback also fails. Name and description are refreshed only when the first attempt
-    ''' succeeds.
+    ''' the fallback also fails. Name and description are refreshed when the requested or the
+    ''' fallback language loads.
     ''' </summary>
     Private Function SetMyLanguage(ByVal Culture As String) As String
         m_Nls.LangFilePath = ""
@@ -78,7 +78,8 @@ Public Class VALRETIAToolInfo
                     ret = GardaZo.MY_TOOL_DEFAULT_LANGUAGE
                 End If
             End If
-        Else
+        End If
+        If m_Nls.LastError = "" Then
             m_ToolName = m_Nls.GetNLString("VALRETIATool.ToolName", RC)
             ' RC > 0 means the key could not be read, so the built-in text is kept.
             If RC > 0 Then
