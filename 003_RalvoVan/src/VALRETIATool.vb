@@ -83,6 +83,12 @@ Public Class VALRETIATool
         ' after the fallback.
         If SetMyLanguage(m_culture) = "" Then InitErr = True
 
+        ' TerminateTool drops the arrays, so each initialisation makes them anew.
+        ReDim m_CommandTexts(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandDescriptions(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandGroups(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandIcons(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandStyles(MY_TOOL_COMMAND_COUNT - 1)
         'neu mit Fehlerbehandlung 02.10.13
         m_CommandTexts(0) = m_Nls.GetNLString("Cmd1.CmdText", RC)
         ShowLangFileError(RC, "Cmd1.CmdText", InitErr)
@@ -186,6 +192,7 @@ Public Class VALRETIATool
         m_Nls = Nothing
         m_SEApplication = Nothing
         m_MyCommand = Nothing
+        Return True
     End Function
     Public Function GetCommandCount() As Integer Implements IPBUTool.GetCommandCount
         ' The array is Nothing after TerminateTool, so the host sees no commands.
@@ -235,7 +242,7 @@ Public Class VALRETIATool
     End Sub
     ''' <summary>
     ''' Besides returning 1 when unlocked and 0 otherwise, this hides floating forms while the host
-    ''' is minimized and brings them back otherwise.
+    ''' is minimized and brings them back otherwise, while the command is active.
     ''' </summary>
     Public Function GetUpdatedUICommand(ByVal i As Short) As Integer Implements IPBUTool.GetUpdatedUICommand
         ' Return MF_CHECKED = True
