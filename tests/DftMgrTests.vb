@@ -269,4 +269,14 @@ Public Class DftMgrTests
         Assert.IsType(Of Integer)(Custom("Count").Value)
         Assert.True(Custom.Saved)
     End Sub
+
+    <Fact>
+    Public Sub InitializeAfterTerminateOffersTheCommandAgain()
+        Tool = New DraftManager.VALRETIATool()
+        Dim AppObj As Object = App
+        Assert.True(Tool.InitializeTool("de-DE", AppObj))
+        Tool.TerminateTool()
+        Assert.True(Tool.InitializeTool("de-DE", AppObj))
+        Assert.Equal(1, Tool.GetCommandCount())
+    End Sub
 End Class

@@ -224,4 +224,14 @@ Public Class RndTanTests
         Assert.True(Tool.InitializeTool("de-DE", App))
         Assert.Equal(1, Tool.GetCommandCount())
     End Sub
+
+    <Fact>
+    Public Sub ToolInfoTakesNameAndDescriptionFromTheFallbackLanguage()
+        Using Boxes As New MessageBoxes()
+            Dim Info As New DorvoMex.VALRETIAToolInfo
+            Info.SetLanguage("en-US")
+            Assert.Equal("de-DE", Info.GetLanguage())
+            Assert.Equal("Tangentenlinien an Rundungen zeichnen", Info.GetToolDescription())
+        End Using
+    End Sub
 End Class

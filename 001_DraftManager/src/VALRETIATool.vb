@@ -93,6 +93,12 @@ Public Class VALRETIATool
 
         m_ToolOptions = New ClsOptions
 
+        ' TerminateTool drops the arrays, so each initialisation makes them anew.
+        ReDim m_CommandTexts(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandDescriptions(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandGroups(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandIcons(MY_TOOL_COMMAND_COUNT - 1)
+        ReDim m_CommandStyles(MY_TOOL_COMMAND_COUNT - 1)
         'Command texts from the language file
         m_CommandTexts(0) = m_Nls.GetNLString("Cmd1.CmdText", RC)
         ' Each lookup is followed by its own check, so every missing or bad key shows a message

@@ -126,9 +126,10 @@ Public Class VALRETIAToolInfo
                     ReturnCulture = ToolBase.MY_TOOL_DEFAULT_LANGUAGE
                 End If
             End If
-        Else
-            ' Name and description are only localized when the requested culture loads; after a
-            ' fallback they keep their earlier values. An RC above 0 restores the constant.
+        End If
+        If m_Nls.LastError = "" Then
+            ' Name and description are localized when the requested or the default culture
+            ' loads. An RC above 0 restores the constant.
             m_ToolName = m_Nls.GetNLString("PBUTool.ToolName", RC)
             If RC > 0 Then m_ToolName = ToolBase.MY_NAME
             m_ToolDescription = m_Nls.GetNLString("PBUTool.ToolDesc", RC)
