@@ -273,6 +273,7 @@ Module ModelDraftList
                 If IsDraftLineChecked(ListV, .ItemID, .RevID, .FileName) = True Then
                     If .InCache = False Then
                         oTC.CheckOutDocumentsFromTeamCenterServer(.ItemID, .RevID, True, .FileName, SolidEdgeFramework_VALRETIA.DocumentDownloadLevel.igDocumentDownloadLevel_Lite)
+                        .InCache = True
                     End If
                 End If
             End With
