@@ -241,7 +241,7 @@ Friend Class NLS
             FilenameWithExt = New FileInfo(FilePath)
             sfName = FilenameWithExt.Name
             ' Takes the five characters before ".txt", e.g. "App_lan_de-CH.txt" gives "de-CH".
-            ResultCulture = FilePath.Substring(FilePath.IndexOf(".txt") - 5, 5)
+            ResultCulture = FilePath.Substring(FilePath.ToLower.IndexOf(".txt") - 5, 5)
           Next
           If sfName = "" Then
             sLastError = "No file found, looking for:" & vbNewLine & sSpecificLangFile & " or " & LangSearchFileString(Appl, Culture) & vbNewLine & "in" & vbNewLine & Path

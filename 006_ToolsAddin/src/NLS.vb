@@ -304,7 +304,7 @@ Friend Class NLS
                         GetLangFilename = LangFile.Name
                         ' Takes the five characters before ".txt", which is the "xy-XY"
                         ' culture code of the matched file.
-                        ResultCulture = Tmpstr.Substring(Tmpstr.IndexOf(".txt") - 5, 5)
+                        ResultCulture = Tmpstr.Substring(Tmpstr.ToLower.IndexOf(".txt") - 5, 5)
                     Next
                     If GetLangFilename = "" Then
                         sLastError = "No file found, looking for:" & vbNewLine & lanString & " or " & LangSearchFileString(Appl, Culture) & vbNewLine & "in" & vbNewLine & Path
