@@ -114,12 +114,12 @@ Module ModelDraftList
     End Sub
 
     'does touch all items in the model and fills the ListView with the results
-    'returns the number of Levels found
+    'returns the number of items found
     Public Function ReadAllInfosAndList(ByVal SEAppl As SolidEdgeFramework_VALRETIA.Application, ByVal oTC As SolidEdgeTCE, _
                                         ByVal ListV As ListView, ByVal Progress As ToolStripProgressBar, _
                                         ByRef EnableFunctions As Boolean) As Integer
-        Dim IsAsmOK As Boolean
-        Dim NumLevels As Integer
+        Dim VisibilityChanged As Boolean
+        Dim NumItems As Integer
         Dim oModel As Object = Nothing
 
         oModel = SEAppl.ActiveDocument
@@ -141,12 +141,12 @@ Module ModelDraftList
         If oModel.Type = SolidEdgeConstants_VALRETIA.DocumentTypeConstants.igDraftDocument Then
             ' Assigning False stores 0, so for a draft document the lists stay empty and the
             ' ListView is not filled.
-            NumLevels = False
+            NumItems = False
         Else
             ' traverse the occurrence tree of the active Model
-            NumLevels = TraverseOccurrenceTree(TraverseFunction.FillLists, _
+            NumItems = TraverseOccurrenceTree(TraverseFunction.FillLists, _
                                            False, 0, ReadAsmLevels, oModel, Nothing, oTC, _
-                                           ListV, Progress, IsAsmOK)
+                                           ListV, Progress, VisibilityChanged)
             ' Later Show/Hide passes reuse the depth that was read here.
             CurrentDisplayedAsmLevels = ReadAsmLevels
         End If
@@ -157,7 +157,7 @@ Module ModelDraftList
         ReDim HideTypeInList(TypeFilter.Length - 1)
 
         'if OK fill the ListView
-        If NumLevels > 0 Then
+        If NumItems > 0 Then
             ' The download and open functions stay disabled while the model is edited in place
             ' inside another document.
             If Not oModel.InPlaceActivated Then
@@ -168,7 +168,7 @@ Module ModelDraftList
 
         ReleaseCOM(oModel)
         Progress.Visible = False
-        Return NumLevels
+        Return NumItems
     End Function
     'this filters and sorts the elements in the OccList for display
     Public Sub FillListView(ByVal ListV As ListView, ByRef Progress As ToolStripProgressBar, ByVal DoFilter As Boolean)
@@ -182,18 +182,18 @@ Module ModelDraftList
         Dim Rowstrings(LIST_MAX_COL - 1) As String
         ' Rowstrings is reused for every row, so every column is assigned again for each item.
         ListV.Items.Clear()
-        'since SalivList Is SortedList we have to use an IList
-        Dim SortedList = OccList.Values
+        'since OccList Is SortedList we have to use an IList
+        Dim OccItems = OccList.Values
         ' Each hidden type adds one more Where, and ToList fixes the result before the loop below
         ' runs.
         If DoFilter = True Then
             For ExcIdx As Integer = 0 To HideTypeInList.Count - 1
                 If HideTypeInList(ExcIdx) = True Then
-                    SortedList = SortedList.Where(Function(ie) ie.ItemType <> TypeFilter(ExcIdx)).ToList
+                    OccItems = OccItems.Where(Function(ie) ie.ItemType <> TypeFilter(ExcIdx)).ToList
                 End If
             Next
         End If
-        For Each Item In SortedList
+        For Each Item In OccItems
             With Item
                 CmpVal = .ItemID & "/" & .RevID
                 'filter out the unwanted elements
@@ -569,7 +569,7 @@ Module ModelDraftList
         ' Any exception ends in the empty Catch. A failure before OccList.Add leaves the model out
         ' of the list. A failure after it keeps the model but skips its remaining files. A
         ' duplicate key in DftList or PdfList also throws and stops the loop.
-        Dim FilePresent As IO.FileInfo = Nothing
+        Dim DftFileInfo As IO.FileInfo = Nothing
         Dim IxfInfo As New SE_Teamcenter.IxfInfo
         Dim ti As New ItemInfo
         Dim fi As ItemFileInfo = Nothing
@@ -616,10 +616,10 @@ Module ModelDraftList
                         .Extension = "dft"
                         .FullFileName = sCachePath & "\" & FileName
                         .FileName = FileName
-                        FilePresent = New IO.FileInfo(.FullFileName)
+                        DftFileInfo = New IO.FileInfo(.FullFileName)
                         ' InCache only records whether the file existed in the cache folder when
                         ' the list was read.
-                        .InCache = FilePresent.Exists
+                        .InCache = DftFileInfo.Exists
                         'getting the datasetname of the drawing associated with the Model
                         oTC.GetDatasetNameFromCookie(.FullFileName, .DatasetName)
 
