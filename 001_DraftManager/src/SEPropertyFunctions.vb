@@ -104,7 +104,7 @@ Module SEPropertyFunctions
         Dim cNrm As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
         Dim cLevelProps As SolidEdgeFramework_VALRETIA.Properties = Nothing
         Dim cLevelProp As SolidEdgeFramework_VALRETIA.Property = Nothing
-        Dim sValue As String = ""
+        Dim sForeignName As String = ""
 
         ' Every IndentLog must be matched by UnindentLog on all exit paths, or later log lines
         ' stay indented.
@@ -132,10 +132,10 @@ Module SEPropertyFunctions
             ' case-insensitively. Custom names are user-defined, so they are never translated.
             If cLevelProp Is Nothing And Not PropCollection.ToLower = CUSTOM_COLLECTION.ToLower Then
                 'Property not found! try foreign translated propertyname
-                sValue = GetForeinPropertyname(PropName)
-                If sValue <> "" Then
+                sForeignName = GetForeinPropertyname(PropName)
+                If sForeignName <> "" Then
                     'get the property by translated name
-                    cLevelProp = cLevelProps.Item(sValue)
+                    cLevelProp = cLevelProps.Item(sForeignName)
                 End If
             End If
 
@@ -494,7 +494,7 @@ Module SEPropertyFunctions
         Dim cLevelProp As SolidEdgeFramework_VALRETIA.Property = Nothing
 
         Dim bChanged As Boolean = False
-        Dim bRet As Boolean = False
+        Dim bWrongType As Boolean = False
 
 
         SetDocCustomProperty = False
@@ -542,37 +542,37 @@ Module SEPropertyFunctions
                     bChanged = True
                 ElseIf Not cLevelProp Is Nothing Then
                     'Property found! does it have the correct type?
-                    bRet = False
+                    bWrongType = False
                     ' The check compares the CLR type name of PropValue (for example "String" or
-                    ' "Double") with the stored property's type id. A mismatch makes bRet True and
+                    ' "Double") with the stored property's type id. A mismatch makes bWrongType True and
                     ' forces a delete and re-add. Type names not listed here never force
                     ' re-creation.
                     Dim typInst As System.Type = PropValue.GetType
                     If typInst.Name = TYPE_NAME_String Then
                         If cLevelProp.Type <> SE_Proptype_String Then
-                            bRet = True
+                            bWrongType = True
                         End If
                     ElseIf typInst.Name = TYPE_NAME_Double Or _
                             typInst.Name = TYPE_NAME_Single Then
                         If cLevelProp.Type <> SE_Proptype_Double Then
-                            bRet = True
+                            bWrongType = True
                         End If
                     ElseIf typInst.Name = TYPE_NAME_Short Or _
                             typInst.Name = TYPE_NAME_Integer Then
                         If cLevelProp.Type <> SE_Proptype_Long Then
-                            bRet = True
+                            bWrongType = True
                         End If
                     ElseIf typInst.Name = TYPE_NAME_Date Then
                         If cLevelProp.Type <> SE_Proptype_Date Then
-                            bRet = True
+                            bWrongType = True
                         End If
                     ElseIf typInst.Name = TYPE_NAME_Boolean Then
                         If cLevelProp.Type <> SE_Proptype_Boolean Then
-                            bRet = True
+                            bWrongType = True
                         End If
                     End If
 
-                    If bRet Then
+                    If bWrongType Then
                         'Property has wrong type! delete and create one...
                         cLevelProp.Delete()
                         ReleaseCOM(cLevelProp)
