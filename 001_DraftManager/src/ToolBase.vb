@@ -53,10 +53,10 @@ Friend ListColWidth As String
 Private MyOptions As ClsOptions
 
 ''' <summary>
-''' gTempId takes the ID of every command before it runs, and gMyId copies it when the list command
+''' gLastCommandId takes the ID of every command before it runs, and gMyId copies it when the list command
 ''' activates. Zero in gMyId means no drafts are waiting.
 ''' </summary>
-Public gTempId As Integer
+Public gLastCommandId As Integer
 Public gMyId As Integer
 
 ''' <summary>

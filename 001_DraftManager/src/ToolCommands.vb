@@ -114,9 +114,9 @@ Friend Class ToolCommands
         Try
 
 
-            ' gTempId holds the ID from BeforeCommandRun. Copying it marks this run so that
+            ' gLastCommandId holds the ID from BeforeCommandRun. Copying it marks this run so that
             ' AfterCommandRun opens the selected drafts.
-            ToolBase.gMyId = ToolBase.gTempId
+            ToolBase.gMyId = ToolBase.gLastCommandId
 
             If m_Form Is Nothing Then
                 m_Form = New ModelsAndDrafts

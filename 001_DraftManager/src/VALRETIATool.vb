@@ -364,7 +364,7 @@ Public Class VALRETIATool
     ''' Records every command ID; Cmd_Activate copies it into gMyId when the list command activates.
     ''' </summary>
     Private Sub m_EdgeAppEvents_BeforeCommandRun(ByVal theCommandID As Integer) Handles m_EdgeAppEvents.BeforeCommandRun
-        ToolBase.gTempId = theCommandID
+        ToolBase.gLastCommandId = theCommandID
     End Sub
 
     Private Sub m_EdgeAppEvents_AfterCommandRun(ByVal theCommandID As Integer) Handles m_EdgeAppEvents.AfterCommandRun
