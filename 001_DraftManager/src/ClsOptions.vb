@@ -26,17 +26,17 @@ Public Class ClsOptions
     Public Const UOPT_LIST_COL_SEQUENCE As String = "ModelDraftList\ListColSequence"
 
     ' Tool name
-    Private Const MY_NAME As String = "DftMgr"
+    Private Const MY_SHORT_NAME As String = "DftMgr"
 
     ' the value will be stored in the registery (or in the user option file)
     ' and will point to the main general options file (for exemple in a network drive). 
     Private Const CONFVAL_GLOBAL_CONFIG_FILE As String = "GlobalOptionsFile"
 
     ' The default name of the global options file
-    Private Const GLOBAL_CONFIG_FILE_Name As String = MY_NAME & "_global.xml"
+    Private Const GLOBAL_CONFIG_FILE_Name As String = MY_SHORT_NAME & "_global.xml"
 
     ' registery location
-    Private Const PRIVATE_REG_SUB_PATH As String = "Software\VALRETIA\SE Tools\Version 105\Tools\" & MY_NAME
+    Private Const PRIVATE_REG_SUB_PATH As String = "Software\VALRETIA\SE Tools\Version 105\Tools\" & MY_SHORT_NAME
 
     ' user options file location
     ' the path is relative to the Application_Data folder
@@ -49,7 +49,7 @@ Public Class ClsOptions
     Private Const PRIVATE_CONFIG_FILE_SUB_PATH As String = "VALRETIA\VALRETIA_Tools"
 
     ' the user option file name 
-    Private Const PRIVATE_CONFIG_FILE_NAME As String = MY_NAME & ".xml"
+    Private Const PRIVATE_CONFIG_FILE_NAME As String = MY_SHORT_NAME & ".xml"
 
     Private _UserProfile As AMS.Profile.Xml
     Private _GlobalProfile As AMS.Profile.Xml
@@ -258,7 +258,7 @@ Public Class ClsOptions
     End Sub
 
     Public Sub New()
-        Dim Temp As String
+        Dim GlobalOptionsPath As String
         Dim UserOptionFolder As String
         Dim PrivateDir As System.IO.DirectoryInfo
 
@@ -266,7 +266,7 @@ Public Class ClsOptions
 
         'implement here the default value for the user option file path.
         UserOptionFolder = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
-        Temp = UserOptionFolder
+        GlobalOptionsPath = UserOptionFolder
 
         _UserProfile = New AMS.Profile.Xml
 
@@ -298,7 +298,7 @@ Public Class ClsOptions
             If ConfigFile.Exists = False Then
                 ConfigFileStPath = ""
             Else
-                Temp = ConfigFileStPath
+                GlobalOptionsPath = ConfigFileStPath
             End If
         Else
             ' An empty entry is written so the setting exists in the user file.
@@ -310,18 +310,18 @@ Public Class ClsOptions
         ' set the global options file path to its default value (same as the user profil folder)
 
         If ConfigFileStPath = "" Then
-            Temp = UserOptionFolder
+            GlobalOptionsPath = UserOptionFolder
             GenerateConfigFile = True
             ' CheckandCreateDir
-            PrivateDir = New System.IO.DirectoryInfo(Temp & "\" & PRIVATE_CONFIG_FILE_SUB_PATH)
+            PrivateDir = New System.IO.DirectoryInfo(GlobalOptionsPath & "\" & PRIVATE_CONFIG_FILE_SUB_PATH)
 
             If PrivateDir.Exists = False Then
                 PrivateDir.Create()
             End If
         End If
 
-        If Temp <> "" Then
-            _GlobalProfile = New AMS.Profile.Xml(If(ConfigFileStPath <> "", ConfigFileStPath, Temp & "\" & PRIVATE_CONFIG_FILE_SUB_PATH & "\" & GLOBAL_CONFIG_FILE_Name))
+        If GlobalOptionsPath <> "" Then
+            _GlobalProfile = New AMS.Profile.Xml(If(ConfigFileStPath <> "", ConfigFileStPath, GlobalOptionsPath & "\" & PRIVATE_CONFIG_FILE_SUB_PATH & "\" & GLOBAL_CONFIG_FILE_Name))
 
             ' The global defaults must be generated before the profile is made read-only, or they
             ' could not be written.
