@@ -101,7 +101,7 @@ Module SEPropertyFunctions
                                     ByVal PropCollection As String, _
                                     ByVal PropName As String) As String
 
-        Dim cNrm As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
+        Dim cPropSets As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
         Dim cLevelProps As SolidEdgeFramework_VALRETIA.Properties = Nothing
         Dim cLevelProp As SolidEdgeFramework_VALRETIA.Property = Nothing
         Dim sForeignName As String = ""
@@ -117,9 +117,9 @@ Module SEPropertyFunctions
 
         Try
             'PropertySet-Collection
-            cNrm = SEDocument.Properties
+            cPropSets = SEDocument.Properties
             'get layer propertyset
-            cLevelProps = cNrm.Item(PropCollection)
+            cLevelProps = cPropSets.Item(PropCollection)
 
             'Prop by Name
             Try
@@ -160,7 +160,7 @@ Module SEPropertyFunctions
         ' this is fine when the lookup stopped early.
         ReleaseCOM(cLevelProp)
         ReleaseCOM(cLevelProps)
-        ReleaseCOM(cNrm)
+        ReleaseCOM(cPropSets)
 
         g_logging.UnindentLog()
 
@@ -176,7 +176,7 @@ Module SEPropertyFunctions
     Public Function GetDocPropertyByID(ByRef SEDocument As Object, _
                                          ByVal PropID As epbuFileProperties, _
                                          ByRef Propname As String) As String
-        Dim cNrm As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
+        Dim cPropSets As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
         Dim cLevelProps As SolidEdgeFramework_VALRETIA.Properties = Nothing
         Dim cLevelProp As SolidEdgeFramework_VALRETIA.Property = Nothing
         Dim sValue As String = ""
@@ -193,10 +193,10 @@ Module SEPropertyFunctions
             'Prop by ID
             Try
                 'PropertySet-Collection
-                cNrm = SEDocument.Properties
+                cPropSets = SEDocument.Properties
 
                 'get PropertySet by Type
-                cLevelProps = GetPropCollByID(cNrm, PropID)
+                cLevelProps = GetPropCollByID(cPropSets, PropID)
 
                 If Not cLevelProps Is Nothing Then
                     'found correct collection
@@ -285,7 +285,7 @@ Module SEPropertyFunctions
                             sValue = CStr(cLevelProp.Value)
 
                         Case Else
-                            ReleaseCOM(cNrm)
+                            ReleaseCOM(cPropSets)
                             Throw New ArgumentException("Wrong ID: " & PropID.ToString)
                     End Select
 
@@ -313,7 +313,7 @@ Module SEPropertyFunctions
 
             ReleaseCOM(cLevelProp)
             ReleaseCOM(cLevelProps)
-            ReleaseCOM(cNrm)
+            ReleaseCOM(cPropSets)
 
             g_logging.UnindentLog()
 
@@ -330,7 +330,7 @@ Module SEPropertyFunctions
     ''' <returns>String, value or nothing</returns>
     Public Function GetDocCustomProperty(ByRef SEDocument As Object, _
                                          ByRef PropName As String) As String
-        Dim cNrm As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
+        Dim cPropSets As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
         Dim cLevelProps As SolidEdgeFramework_VALRETIA.Properties = Nothing
         Dim cLevelProp As SolidEdgeFramework_VALRETIA.Property = Nothing
 
@@ -345,9 +345,9 @@ Module SEPropertyFunctions
 
         Try
             'PropertySet-Collection
-            cNrm = SEDocument.Properties
+            cPropSets = SEDocument.Properties
             'get layer propertyset
-            cLevelProps = cNrm.Item(CUSTOM_COLLECTION)
+            cLevelProps = cPropSets.Item(CUSTOM_COLLECTION)
             'get the property
             If PropName.StartsWith("!") Then
                 cLevelProp = cLevelProps.Item(PropName.Substring(1))
@@ -368,7 +368,7 @@ Module SEPropertyFunctions
 
         ReleaseCOM(cLevelProp)
         ReleaseCOM(cLevelProps)
-        ReleaseCOM(cNrm)
+        ReleaseCOM(cPropSets)
 
         g_logging.UnindentLog()
 
@@ -383,7 +383,7 @@ Module SEPropertyFunctions
     ''' <returns>Boolean, False or True if available</returns>
     Public Function TestDocCustomPropertyExists(ByRef SEDocument As Object, _
                                       ByRef PropName As String) As Boolean
-        Dim cNrm As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
+        Dim cPropSets As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
         Dim cLevelProps As SolidEdgeFramework_VALRETIA.Properties = Nothing
         Dim cLevelProp As SolidEdgeFramework_VALRETIA.Property = Nothing
 
@@ -397,9 +397,9 @@ Module SEPropertyFunctions
         Try
 
             'PropertySet-Collection
-            cNrm = SEDocument.Properties
+            cPropSets = SEDocument.Properties
             'get layer propertyset
-            cLevelProps = cNrm.Item(CUSTOM_COLLECTION)
+            cLevelProps = cPropSets.Item(CUSTOM_COLLECTION)
 
             'get the property
             cLevelProp = cLevelProps.Item(PropName)
@@ -418,7 +418,7 @@ Module SEPropertyFunctions
 
         ReleaseCOM(cLevelProp)
         ReleaseCOM(cLevelProps)
-        ReleaseCOM(cNrm)
+        ReleaseCOM(cPropSets)
 
         g_logging.UnindentLog()
 
@@ -432,7 +432,7 @@ Module SEPropertyFunctions
     ''' <param name="PropName">String, custom property name</param>
     Public Sub DeleteDocCustomProperty(ByRef SEDocument As Object, _
                                     ByRef PropName As String)
-        Dim cNrm As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
+        Dim cPropSets As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
         Dim cLevelProps As SolidEdgeFramework_VALRETIA.Properties = Nothing
         Dim cLevelProp As SolidEdgeFramework_VALRETIA.Property = Nothing
 
@@ -445,9 +445,9 @@ Module SEPropertyFunctions
         Try
 
             'PropertySet-Collection
-            cNrm = SEDocument.Properties
+            cPropSets = SEDocument.Properties
             'get layer propertyset
-            cLevelProps = cNrm.Item(CUSTOM_COLLECTION)
+            cLevelProps = cPropSets.Item(CUSTOM_COLLECTION)
             'get the property
             If PropName.StartsWith("!") Then
                 ' "!Weight" and "Weight" both delete the property "Weight".
@@ -471,7 +471,7 @@ Module SEPropertyFunctions
 
         ReleaseCOM(cLevelProp)
         ReleaseCOM(cLevelProps)
-        ReleaseCOM(cNrm)
+        ReleaseCOM(cPropSets)
 
         g_logging.UnindentLog()
 
@@ -489,7 +489,7 @@ Module SEPropertyFunctions
     Public Function SetDocCustomProperty(ByRef SEDocument As Object, _
                                          ByRef PropName As String, _
                                          ByRef PropValue As Object) As Boolean
-        Dim cNrm As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
+        Dim cPropSets As SolidEdgeFramework_VALRETIA.PropertySets = Nothing
         Dim cLevelProps As SolidEdgeFramework_VALRETIA.Properties = Nothing
         Dim cLevelProp As SolidEdgeFramework_VALRETIA.Property = Nothing
 
@@ -508,12 +508,12 @@ Module SEPropertyFunctions
         Try
 
             'PropertySet-Collection
-            cNrm = SEDocument.Properties
+            cPropSets = SEDocument.Properties
 
             'get the property
             If PropName.StartsWith("!") Then
                 'delete property requested
-                cLevelProps = cNrm.Item(CUSTOM_COLLECTION)
+                cLevelProps = cPropSets.Item(CUSTOM_COLLECTION)
                 Try
                     cLevelProp = cLevelProps.Item(PropName.Substring(1)) 'this works everytime
                 Catch ex As Exception
@@ -526,7 +526,7 @@ Module SEPropertyFunctions
 
             Else
                 'normal property get or create
-                cLevelProps = cNrm.Item(CUSTOM_COLLECTION)
+                cLevelProps = cPropSets.Item(CUSTOM_COLLECTION)
                 Try
                     cLevelProp = cLevelProps.Item(PropName) 'this works, but not after a property was deleted!
                 Catch ex As Exception
@@ -600,7 +600,7 @@ Module SEPropertyFunctions
         ' through them.
         ReleaseCOM(cLevelProp) : cLevelProp = Nothing
         ReleaseCOM(cLevelProps) : cLevelProps = Nothing
-        ReleaseCOM(cNrm) : cNrm = Nothing
+        ReleaseCOM(cPropSets) : cPropSets = Nothing
 
         g_logging.UnindentLog()
 
