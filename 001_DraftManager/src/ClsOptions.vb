@@ -235,7 +235,6 @@ Public Class ClsOptions
 
     Private Sub SetProfileValueByType(ByVal TheProfile As AMS.Profile.Profile, ByVal ProfileSect As String, ByVal ProfileEntry As String, ByVal Value As Object)
         Dim CI As New System.Globalization.CultureInfo("en-US")
-        Dim SerializeValue As Object
 
         Select Case Value.GetType.ToString
             Case "System.String", "System.Int32", "System.Boolean"
@@ -245,12 +244,10 @@ Public Class ClsOptions
             Case "System.Double"
                 ' The "G" format with en-US writes 1234.5 as "1234.5", which the en-US parse above
                 ' reads back.
-                SerializeValue = String.Format(CI, "{0:G}", Value)
-                TheProfile.SetValue(ProfileSect, ProfileEntry, SerializeValue)
+                TheProfile.SetValue(ProfileSect, ProfileEntry, String.Format(CI, "{0:G}", Value))
 
             Case "System.DateTime"
-                SerializeValue = String.Format(CI, "{0:G}", Value)
-                TheProfile.SetValue(ProfileSect, ProfileEntry, SerializeValue)
+                TheProfile.SetValue(ProfileSect, ProfileEntry, String.Format(CI, "{0:G}", Value))
 
             Case Else
                 Err.Raise(5, , "Value Type not supported: " & Value.GetType.ToString)
@@ -344,12 +341,12 @@ Public Class ClsOptions
     Private Sub InitAllPrivateOptions(ByVal ForceGenerate As Boolean)
         ' default value are not important in this case... they are set in the init file.
         AddOptionEntryX(OptionScope.PrivateOption, UOPT_FORM_FLOATING, True, ForceGenerate)
-        ' CInt makes the default an Int32, so SetOption accepts only Integer values for these
+        ' These defaults are Int32, so SetOption accepts only Integer values for these
         ' options.
-        AddOptionEntryX(OptionScope.PrivateOption, UOPT_TOP, CInt(20), ForceGenerate)
-        AddOptionEntryX(OptionScope.PrivateOption, UOPT_LEFT, CInt(400), ForceGenerate)
-        AddOptionEntryX(OptionScope.PrivateOption, UOPT_WIDTH, CInt(800), ForceGenerate)
-        AddOptionEntryX(OptionScope.PrivateOption, UOPT_HEIGHT, CInt(500), ForceGenerate)
+        AddOptionEntryX(OptionScope.PrivateOption, UOPT_TOP, 20, ForceGenerate)
+        AddOptionEntryX(OptionScope.PrivateOption, UOPT_LEFT, 400, ForceGenerate)
+        AddOptionEntryX(OptionScope.PrivateOption, UOPT_WIDTH, 800, ForceGenerate)
+        AddOptionEntryX(OptionScope.PrivateOption, UOPT_HEIGHT, 500, ForceGenerate)
         AddOptionEntryX(OptionScope.PrivateOption, UOPT_LIST_COL_SEQUENCE, "", ForceGenerate)
         AddOptionEntryX(OptionScope.PrivateOption, UOPT_LIST_COL_WIDTH, "", ForceGenerate)
     End Sub

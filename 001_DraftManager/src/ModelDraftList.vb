@@ -712,8 +712,7 @@ Module ModelDraftList
 
         ' An exception while reading the rows gives False.
         Try
-            Dim listCheckedAndID = whereCheckedAndID.ToList()
-            IsChecked = listCheckedAndID.Count > 0
+            IsChecked = whereCheckedAndID.ToList().Count > 0
         Catch ex As Exception
 
         End Try

@@ -360,7 +360,7 @@ Module SEPropertyFunctions
             End If
 
             'get value of the property
-            GetDocCustomProperty = CStr(cLevelProp.Value.ToString)
+            GetDocCustomProperty = cLevelProp.Value.ToString
             g_logging.WriteLog("PROP", MsgLogType.InfoVerbose, "Custom Property get: " & PropName & " = " & GetDocCustomProperty)
 
         Catch ex As Exception

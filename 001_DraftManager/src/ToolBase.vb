@@ -330,9 +330,7 @@ Public Structure RECT
 End Structure
 Friend Function RegistryPath() As String
     ' With version 105 this gives PBU\SE Tools\Version 105\Tools\DftMgr.
-    Dim result As String = "PBU\SE Tools\Version " & ToolBase.MY_SE_VERSION & "\Tools\DftMgr"
-
-    Return result
+    Return "PBU\SE Tools\Version " & ToolBase.MY_SE_VERSION & "\Tools\DftMgr"
 End Function
 
 #End Region
