@@ -250,7 +250,7 @@ Public Class VALRETIATool
         Dim result As Integer
 
         If m_MyCommand IsNot Nothing Then
-            If m_SEApplication.WindowState = 1 Then
+            If m_SEApplication.WindowState = SeWindowState.igWindowMinimized Then
                 m_MyCommand.FormToTop(True)
             Else
                 m_MyCommand.FormToTop(False)
