@@ -352,7 +352,7 @@ Public Class VALRETIATool
     ''' <summary>
     ''' Keeps the Teamcenter state current for GetUpdatedUICommand.
     ''' </summary>
-    Private Sub SubAppEvents_AfterActiveDocumentChange(ByVal theDocument As Object) Handles m_EdgeAppEvents.AfterActiveDocumentChange
+    Private Sub m_EdgeAppEvents_AfterActiveDocumentChange(ByVal theDocument As Object) Handles m_EdgeAppEvents.AfterActiveDocumentChange
         m_TCConnection = SE_Teamcenter.GetTCState(m_SEApplication)
     End Sub
 
