@@ -273,7 +273,7 @@ Public Class ClsTabTests
     <Fact>
     Public Sub DimTolListSortsByNominalInMillimetresAndDropsDuplicates()
         Dim Info = Function(Value As Double, Display As String, TolClass As String, Upper As String) _
-                       New DimTolInfo With {.DimValue = Value, .DimDisplayValue = Display, .TolClass = TolClass, .UpperLimit = Upper, .LowerLimit = "-0.020"}
+                       New DimTolInfo With {.DimValue = Value, .DimDisplayValue = Display, .TolClass = TolClass, .UpperTolerance = Upper, .LowerTolerance = "-0.020"}
         Dim List As New DimTolList
         For Each Item As DimTolInfo In {Info(0.035, "35.00", "", "+0.020"), Info(0.02, "20.00", "H7", "+0.021"), Info(0.01002, "10.02", "H7", "+0.018"),
                                         Info(0.01001, "10.01", "H7", "+0.018"), Info(0.035, "35.00", "", "+0.010"), Info(0, "5.00°", "", "+0.5")}

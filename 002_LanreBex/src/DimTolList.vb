@@ -30,7 +30,7 @@ Friend Class DimTolList
         dblDimVal = .DimValue * 1000
       End Try
       If .TolClass = "" Then
-        ResKey = Format(dblDimVal, "0000000000.0000") & ":" & .UpperLimit & ":" & .LowerLimit
+        ResKey = Format(dblDimVal, "0000000000.0000") & ":" & .UpperTolerance & ":" & .LowerTolerance
       Else
         ResKey = Format(dblDimVal, "0000000000.0000") & .TolClass
       End If
@@ -48,8 +48,8 @@ Friend Class DimTolInfo
   Friend DimValue As Double
   Friend DimDisplayValue As String
   Friend TolClass As String
-  Friend UpperLimit As String
-  Friend LowerLimit As String
+  Friend UpperTolerance As String
+  Friend LowerTolerance As String
   Friend UpperDim As String
   Friend LowerDim As String
 End Class

@@ -250,21 +250,21 @@ Module SE_Tabelle
                 ' ***** Tol- und Hole-Zeichenfolge einlesen und in die Liste speichern *****
                 '-------------------------------------------------------------------------------
                 Dim lTmpDisplayValue As String = ""
-                Dim lLimitString As String = ""
-                Dim lUpperLimit As String = ""
-                Dim lLowerLimit As String = ""
+                Dim lTolClass As String = ""
+                Dim lUpperTolerance As String = ""
+                Dim lLowerTolerance As String = ""
                 Dim lUpperDimensionString As String = ""
                 Dim lLowerDimensionString As String = ""
 
                 'Read the Hole toleranceclass.
-                If SE_Dimensions.GetDimTolStrings2(lDimension, DimFilter, SE_Dimensions.ToleranceClassReadMode.ReadTolOrHole, lAbfrageText, lTmpDisplayValue, ClsTable.UseSEValueDisplay, lLimitString, lUpperLimit, lLowerLimit, lUpperDimensionString, lLowerDimensionString, ClsTable.RundenMass, ClsTable.RundenToleranz, ClsTable.RundenGrenze) Then
+                If SE_Dimensions.GetDimTolStrings2(lDimension, DimFilter, SE_Dimensions.ToleranceClassReadMode.ReadTolOrHole, lAbfrageText, lTmpDisplayValue, ClsTable.UseSEValueDisplay, lTolClass, lUpperTolerance, lLowerTolerance, lUpperDimensionString, lLowerDimensionString, ClsTable.RundenMass, ClsTable.RundenToleranz, ClsTable.RundenGrenze) Then
                     Dim lTmpTolInfo As New DimTolInfo
                     With lTmpTolInfo
                         .DimValue = lDimension.Value
                         .DimDisplayValue = lTmpDisplayValue
-                        .TolClass = lLimitString
-                        .UpperLimit = lUpperLimit
-                        .LowerLimit = lLowerLimit
+                        .TolClass = lTolClass
+                        .UpperTolerance = lUpperTolerance
+                        .LowerTolerance = lLowerTolerance
                         .UpperDim = lUpperDimensionString
                         .LowerDim = lLowerDimensionString
                     End With
@@ -274,14 +274,14 @@ Module SE_Tabelle
                 End If
 
                 'Read the Shaft toleranceclass.
-                If SE_Dimensions.GetDimTolStrings2(lDimension, DimFilter, SE_Dimensions.ToleranceClassReadMode.ReadShaft, lAbfrageText, lTmpDisplayValue, ClsTable.UseSEValueDisplay, lLimitString, lUpperLimit, lLowerLimit, lUpperDimensionString, lLowerDimensionString, ClsTable.RundenMass, ClsTable.RundenToleranz, ClsTable.RundenGrenze) Then
+                If SE_Dimensions.GetDimTolStrings2(lDimension, DimFilter, SE_Dimensions.ToleranceClassReadMode.ReadShaft, lAbfrageText, lTmpDisplayValue, ClsTable.UseSEValueDisplay, lTolClass, lUpperTolerance, lLowerTolerance, lUpperDimensionString, lLowerDimensionString, ClsTable.RundenMass, ClsTable.RundenToleranz, ClsTable.RundenGrenze) Then
                     Dim lTmpTolInfo As New DimTolInfo
                     With lTmpTolInfo
                         .DimValue = lDimension.Value
                         .DimDisplayValue = lTmpDisplayValue
-                        .TolClass = lLimitString
-                        .UpperLimit = lUpperLimit
-                        .LowerLimit = lLowerLimit
+                        .TolClass = lTolClass
+                        .UpperTolerance = lUpperTolerance
+                        .LowerTolerance = lLowerTolerance
                         .UpperDim = lUpperDimensionString
                         .LowerDim = lLowerDimensionString
                     End With
@@ -309,7 +309,7 @@ Module SE_Tabelle
                 ' The Passung text is the display value, a space and the class, so "25" and "H7"
                 ' give "25 H7". Toleranz and Grenz are two lines joined by vbLf, which is why they
                 ' go into half-height fields.
-                ZeichneDatenZeile(lX, lY, lLayoutFlipped, .DimDisplayValue & " " & .TolClass, .UpperLimit & vbLf & .LowerLimit, .UpperDim, .LowerDim, .UpperDim & vbLf & .LowerDim, lTextBoxes)
+                ZeichneDatenZeile(lX, lY, lLayoutFlipped, .DimDisplayValue & " " & .TolClass, .UpperTolerance & vbLf & .LowerTolerance, .UpperDim, .LowerDim, .UpperDim & vbLf & .LowerDim, lTextBoxes)
             End With
 
             lY += lRowHeight
