@@ -175,52 +175,45 @@ Module SE_Tabelle
         '------------------------------------------------------
         ' Startwerte und Zeichenrichtung ermitteln
         '------------------------------------------------------
-        Dim lLayoutFlipped As Boolean
+        Dim lXPositiveDirection As Boolean
         Dim lX As Double
         Dim lY As Double
         Dim lRowHeight As Double
-        Dim lCleanX As Double
-        Dim lCleanY As Double
 
         Select Case ClsTable.EinfügePunkt
             Case 1
                 ' Bottom corners use the offset directly as the header's lower edge, and the
                 ' positive row height stacks data rows upward.
-                lCleanX = ClsTable.T2
-                lCleanY = ClsTable.T1
+                lX = ClsTable.T2
+                lY = ClsTable.T1
                 ' True means the columns grow in positive x from the start X.
-                lLayoutFlipped = True
+                lXPositiveDirection = True
                 lRowHeight = ClsTable.ZeilenHöhe
             Case 2
-                lCleanX = ClsTable.T3
+                lX = ClsTable.T3
                 ' Top corners subtract one row height because each field spans Y up to Y +
                 ' ZeilenHöhe. With SheetHeight 297, T4 10 and ZeilenHöhe 8, the header spans 279
                 ' to 287, so its upper edge sits 10 below the sheet top.
-                lCleanY = lSheetSetup.SheetHeight - ClsTable.T4 - ClsTable.ZeilenHöhe
-                lLayoutFlipped = True
+                lY = lSheetSetup.SheetHeight - ClsTable.T4 - ClsTable.ZeilenHöhe
+                lXPositiveDirection = True
                 lRowHeight = -ClsTable.ZeilenHöhe
             Case 3
-                ' Right corners make the start X the table's right edge; with lLayoutFlipped False
+                ' Right corners make the start X the table's right edge; with lXPositiveDirection False
                 ' the column routines subtract the column widths from it.
-                lCleanX = lSheetSetup.SheetWidth - ClsTable.T6
-                lCleanY = lSheetSetup.SheetHeight - ClsTable.T5 - ClsTable.ZeilenHöhe
-                lLayoutFlipped = False
+                lX = lSheetSetup.SheetWidth - ClsTable.T6
+                lY = lSheetSetup.SheetHeight - ClsTable.T5 - ClsTable.ZeilenHöhe
+                lXPositiveDirection = False
                 lRowHeight = -ClsTable.ZeilenHöhe
             Case 4
-                lCleanX = lSheetSetup.SheetWidth - ClsTable.T7
-                lCleanY = ClsTable.T8
-                lLayoutFlipped = False
+                lX = lSheetSetup.SheetWidth - ClsTable.T7
+                lY = ClsTable.T8
+                lXPositiveDirection = False
                 lRowHeight = ClsTable.ZeilenHöhe
         End Select
 
 
-
-        lX = lCleanX
-        lY = lCleanY
-
-
         ' die Kopfzeile setzen
-        ZeichneKopfzeile(lX, lY, lLayoutFlipped, lTextBoxes)
+        ZeichneKopfzeile(lX, lY, lXPositiveDirection, lTextBoxes)
         ' The header takes the first row; data rows start one row further in the growth direction.
         lY += lRowHeight
 
@@ -309,7 +302,7 @@ Module SE_Tabelle
                 ' The Passung text is the display value, a space and the class, so "25" and "H7"
                 ' give "25 H7". Toleranz and Grenz are two lines joined by vbLf, which is why they
                 ' go into half-height fields.
-                ZeichneDatenZeile(lX, lY, lLayoutFlipped, .DimDisplayValue & " " & .TolClass, .UpperTolerance & vbLf & .LowerTolerance, .UpperDim, .LowerDim, .UpperDim & vbLf & .LowerDim, lTextBoxes)
+                ZeichneDatenZeile(lX, lY, lXPositiveDirection, .DimDisplayValue & " " & .TolClass, .UpperTolerance & vbLf & .LowerTolerance, .UpperDim, .LowerDim, .UpperDim & vbLf & .LowerDim, lTextBoxes)
             End With
 
             lY += lRowHeight
@@ -429,8 +422,8 @@ Module SE_Tabelle
     ''' <param name="XPositiveDirection">Input: soll eine sich in x-positiver Richtung erweiternde Tabelle erzeugt werden</param>
     ''' <param name="Passung">Input: Text für die Passung</param>
     ''' <param name="Toleranz">Input: Text für die Toleranz</param>
-    ''' <param name="OAbm">Input: Text für das obere Maß</param>
-    ''' <param name="UAbm">Input: Text für das untere Maß</param>
+    ''' <param name="Hoechstmass">Input: Text für das obere Maß</param>
+    ''' <param name="Mindestmass">Input: Text für das untere Maß</param>
     ''' <param name="Grenz">Input: Text für das Grenzmass</param>
     ''' <param name="oTextBoxes">Input: pointer auf die TextBoxes</param>
     Public Sub ZeichneDatenZeile(ByVal XPos As Double _
@@ -438,8 +431,8 @@ Module SE_Tabelle
                                 ,ByVal XPositiveDirection As Boolean _
                                 ,ByVal Passung As String _
                                 ,ByVal Toleranz As String _
-                                ,ByVal OAbm As String _
-                                ,ByVal UAbm As String _
+                                ,ByVal Hoechstmass As String _
+                                ,ByVal Mindestmass As String _
                                 ,ByVal Grenz As String _
                                 ,ByVal oTextBoxes As SolidEdgeFrameworkSupport_VALRETIA.TextBoxes)
 
@@ -468,15 +461,15 @@ Module SE_Tabelle
                     lX = XPos + ClsTable.BreiteMass
                     TextHalbe(oTextBoxes, lX, lY, Toleranz, ClsTable.BreiteAbmass, ClsTable.HAlignAbmass)
                     lX += ClsTable.BreiteAbmass
-                    TextNormal(oTextBoxes, lX, lY, OAbm, ClsTable.BreiteHoechstmass, ClsTable.HAlignHoechstmass)
+                    TextNormal(oTextBoxes, lX, lY, Hoechstmass, ClsTable.BreiteHoechstmass, ClsTable.HAlignHoechstmass)
                     lX += ClsTable.BreiteHoechstmass
-                    TextNormal(oTextBoxes, lX, lY, UAbm, ClsTable.BreiteMindestmass, ClsTable.HAlignMindestmass)
+                    TextNormal(oTextBoxes, lX, lY, Mindestmass, ClsTable.BreiteMindestmass, ClsTable.HAlignMindestmass)
                 Case 4
                     TextNormal(oTextBoxes, lX, lY, Passung, ClsTable.BreiteMass, ClsTable.HAlignMass)
                     lX = XPos + ClsTable.BreiteMass
-                    TextNormal(oTextBoxes, lX, lY, OAbm, ClsTable.BreiteHoechstmass, ClsTable.HAlignHoechstmass)
+                    TextNormal(oTextBoxes, lX, lY, Hoechstmass, ClsTable.BreiteHoechstmass, ClsTable.HAlignHoechstmass)
                     lX += ClsTable.BreiteHoechstmass
-                    TextNormal(oTextBoxes, lX, lY, UAbm, ClsTable.BreiteMindestmass, ClsTable.HAlignMindestmass)
+                    TextNormal(oTextBoxes, lX, lY, Mindestmass, ClsTable.BreiteMindestmass, ClsTable.HAlignMindestmass)
             End Select
         Else
             Select Case ClsTable.TabellenForm
@@ -503,16 +496,16 @@ Module SE_Tabelle
                     lX = XPos - ClsTable.BreiteAbmass - ClsTable.BreiteHoechstmass - ClsTable.BreiteMindestmass
                     TextHalbe(oTextBoxes, lX, lY, Toleranz, ClsTable.BreiteAbmass, ClsTable.HAlignAbmass)
                     lX = XPos - ClsTable.BreiteHoechstmass - ClsTable.BreiteMindestmass
-                    TextNormal(oTextBoxes, lX, lY, OAbm, ClsTable.BreiteHoechstmass, ClsTable.HAlignHoechstmass)
+                    TextNormal(oTextBoxes, lX, lY, Hoechstmass, ClsTable.BreiteHoechstmass, ClsTable.HAlignHoechstmass)
                     lX = XPos - ClsTable.BreiteMindestmass
-                    TextNormal(oTextBoxes, lX, lY, UAbm, ClsTable.BreiteMindestmass, ClsTable.HAlignMindestmass)
+                    TextNormal(oTextBoxes, lX, lY, Mindestmass, ClsTable.BreiteMindestmass, ClsTable.HAlignMindestmass)
                 Case 4
                     lX = XPos - ClsTable.BreiteMass - ClsTable.BreiteHoechstmass - ClsTable.BreiteMindestmass
                     TextNormal(oTextBoxes, lX, lY, Passung, ClsTable.BreiteMass, ClsTable.HAlignMass)
                     lX = XPos - ClsTable.BreiteHoechstmass - ClsTable.BreiteMindestmass
-                    TextNormal(oTextBoxes, lX, lY, OAbm, ClsTable.BreiteHoechstmass, ClsTable.HAlignHoechstmass)
+                    TextNormal(oTextBoxes, lX, lY, Hoechstmass, ClsTable.BreiteHoechstmass, ClsTable.HAlignHoechstmass)
                     lX = XPos - ClsTable.BreiteMindestmass
-                    TextNormal(oTextBoxes, lX, lY, UAbm, ClsTable.BreiteMindestmass, ClsTable.HAlignMindestmass)
+                    TextNormal(oTextBoxes, lX, lY, Mindestmass, ClsTable.BreiteMindestmass, ClsTable.HAlignMindestmass)
             End Select
         End If
 
