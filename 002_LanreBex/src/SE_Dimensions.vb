@@ -48,7 +48,6 @@ Module SE_Dimensions
                                      ByRef UpperTolerance As String, ByRef LowerTolerance As String, _
                                      ByRef UpperLimit As String, ByRef LowerLimit As String, ByVal DecValue As Integer, _
                                      ByVal DecTol As Integer, ByVal DecLimit As Integer) As Boolean
-        Dim DimName As String = ""
 
         ' Wrapper that never uses the drawing's display text.
         Return GetDimTolStrings1(SEDim, DimFilter, ConvertMessage, DimValue, False, TolClass, UpperTolerance, _
@@ -79,7 +78,6 @@ Module SE_Dimensions
                                       ByRef UpperTolerance As String, ByRef LowerTolerance As String, _
                                       ByRef UpperLimit As String, ByRef LowerLimit As String, _
                                       ByVal DecValue As Integer, ByVal DecTol As Integer, ByVal DecLimit As Integer) As Boolean
-        Dim DimName As String = ""
         Dim SEDimDisplayData As SolidEdgeFrameworkSupport_VALRETIA.DisplayData = Nothing
         Dim SEDimStyle As SolidEdgeFrameworkSupport_VALRETIA.DimStyle = Nothing
         Dim sPrefix As String = ""
@@ -91,8 +89,8 @@ Module SE_Dimensions
         LowerTolerance = ""
         UpperLimit = ""
         LowerLimit = ""
-        Dim UppLim As Double
-        Dim LowLim As Double
+        Dim UpperDeviation As Double
+        Dim LowerDeviation As Double
         Dim AngleDim As Boolean = False
         Dim DimHasTolerance As Boolean = True
         Dim NomVal As Double, UpTol As Double, LowTol As Double
@@ -237,12 +235,12 @@ Module SE_Dimensions
                          SEDim.DisplayType = SolidEdgeFrameworkSupport_VALRETIA.DimDispTypeConstants.igDimDispLinear Or _
                          SEDim.DisplayType = SolidEdgeFrameworkSupport_VALRETIA.DimDispTypeConstants.igDimDispPrimaryDiscrete2) Then
 
-                        DimHasTolerance = GetDimAngularTolerances(SEDim, NomVal, UppLim, LowLim)
+                        DimHasTolerance = GetDimAngularTolerances(SEDim, NomVal, UpperDeviation, LowerDeviation)
                     Else
                         Return False
                     End If
                 Else
-                    DimHasTolerance = GetDimTolerances(SEDim, ClassReadMode, NomVal, TolClass, UppLim, LowLim)
+                    DimHasTolerance = GetDimTolerances(SEDim, ClassReadMode, NomVal, TolClass, UpperDeviation, LowerDeviation)
                 End If
 
             Case DimFilterSelection.OnlyClasses
@@ -256,7 +254,7 @@ Module SE_Dimensions
                 If SEDim.UseStandardLimitAndFitTolerance = True Or SEDim.DisplayType = SolidEdgeFrameworkSupport_VALRETIA.DimDispTypeConstants.igDimDispClassfit _
                     Or SEDim.DisplayType = SolidEdgeFrameworkSupport_VALRETIA.DimDispTypeConstants.igDimDispClasfitAndTolerance Then
 
-                    DimHasTolerance = GetDimTolerances(SEDim, ClassReadMode, NomVal, TolClass, UppLim, LowLim)
+                    DimHasTolerance = GetDimTolerances(SEDim, ClassReadMode, NomVal, TolClass, UpperDeviation, LowerDeviation)
                 Else
                     Return False
                 End If
@@ -269,9 +267,9 @@ Module SE_Dimensions
                     Return False
                 Else
                     If AngleDim = True Then
-                        DimHasTolerance = GetDimAngularTolerances(SEDim, NomVal, UppLim, LowLim)
+                        DimHasTolerance = GetDimAngularTolerances(SEDim, NomVal, UpperDeviation, LowerDeviation)
                     Else
-                        DimHasTolerance = GetDimTolerances(SEDim, ClassReadMode, NomVal, TolClass, UppLim, LowLim)
+                        DimHasTolerance = GetDimTolerances(SEDim, ClassReadMode, NomVal, TolClass, UpperDeviation, LowerDeviation)
                     End If
                 End If
 
@@ -292,33 +290,31 @@ Module SE_Dimensions
         If DimHasTolerance = True Then
 
             '   TolClass is set by value in GetDimTolerances sub-rutine
-            If UppLim > 0 Then
-                UpperTolerance = "+" & FormatValue(UppLim, DecTol)
-            ElseIf UppLim = 0 Then
+            If UpperDeviation > 0 Then
+                UpperTolerance = "+" & FormatValue(UpperDeviation, DecTol)
+            ElseIf UpperDeviation = 0 Then
                 UpperTolerance = "  " & FormatValue(0, DecTol)
             Else
-                UpperTolerance = FormatValue(UppLim, DecTol)
+                UpperTolerance = FormatValue(UpperDeviation, DecTol)
             End If
 
-            If LowLim > 0 Then
-                LowerTolerance = "+" & FormatValue(LowLim, DecTol)
-            ElseIf LowLim = 0 Then
+            If LowerDeviation > 0 Then
+                LowerTolerance = "+" & FormatValue(LowerDeviation, DecTol)
+            ElseIf LowerDeviation = 0 Then
                 LowerTolerance = "  " & FormatValue(0, DecTol)
             Else
-                LowerTolerance = FormatValue(LowLim, DecTol)
+                LowerTolerance = FormatValue(LowerDeviation, DecTol)
             End If
 
             ' The limits add the signed deviations. Nominal 25 with +0.021 and -0.020 gives 25.021
             ' and 24.980 at DecLimit 3.
             If AngleDim = True Then
-                UpperLimit = FormatValue(NomVal + UppLim, DecLimit) & "°"
-                LowerLimit = FormatValue(NomVal + LowLim, DecLimit) & "°"
+                UpperLimit = FormatValue(NomVal + UpperDeviation, DecLimit) & "°"
+                LowerLimit = FormatValue(NomVal + LowerDeviation, DecLimit) & "°"
             Else
-                UpperLimit = FormatValue(NomVal + UppLim, DecLimit)
-                LowerLimit = FormatValue(NomVal + LowLim, DecLimit)
+                UpperLimit = FormatValue(NomVal + UpperDeviation, DecLimit)
+                LowerLimit = FormatValue(NomVal + LowerDeviation, DecLimit)
             End If
-        Else
-            TolClass = TolClass
         End If
 
         ToolBase.ReleaseCOM(MyUOM)
