@@ -110,7 +110,7 @@ Module SE_Tabelle
 
         Dim lTextBoxes As SolidEdgeFrameworkSupport_VALRETIA.TextBoxes
 
-        lTextBoxes = CType(DftSheet.TextBoxes, SolidEdgeFrameworkSupport_VALRETIA.TextBoxes)
+        lTextBoxes = DftSheet.TextBoxes
 
         ' The bar is only reset here; deleting does not advance it.
         ProgrBar.Value = 0
@@ -142,7 +142,7 @@ Module SE_Tabelle
         ' If the sheet's dimensions cannot be read, the count stays 0 and only the header row is
         ' drawn.
         Try
-            lDimensions = CType(DftSheet.Dimensions, SolidEdgeFrameworkSupport_VALRETIA.Dimensions)
+            lDimensions = DftSheet.Dimensions
             lDimCount = lDimensions.Count
         Catch ex As Exception
             lDimCount = 0
@@ -153,7 +153,7 @@ Module SE_Tabelle
         Dim lDimCounter As Integer
         Dim lDimension As SolidEdgeFrameworkSupport_VALRETIA.Dimension
 
-        lTextBoxes = CType(DftSheet.TextBoxes, SolidEdgeFrameworkSupport_VALRETIA.TextBoxes)
+        lTextBoxes = DftSheet.TextBoxes
         lSheetSetup = DftSheet.SheetSetup
 
         ' The list is kept between runs and emptied here, so each run lists only the current

@@ -81,7 +81,7 @@ Public Class frmMain
 
             ' The value comes back through o and is kept as text. UpdateSheet hands it to
             ' SE_Dimensions.SE_ClassesFile before each redraw.
-            m_SEAppl.GetGlobalParameter(CType(99, SolidEdgeFramework_VALRETIA.ApplicationGlobalConstants), o)
+            m_SEAppl.GetGlobalParameter(SolidEdgeFramework_VALRETIA.ApplicationGlobalConstants.seApplicationGlobalClassFitsFile, o)
             ClassFitFile = CStr(o)
 
             ' The distance unit in force is saved first and then replaced by 17. Every
@@ -1270,10 +1270,9 @@ Public Class frmMain
             'Einstellungswerte umschieben
             SE_Dimensions.SE_ClassesFile = ClassFitFile
 
-            ' The classes file read at load is set just above, before drawing. A local copy of the
-            ' filter is passed, so nothing done to the parameter reaches ClsTable.Filter.
-            Dim Filter_copy As SE_Dimensions.DimFilterSelection = ClsTable.Filter
-            SE_Tabelle.PasTab_Zeichnen(Filter_copy, DftDoc, DftSheet, ProgressBar1, MainNLS)
+            ' The classes file read at load is set just above, before drawing. The filter is
+            ' passed by value, so nothing done to the parameter reaches ClsTable.Filter.
+            SE_Tabelle.PasTab_Zeichnen(ClsTable.Filter, DftDoc, DftSheet, ProgressBar1, MainNLS)
         End If
         m_SEAppl.ScreenUpdating = True
         ToolBar1.Enabled = True
@@ -1327,9 +1326,7 @@ Public Class frmMain
     ''' </summary>
     Private Function ParseLength(ByRef UOM As SolidEdgeFramework_VALRETIA.UnitsOfMeasure, ByVal Text As String) As Double
         Try
-            Dim Tmp As Double = 0
-            Tmp = CDbl(UOM.ParseUnit(SolidEdgeConstants_VALRETIA.UnitTypeConstants.igDistanceUnit, Text))
-            Return Tmp
+            Return CDbl(UOM.ParseUnit(SolidEdgeConstants_VALRETIA.UnitTypeConstants.igDistanceUnit, Text))
         Catch ex As Exception
             Return -1
         End Try
