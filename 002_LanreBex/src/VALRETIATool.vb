@@ -241,9 +241,9 @@ Public Class VALRETIATool
     Public Function GetUpdatedUICommand(ByVal i As Short) As Integer Implements IPBUTool.GetUpdatedUICommand
 
         If Not m_MyCommand Is Nothing Then
-            ' While WindowState is 1 the floating form is hidden, otherwise it is brought forward.
-            ' The result is 1 for every i.
-            If m_SEApplication.WindowState = 1 Then
+            ' While the host is minimized the floating form is hidden, otherwise it is brought
+            ' forward. The result is 1 for every i.
+            If m_SEApplication.WindowState = SolidEdgeFramework_VALRETIA.SeWindowState.igWindowMinimized Then
                 m_MyCommand.FormToTop(True)
             Else
                 m_MyCommand.FormToTop(False)

@@ -337,9 +337,9 @@ Public Class frmMain
     End Sub
 
     Private Sub TextBoxT1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxT1.KeyDown
-        ' 13 is Enter and 9 is Tab. Focus moves to the other box of the pair EPunktAn enables, and
-        ' leaving this box runs its check.
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxT2.Focus()
+        ' Focus moves to the other box of the pair EPunktAn enables, and leaving this box runs its
+        ' check.
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT2.Focus()
 
     End Sub
 
@@ -348,7 +348,7 @@ Public Class frmMain
     End Sub
 
     Private Sub TextBoxT2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxT2.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxT1.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT1.Focus()
     End Sub
 
     Private Sub TextBoxT3_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT3.Leave
@@ -356,7 +356,7 @@ Public Class frmMain
     End Sub
 
     Private Sub TextBoxT3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxT3.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxT4.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT4.Focus()
     End Sub
 
     Private Sub TextBoxT4_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT4.Leave
@@ -364,7 +364,7 @@ Public Class frmMain
     End Sub
 
     Private Sub TextBoxT4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxT4.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxT3.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT3.Focus()
     End Sub
 
     Private Sub TextBoxT5_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT5.Leave
@@ -372,7 +372,7 @@ Public Class frmMain
     End Sub
 
     Private Sub TextBoxT5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxT5.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxT6.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT6.Focus()
     End Sub
 
     Private Sub TextBoxT6_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT6.Leave
@@ -380,7 +380,7 @@ Public Class frmMain
     End Sub
 
     Private Sub TextBoxT6_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxT6.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxT5.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT5.Focus()
     End Sub
 
     Private Sub TextBoxT7_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT7.Leave
@@ -388,7 +388,7 @@ Public Class frmMain
     End Sub
 
     Private Sub TextBoxT7_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxT7.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxT8.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT8.Focus()
     End Sub
 
     Private Sub TextBoxT8_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT8.Leave
@@ -396,7 +396,7 @@ Public Class frmMain
     End Sub
 
     Private Sub TextBoxT8_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxT8.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxT7.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT7.Focus()
     End Sub
 
     Private Sub TextBoxTextHeight_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxTextHeight.Leave
@@ -405,7 +405,7 @@ Public Class frmMain
 
     Private Sub TextBoxTextHeight_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxTextHeight.KeyDown
         ' Enter or Tab cycles the Format tab: font, text height, line width, then back to font.
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then cboLineWidth.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then cboLineWidth.Focus()
     End Sub
 
     Private Sub TextBoxColumn1_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxColumn1.Leave
@@ -413,7 +413,7 @@ Public Class frmMain
     End Sub
 
     Private Sub TextBoxColumn1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxColumn1.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxColumn2.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxColumn2.Focus()
     End Sub
 
     Private Sub TextBoxColumn2_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxColumn2.Leave
@@ -421,7 +421,7 @@ Public Class frmMain
     End Sub
 
     Private Sub TextBoxColumn2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxColumn2.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxColumn3.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxColumn3.Focus()
     End Sub
 
     Private Sub TextBoxColumn3_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxColumn3.Leave
@@ -429,7 +429,7 @@ Public Class frmMain
     End Sub
 
     Private Sub TextBoxColumn3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxColumn3.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxColumn4.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxColumn4.Focus()
     End Sub
 
     Private Sub TextBoxColumn4_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxColumn4.Leave
@@ -437,7 +437,7 @@ Public Class frmMain
     End Sub
 
     Private Sub TextBoxColumn4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxColumn4.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxColumn5.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxColumn5.Focus()
     End Sub
 
     Private Sub TextBoxColumn5_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxColumn5.Leave
@@ -446,7 +446,7 @@ Public Class frmMain
 
     Private Sub TextBoxColumn5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxColumn5.KeyDown
         ' The column width boxes cycle from 5 back to 1.
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxColumn1.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxColumn1.Focus()
     End Sub
 
     Private Sub ComboBox1_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboFont.SelectedValueChanged
@@ -457,7 +457,7 @@ Public Class frmMain
     End Sub
 
     Private Sub ComboBox1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboFont.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxTextHeight.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxTextHeight.Focus()
     End Sub
 
     Private Sub ComboBox3_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboLineWidth.SelectedValueChanged
@@ -478,7 +478,7 @@ Public Class frmMain
     End Sub
 
     Private Sub ComboBox3_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboLineWidth.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then cboFont.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then cboFont.Focus()
     End Sub
 
     Private Sub CboAlign1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CboAlign1.SelectedIndexChanged
