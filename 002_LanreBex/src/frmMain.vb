@@ -330,7 +330,7 @@ Public Class frmMain
         ClsTable.UseSEValueDisplay = ChkUseSEDispValue.Checked
     End Sub
 
-    Private Sub TextBoxT1_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT1.Leave
+    Private Sub TextBoxT1_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT1.Leave
         ' Assigning Text in the check clears Modified, so leaving an untouched box does not parse
         ' it again.
         If TextBoxT1.Modified Then CheckTextBoxT1()
@@ -343,7 +343,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub TextBoxT2_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT2.Leave
+    Private Sub TextBoxT2_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT2.Leave
         If TextBoxT2.Modified Then CheckTextBoxT2()
     End Sub
 
@@ -351,7 +351,7 @@ Public Class frmMain
         If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT1.Focus()
     End Sub
 
-    Private Sub TextBoxT3_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT3.Leave
+    Private Sub TextBoxT3_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT3.Leave
         If TextBoxT3.Modified Then CheckTextBoxT3()
     End Sub
 
@@ -359,7 +359,7 @@ Public Class frmMain
         If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT4.Focus()
     End Sub
 
-    Private Sub TextBoxT4_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT4.Leave
+    Private Sub TextBoxT4_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT4.Leave
         If TextBoxT4.Modified Then CheckTextBoxT4()
     End Sub
 
@@ -367,7 +367,7 @@ Public Class frmMain
         If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT3.Focus()
     End Sub
 
-    Private Sub TextBoxT5_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT5.Leave
+    Private Sub TextBoxT5_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT5.Leave
         If TextBoxT5.Modified Then CheckTextBoxT5()
     End Sub
 
@@ -375,7 +375,7 @@ Public Class frmMain
         If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT6.Focus()
     End Sub
 
-    Private Sub TextBoxT6_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT6.Leave
+    Private Sub TextBoxT6_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT6.Leave
         If TextBoxT6.Modified Then CheckTextBoxT6()
     End Sub
 
@@ -383,7 +383,7 @@ Public Class frmMain
         If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT5.Focus()
     End Sub
 
-    Private Sub TextBoxT7_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT7.Leave
+    Private Sub TextBoxT7_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT7.Leave
         If TextBoxT7.Modified Then CheckTextBoxT7()
     End Sub
 
@@ -391,7 +391,7 @@ Public Class frmMain
         If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT8.Focus()
     End Sub
 
-    Private Sub TextBoxT8_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT8.Leave
+    Private Sub TextBoxT8_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT8.Leave
         If TextBoxT8.Modified Then CheckTextBoxT8()
     End Sub
 
@@ -449,18 +449,18 @@ Public Class frmMain
         If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxColumn1.Focus()
     End Sub
 
-    Private Sub ComboBox1_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboFont.SelectedValueChanged
+    Private Sub cboFont_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboFont.SelectedValueChanged
         'Simply recalculate
         ClsTable.Schriftart = CStr(cboFont.SelectedItem)
         ' Minimum column widths are measured with the font, so all five are checked again.
         UpdateAlleFelderBreite()
     End Sub
 
-    Private Sub ComboBox1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboFont.KeyDown
+    Private Sub cboFont_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboFont.KeyDown
         If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxTextHeight.Focus()
     End Sub
 
-    Private Sub ComboBox3_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboLineWidth.SelectedValueChanged
+    Private Sub cboLineWidth_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboLineWidth.SelectedValueChanged
         Dim intLangId As Integer
         'Simply recalculate
         Dim dblValue As Double = ParseLength(oUOM, cboLineWidth.SelectedItem.ToString)
@@ -477,7 +477,7 @@ Public Class frmMain
 
     End Sub
 
-    Private Sub ComboBox3_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboLineWidth.KeyDown
+    Private Sub cboLineWidth_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboLineWidth.KeyDown
         If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then cboFont.Focus()
     End Sub
 
@@ -512,7 +512,7 @@ Public Class frmMain
         ClsTable.RundenToleranz = CboDecimalsTol.SelectedIndex
     End Sub
 
-    Private Sub CboDecimalsLimit_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CboDecimalsUpper.SelectedIndexChanged
+    Private Sub CboDecimalsUpper_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CboDecimalsUpper.SelectedIndexChanged
         ' One rounding setting covers the upper, lower and limit values. The two disabled boxes
         ' only mirror the chosen text.
         ClsTable.RundenGrenze = CboDecimalsUpper.SelectedIndex
@@ -958,15 +958,15 @@ Public Class frmMain
     End Sub
     Private Sub CheckTextBoxColumn1()
         Dim intLangId As Integer
-        Dim dblvalue2 As Double
+        Dim dblColWidth As Double
         Dim dblValue As Double = ParseLength(oUOM, TextBoxColumn1.Text)
 
         ' A width below what the header needs is raised to that minimum. For example, if 10 is
         ' typed and the padded header measures 14, then 14 is stored and shown.
         If dblValue > 0 Then
-            dblvalue2 = CorrectColWidth(oTextboxes, ClsTable.TextHeader1, dblValue)
-            TextBoxColumn1.Text = FormatLength(oUOM, dblvalue2)
-            ClsTable.BreiteMass = dblvalue2
+            dblColWidth = CorrectColWidth(oTextboxes, ClsTable.TextHeader1, dblValue)
+            TextBoxColumn1.Text = FormatLength(oUOM, dblColWidth)
+            ClsTable.BreiteMass = dblColWidth
 
         Else
             MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -976,13 +976,13 @@ Public Class frmMain
     End Sub
     Private Sub CheckTextBoxColumn2()
         Dim intLangId As Integer
-        Dim dblvalue2 As Double
+        Dim dblColWidth As Double
         Dim dblValue As Double = ParseLength(oUOM, TextBoxColumn2.Text)
 
         If dblValue > 0 Then
-            dblvalue2 = CorrectColWidth(oTextboxes, ClsTable.TextHeader2, dblValue)
-            TextBoxColumn2.Text = FormatLength(oUOM, dblvalue2)
-            ClsTable.BreiteAbmass = dblvalue2
+            dblColWidth = CorrectColWidth(oTextboxes, ClsTable.TextHeader2, dblValue)
+            TextBoxColumn2.Text = FormatLength(oUOM, dblColWidth)
+            ClsTable.BreiteAbmass = dblColWidth
         Else
             MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxColumn2.Focus()
@@ -991,13 +991,13 @@ Public Class frmMain
     End Sub
     Private Sub CheckTextBoxColumn3()
         Dim intLangId As Integer
-        Dim dblvalue2 As Double
+        Dim dblColWidth As Double
         Dim dblValue As Double = ParseLength(oUOM, TextBoxColumn3.Text)
 
         If dblValue > 0 Then
-            dblvalue2 = CorrectColWidth(oTextboxes, ClsTable.TextHeader3, dblValue)
-            TextBoxColumn3.Text = FormatLength(oUOM, dblvalue2)
-            ClsTable.BreiteHoechstmass = dblvalue2
+            dblColWidth = CorrectColWidth(oTextboxes, ClsTable.TextHeader3, dblValue)
+            TextBoxColumn3.Text = FormatLength(oUOM, dblColWidth)
+            ClsTable.BreiteHoechstmass = dblColWidth
         Else
             MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxColumn3.Focus()
@@ -1006,13 +1006,13 @@ Public Class frmMain
     End Sub
     Private Sub CheckTextBoxColumn4()
         Dim intLangId As Integer
-        Dim dblvalue2 As Double
+        Dim dblColWidth As Double
         Dim dblValue As Double = ParseLength(oUOM, TextBoxColumn4.Text)
 
         If dblValue > 0 Then
-            dblvalue2 = CorrectColWidth(oTextboxes, ClsTable.TextHeader4, dblValue)
-            TextBoxColumn4.Text = FormatLength(oUOM, dblvalue2)
-            ClsTable.BreiteMindestmass = dblvalue2
+            dblColWidth = CorrectColWidth(oTextboxes, ClsTable.TextHeader4, dblValue)
+            TextBoxColumn4.Text = FormatLength(oUOM, dblColWidth)
+            ClsTable.BreiteMindestmass = dblColWidth
         Else
             MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxColumn4.Focus()
@@ -1021,13 +1021,13 @@ Public Class frmMain
     End Sub
     Private Sub CheckTextBoxColumn5()
         Dim intLangId As Integer
-        Dim dblvalue2 As Double
+        Dim dblColWidth As Double
         Dim dblValue As Double = ParseLength(oUOM, TextBoxColumn5.Text)
 
         If dblValue > 0 Then
-            dblvalue2 = CorrectColWidth(oTextboxes, ClsTable.TextHeader5, dblValue)
-            TextBoxColumn5.Text = FormatLength(oUOM, dblvalue2)
-            ClsTable.BreiteGrenzmass = dblvalue2
+            dblColWidth = CorrectColWidth(oTextboxes, ClsTable.TextHeader5, dblValue)
+            TextBoxColumn5.Text = FormatLength(oUOM, dblColWidth)
+            ClsTable.BreiteGrenzmass = dblColWidth
         Else
             MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxColumn5.Focus()
