@@ -210,14 +210,12 @@ Friend Class NLS
   End Function
 
   Private Function LangFileString(ByVal App As String, ByVal Culture As String) As String
-    Dim sSpecificLangFile As String = App & "_lan_" & Culture & ".txt"
-    Return sSpecificLangFile
+    Return App & "_lan_" & Culture & ".txt"
   End Function
 
   Private Function LangSearchFileString(ByVal App As String, ByVal Culture As String) As String
     ' Matches any region of the same language, e.g. culture "de-AT" searches "App_lan_de-??.txt".
-    Dim sGeneralSearchStr As String = App & "_lan_" & Culture.Substring(0, 2) & "-??" & ".txt"
-    Return sGeneralSearchStr
+    Return App & "_lan_" & Culture.Substring(0, 2) & "-??" & ".txt"
   End Function
 
   Private Function GetLangFilename(ByVal Appl As String, ByVal Culture As String, ByVal Path As String, ByRef ResultCulture As String) As String
@@ -274,13 +272,12 @@ Friend Class NLS
       End If
 
       Dim KeyParts As String() = Split(sData, ")", , vbBinaryCompare)
-      Dim s As String = KeyParts(0)
-      If s = "" Then
+      If KeyParts(0) = "" Then
         Res = "(?)" & sData.Substring(1)
         RC = NLERR_NO_INSERT_VALUE
       Else
         Try
-          Pos = Integer.Parse(s)
+          Pos = Integer.Parse(KeyParts(0))
         Catch ex As Exception
           Pos = -1
         End Try
@@ -308,7 +305,7 @@ Friend Class NLS
   ''' </summary>
   Private Function nLoadLangStrings() As Integer
     Dim sData As String()
-    Dim BLevel As Integer
+    Dim BracketPos As Integer
     Dim CurrentTag As String
     Dim Key As String
     Dim Value As String
@@ -331,11 +328,11 @@ Friend Class NLS
               ' "[name]" sets the prefix for the following keys; without "]" the rest of the line
               ' is the name.
               If sData.Length = 1 And sData(0).StartsWith("[") Then
-                BLevel = sData(0).IndexOf("]")
-                If BLevel <= 0 Then
+                BracketPos = sData(0).IndexOf("]")
+                If BracketPos <= 0 Then
                   CurrentTag = sData(0).Substring(1, sData(0).Length - 1).ToLower
                 Else
-                  CurrentTag = sData(0).Substring(1, BLevel - 1).ToLower
+                  CurrentTag = sData(0).Substring(1, BracketPos - 1).ToLower
                 End If
               ElseIf sData.Length > 1 Then
                 Key = sData(0).ToLower()

@@ -258,7 +258,6 @@ Module ToolBase
     ''' <param name="Startpath">Der Kopfpfad der Anwendung</param>
     ''' <returns>Den vom Kopfpfad aus erreichbaren Language Ordner oder den StartPath</returns>
     Friend Function GetLanguageSource(ByVal Startpath As String) As String
-        Dim strTemp As String = ""
         Dim dirInf As System.IO.DirectoryInfo
         Dim filPath As String
 
@@ -272,16 +271,14 @@ Module ToolBase
         End If
 
         filPath = filPath & "\Languages"
-        strTemp = filPath
 
         dirInf = Nothing
-        Return strTemp
+        Return filPath
     End Function
 
     Friend Function RegistryPath() As String
         ' With the current constants this gives "VALRETIA\SE Tools\Version 105\Tools\ClsTab".
-        Dim lPath As String = "VALRETIA\SE Tools\Version " & MY_SE_VERSION & "\Tools\" & MY_SHORT_NAME
-        Return lPath
+        Return "VALRETIA\SE Tools\Version " & MY_SE_VERSION & "\Tools\" & MY_SHORT_NAME
     End Function
 
     ''Gibt ein COM Objekt frei
