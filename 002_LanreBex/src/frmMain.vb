@@ -58,10 +58,10 @@ Public Class frmMain
 
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim intLangId As Integer
-        Me.Text = MainNLS.GetNLString("Cmd1.CmdText", intLangId)
-        ' If intLangId is positive after the lookup, this fixed title replaces the looked-up one.
-        If intLangId > 0 Then Me.Text = "Passmaßtabelle"
+        Dim intRc As Integer
+        Me.Text = MainNLS.GetNLString("Cmd1.CmdText", intRc)
+        ' If intRc is positive after the lookup, this fixed title replaces the looked-up one.
+        If intRc > 0 Then Me.Text = "Passmaßtabelle"
 
 
         ' Must run first. Everything below is read from ClsTable, including form position, filter,
@@ -121,11 +121,11 @@ Public Class frmMain
 
         If WindowFloat.Checked = True Then
             WindowFloat.Image = ImagesPin.Images(1)
-            WindowFloat.ToolTipText = MainNLS.GetNLString("ToolTips.WindowBind", intLangId)
+            WindowFloat.ToolTipText = MainNLS.GetNLString("ToolTips.WindowBind", intRc)
             WindowFloat.BackColor = Color.White
         Else
             WindowFloat.Image = ImagesPin.Images(0)
-            WindowFloat.ToolTipText = MainNLS.GetNLString("ToolTips.WindowUnBind", intLangId)
+            WindowFloat.ToolTipText = MainNLS.GetNLString("ToolTips.WindowUnBind", intRc)
             WindowFloat.BackColor = Color.White
         End If
         ' The third argument is False here and True in WindowFloat_Click.
@@ -171,14 +171,14 @@ Public Class frmMain
 
     Private Sub WindowFloat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WindowFloat.Click
         ClsTable.FormFloating = WindowFloat.Checked
-        Dim intLangId As Integer
+        Dim intRc As Integer
         If WindowFloat.Checked = True Then
             WindowFloat.Image = ImagesPin.Images(1)
-            WindowFloat.ToolTipText = MainNLS.GetNLString("ToolTips.WindowBind", intLangId)
+            WindowFloat.ToolTipText = MainNLS.GetNLString("ToolTips.WindowBind", intRc)
             WindowFloat.BackColor = Color.White
         Else
             WindowFloat.Image = ImagesPin.Images(0)
-            WindowFloat.ToolTipText = MainNLS.GetNLString("ToolTips.WindowUnBind", intLangId)
+            WindowFloat.ToolTipText = MainNLS.GetNLString("ToolTips.WindowUnBind", intRc)
             WindowFloat.BackColor = Color.White
         End If
         ToolBase.SetFormMode(Me, m_SEAppl, True, ClsTable.FormFloating, ClsTable.FormLeft, ClsTable.FormTop)
@@ -461,7 +461,7 @@ Public Class frmMain
     End Sub
 
     Private Sub cboLineWidth_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboLineWidth.SelectedValueChanged
-        Dim intLangId As Integer
+        Dim intRc As Integer
         'Simply recalculate
         Dim dblValue As Double = ParseLength(oUOM, cboLineWidth.SelectedItem.ToString)
 
@@ -471,7 +471,7 @@ Public Class frmMain
             cboLineWidth.Text = FormatLength(oUOM, dblValue)
             ClsTable.Linienbreite = dblValue
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             cboLineWidth.Focus()
         End If
 
@@ -523,14 +523,14 @@ Public Class frmMain
 
 
     Private Sub InitializeForm()
-        Dim intLangId As Integer
+        Dim intRc As Integer
 
         'Tabellen Überschriften
-        ClsTable.TextHeader1 = MainNLS.GetNLString("Table.Header1", intLangId)
-        ClsTable.TextHeader2 = MainNLS.GetNLString("Table.Header2", intLangId)
-        ClsTable.TextHeader3 = MainNLS.GetNLString("Table.Header3", intLangId)
-        ClsTable.TextHeader4 = MainNLS.GetNLString("Table.Header4", intLangId)
-        ClsTable.TextHeader5 = MainNLS.GetNLString("Table.Header5", intLangId)
+        ClsTable.TextHeader1 = MainNLS.GetNLString("Table.Header1", intRc)
+        ClsTable.TextHeader2 = MainNLS.GetNLString("Table.Header2", intRc)
+        ClsTable.TextHeader3 = MainNLS.GetNLString("Table.Header3", intRc)
+        ClsTable.TextHeader4 = MainNLS.GetNLString("Table.Header4", intRc)
+        ClsTable.TextHeader5 = MainNLS.GetNLString("Table.Header5", intRc)
 
         'Filter
         ToolBarButton3.Pushed = False
@@ -545,14 +545,14 @@ Public Class frmMain
                 ToolBarButton5.Pushed = True
         End Select
 
-        LblCol1.Text = MainNLS.GetNLString("FormMainTab3.ColClass", intLangId)
-        LblCol2.Text = MainNLS.GetNLString("FormMainTab3.ColTolerance", intLangId)
-        LblCol3.Text = MainNLS.GetNLString("FormMainTab3.ColMax", intLangId)
-        LblCol4.Text = MainNLS.GetNLString("FormMainTab3.ColMin", intLangId)
-        LblCol5.Text = MainNLS.GetNLString("FormMainTab3.ColLimits", intLangId)
-        LblWidth.Text = MainNLS.GetNLString("FormMainTab3.ColWidth", intLangId)
-        LblAlign.Text = MainNLS.GetNLString("FormMainTab3.ColAlign", intLangId)
-        lblDecimals.Text = MainNLS.GetNLString("FormMainTab3.ColDecimals", intLangId)
+        LblCol1.Text = MainNLS.GetNLString("FormMainTab3.ColClass", intRc)
+        LblCol2.Text = MainNLS.GetNLString("FormMainTab3.ColTolerance", intRc)
+        LblCol3.Text = MainNLS.GetNLString("FormMainTab3.ColMax", intRc)
+        LblCol4.Text = MainNLS.GetNLString("FormMainTab3.ColMin", intRc)
+        LblCol5.Text = MainNLS.GetNLString("FormMainTab3.ColLimits", intRc)
+        LblWidth.Text = MainNLS.GetNLString("FormMainTab3.ColWidth", intRc)
+        LblAlign.Text = MainNLS.GetNLString("FormMainTab3.ColAlign", intRc)
+        lblDecimals.Text = MainNLS.GetNLString("FormMainTab3.ColDecimals", intRc)
 
 
         'Form
@@ -571,27 +571,27 @@ Public Class frmMain
 
         End Select
 
-        ToolBarButton1.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn1TT", intLangId)
-        ToolBarButton3.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn2TT", intLangId)
-        ToolBarButton4.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn3TT", intLangId)
-        ToolBarButton5.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn4TT", intLangId)
-        ToolBarButton8.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn5TT", intLangId)
-        ToolBarButton7.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn6TT", intLangId)
-        MenuItem3.Text = MainNLS.GetNLString("FormMain.ToolBarDD1", intLangId)
-        MenuItem4.Text = MainNLS.GetNLString("FormMain.ToolBarDD2", intLangId)
-        MenuItem5.Text = MainNLS.GetNLString("FormMain.ToolBarDD3", intLangId)
-        MenuItem6.Text = MainNLS.GetNLString("FormMain.ToolBarDD4", intLangId)
-        MenuItem7.Text = MainNLS.GetNLString("FormMain.ToolBarDD5", intLangId)
+        ToolBarButton1.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn1TT", intRc)
+        ToolBarButton3.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn2TT", intRc)
+        ToolBarButton4.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn3TT", intRc)
+        ToolBarButton5.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn4TT", intRc)
+        ToolBarButton8.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn5TT", intRc)
+        ToolBarButton7.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn6TT", intRc)
+        MenuItem3.Text = MainNLS.GetNLString("FormMain.ToolBarDD1", intRc)
+        MenuItem4.Text = MainNLS.GetNLString("FormMain.ToolBarDD2", intRc)
+        MenuItem5.Text = MainNLS.GetNLString("FormMain.ToolBarDD3", intRc)
+        MenuItem6.Text = MainNLS.GetNLString("FormMain.ToolBarDD4", intRc)
+        MenuItem7.Text = MainNLS.GetNLString("FormMain.ToolBarDD5", intRc)
 
         'Labels
         UpdateFormPictures()
 
         'Insert point
-        TabControl1.TabPages(0).Text = MainNLS.GetNLString("FormMainTab1.TabText", intLangId)
-        RadioButton1.Text = MainNLS.GetNLString("FormMainTab1.CheckInsertPoint", intLangId)
-        RadioButton2.Text = MainNLS.GetNLString("FormMainTab1.CheckInsertPoint", intLangId)
-        RadioButton3.Text = MainNLS.GetNLString("FormMainTab1.CheckInsertPoint", intLangId)
-        RadioButton4.Text = MainNLS.GetNLString("FormMainTab1.CheckInsertPoint", intLangId)
+        TabControl1.TabPages(0).Text = MainNLS.GetNLString("FormMainTab1.TabText", intRc)
+        RadioButton1.Text = MainNLS.GetNLString("FormMainTab1.CheckInsertPoint", intRc)
+        RadioButton2.Text = MainNLS.GetNLString("FormMainTab1.CheckInsertPoint", intRc)
+        RadioButton3.Text = MainNLS.GetNLString("FormMainTab1.CheckInsertPoint", intRc)
+        RadioButton4.Text = MainNLS.GetNLString("FormMainTab1.CheckInsertPoint", intRc)
 
         ' Setting Checked raises CheckedChanged, which also stores the corner and calls EPunktAn,
         ' so each case runs EPunktAn twice.
@@ -617,11 +617,11 @@ Public Class frmMain
         End Select
 
         'Format
-        TabControl1.TabPages(1).Text = MainNLS.GetNLString("FormMainTab2.TabText", intLangId)
-        Label2.Text = MainNLS.GetNLString("FormMainTab2.Font", intLangId)
-        Label3.Text = MainNLS.GetNLString("FormMainTab2.FontHeight", intLangId)
-        Label6.Text = MainNLS.GetNLString("FormMainTab2.LineWidth", intLangId)
-        GroupBox1.Text = MainNLS.GetNLString("FormMainTab2.GroupTable", intLangId)
+        TabControl1.TabPages(1).Text = MainNLS.GetNLString("FormMainTab2.TabText", intRc)
+        Label2.Text = MainNLS.GetNLString("FormMainTab2.Font", intRc)
+        Label3.Text = MainNLS.GetNLString("FormMainTab2.FontHeight", intRc)
+        Label6.Text = MainNLS.GetNLString("FormMainTab2.LineWidth", intRc)
+        GroupBox1.Text = MainNLS.GetNLString("FormMainTab2.GroupTable", intRc)
 
         'Text boxes
         cboFont.Text = ClsTable.Schriftart
@@ -638,18 +638,18 @@ Public Class frmMain
         Linienbreite()
 
         'Spaltenbreite
-        TabControl1.TabPages(2).Text = MainNLS.GetNLString("FormMainTab3.TabText", intLangId)
-        LblCol1.Text = MainNLS.GetNLString("FormMainTab3.ColClass", intLangId)
-        LblCol2.Text = MainNLS.GetNLString("FormMainTab3.ColTolerance", intLangId)
-        LblCol3.Text = MainNLS.GetNLString("FormMainTab3.ColMax", intLangId)
-        LblCol4.Text = MainNLS.GetNLString("FormMainTab3.ColMin", intLangId)
-        LblCol5.Text = MainNLS.GetNLString("FormMainTab3.ColLimits", intLangId)
-        LblWidth.Text = MainNLS.GetNLString("FormMainTab3.ColWidth", intLangId)
-        LblAlign.Text = MainNLS.GetNLString("FormMainTab3.ColAlign", intLangId)
-        lblDecimals.Text = MainNLS.GetNLString("FormMainTab3.ColDecimals", intLangId)
+        TabControl1.TabPages(2).Text = MainNLS.GetNLString("FormMainTab3.TabText", intRc)
+        LblCol1.Text = MainNLS.GetNLString("FormMainTab3.ColClass", intRc)
+        LblCol2.Text = MainNLS.GetNLString("FormMainTab3.ColTolerance", intRc)
+        LblCol3.Text = MainNLS.GetNLString("FormMainTab3.ColMax", intRc)
+        LblCol4.Text = MainNLS.GetNLString("FormMainTab3.ColMin", intRc)
+        LblCol5.Text = MainNLS.GetNLString("FormMainTab3.ColLimits", intRc)
+        LblWidth.Text = MainNLS.GetNLString("FormMainTab3.ColWidth", intRc)
+        LblAlign.Text = MainNLS.GetNLString("FormMainTab3.ColAlign", intRc)
+        lblDecimals.Text = MainNLS.GetNLString("FormMainTab3.ColDecimals", intRc)
 
         'wert anzeigen
-        ChkUseSEDispValue.Text = MainNLS.GetNLString("FormMainTab3.UseSEDisplayValue", intLangId)
+        ChkUseSEDispValue.Text = MainNLS.GetNLString("FormMainTab3.UseSEDisplayValue", intRc)
         ChkUseSEDispValue.Checked = ClsTable.UseSEValueDisplay
 
         ' ausrichten
@@ -657,9 +657,9 @@ Public Class frmMain
         ' Entries sit in index order left, center, right, whatever order they are assigned in.
         ' AddRange adds the strings to each combo, so one array feeds all five. A stored alignment
         ' outside -1 to 2 throws when assigned as SelectedIndex.
-        s(0) = MainNLS.GetNLString("FormMainTab3.ColAlignLeft", intLangId)
-        s(2) = MainNLS.GetNLString("FormMainTab3.ColAlignRight", intLangId)
-        s(1) = MainNLS.GetNLString("FormMainTab3.ColAlignCenter", intLangId)
+        s(0) = MainNLS.GetNLString("FormMainTab3.ColAlignLeft", intRc)
+        s(2) = MainNLS.GetNLString("FormMainTab3.ColAlignRight", intRc)
+        s(1) = MainNLS.GetNLString("FormMainTab3.ColAlignCenter", intRc)
         CboAlign1.Items.AddRange(s)
         CboAlign1.SelectedIndex = ClsTable.HAlignMass
         CboAlign2.Items.AddRange(s)
@@ -692,8 +692,8 @@ Public Class frmMain
 
 
         'Button
-        ButtonOK.Text = MainNLS.GetNLString("FormMain.ButtonOK", intLangId)
-        ButtonAbort.Text = MainNLS.GetNLString("FormMain.ButtonAbort", intLangId)
+        ButtonOK.Text = MainNLS.GetNLString("FormMain.ButtonOK", intRc)
+        ButtonAbort.Text = MainNLS.GetNLString("FormMain.ButtonAbort", intRc)
 
 
         'Set Textboxes
@@ -759,7 +759,7 @@ Public Class frmMain
         Dim DraftSheetSetup As SheetSetup
 
         Dim strLabel As String = ""
-        Dim intLangId As Integer
+        Dim intRc As Integer
         DraftSheetSetup = DraftSheet.SheetSetup
 
         Try
@@ -768,10 +768,10 @@ Public Class frmMain
         Catch ex As Exception
         End Try
 
-        strLabel = strLabel & MainNLS.GetNLString("FormMainTab1.Dimensions", intLangId)
+        strLabel = strLabel & MainNLS.GetNLString("FormMainTab1.Dimensions", intRc)
 
-        strLabel = strLabel & Chr(10) & MainNLS.GetNLString("FormMainTab1.SheetHeight", intLangId, FormatLength(oUOM, DraftSheetSetup.SheetHeight))
-        strLabel = strLabel & Chr(10) & MainNLS.GetNLString("FormMainTab1.SheetWidth", intLangId, FormatLength(oUOM, DraftSheetSetup.SheetWidth))
+        strLabel = strLabel & Chr(10) & MainNLS.GetNLString("FormMainTab1.SheetHeight", intRc, FormatLength(oUOM, DraftSheetSetup.SheetHeight))
+        strLabel = strLabel & Chr(10) & MainNLS.GetNLString("FormMainTab1.SheetWidth", intRc, FormatLength(oUOM, DraftSheetSetup.SheetWidth))
 
         Label1.Text = strLabel
         ToolBase.ReleaseCOM(DraftSheetSetup)
@@ -841,7 +841,7 @@ Public Class frmMain
         End Select
     End Sub
     Private Sub CheckTextBoxT1()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblValue As Double = ParseLength(oUOM, TextBoxT1.Text)
 
 
@@ -851,96 +851,96 @@ Public Class frmMain
             TextBoxT1.Text = FormatLength(oUOM, dblValue)
             ClsTable.T1 = dblValue
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxT1.Focus()
         End If
     End Sub
     Private Sub CheckTextBoxT2()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblValue As Double = ParseLength(oUOM, TextBoxT2.Text)
 
         If dblValue >= 0 Then
             TextBoxT2.Text = FormatLength(oUOM, dblValue)
             ClsTable.T2 = dblValue
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxT2.Focus()
         End If
     End Sub
     Private Sub CheckTextBoxT3()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblValue As Double = ParseLength(oUOM, TextBoxT3.Text)
 
         If dblValue >= 0 Then
             TextBoxT3.Text = FormatLength(oUOM, dblValue)
             ClsTable.T3 = dblValue
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxT3.Focus()
         End If
     End Sub
     Private Sub CheckTextBoxT4()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblValue As Double = ParseLength(oUOM, TextBoxT4.Text)
 
         If dblValue >= 0 Then
             TextBoxT4.Text = FormatLength(oUOM, dblValue)
             ClsTable.T4 = dblValue
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxT4.Focus()
         End If
     End Sub
     Private Sub CheckTextBoxT5()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblValue As Double = ParseLength(oUOM, TextBoxT5.Text)
 
         If dblValue >= 0 Then
             TextBoxT5.Text = FormatLength(oUOM, dblValue)
             ClsTable.T5 = dblValue
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxT5.Focus()
         End If
     End Sub
     Private Sub CheckTextBoxT6()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblValue As Double = ParseLength(oUOM, TextBoxT6.Text)
 
         If dblValue >= 0 Then
             TextBoxT6.Text = FormatLength(oUOM, dblValue)
             ClsTable.T6 = dblValue
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxT6.Focus()
         End If
     End Sub
     Private Sub CheckTextBoxT7()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblValue As Double = ParseLength(oUOM, TextBoxT7.Text)
 
         If dblValue >= 0 Then
             TextBoxT7.Text = FormatLength(oUOM, dblValue)
             ClsTable.T7 = dblValue
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxT7.Focus()
         End If
     End Sub
     Private Sub CheckTextBoxT8()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblValue As Double = ParseLength(oUOM, TextBoxT8.Text)
 
         If dblValue >= 0 Then
             TextBoxT8.Text = FormatLength(oUOM, dblValue)
             ClsTable.T8 = dblValue
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxT8.Focus()
         End If
     End Sub
     Private Sub CheckTextBoxTextHeight()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblValue As Double = ParseLength(oUOM, TextBoxTextHeight.Text)
 
         ' Text height must be positive. Schriftgrad is stored before CorrectRowHeight, which
@@ -952,12 +952,12 @@ Public Class frmMain
             ClsTable.ZeilenHöhe = CorrectRowHeight(oTextboxes)
             UpdateAlleFelderBreite()
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxTextHeight.Focus()
         End If
     End Sub
     Private Sub CheckTextBoxColumn1()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblColWidth As Double
         Dim dblValue As Double = ParseLength(oUOM, TextBoxColumn1.Text)
 
@@ -969,13 +969,13 @@ Public Class frmMain
             ClsTable.BreiteMass = dblColWidth
 
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxColumn1.Focus()
         End If
 
     End Sub
     Private Sub CheckTextBoxColumn2()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblColWidth As Double
         Dim dblValue As Double = ParseLength(oUOM, TextBoxColumn2.Text)
 
@@ -984,13 +984,13 @@ Public Class frmMain
             TextBoxColumn2.Text = FormatLength(oUOM, dblColWidth)
             ClsTable.BreiteAbmass = dblColWidth
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxColumn2.Focus()
         End If
 
     End Sub
     Private Sub CheckTextBoxColumn3()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblColWidth As Double
         Dim dblValue As Double = ParseLength(oUOM, TextBoxColumn3.Text)
 
@@ -999,13 +999,13 @@ Public Class frmMain
             TextBoxColumn3.Text = FormatLength(oUOM, dblColWidth)
             ClsTable.BreiteHoechstmass = dblColWidth
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxColumn3.Focus()
         End If
 
     End Sub
     Private Sub CheckTextBoxColumn4()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblColWidth As Double
         Dim dblValue As Double = ParseLength(oUOM, TextBoxColumn4.Text)
 
@@ -1014,13 +1014,13 @@ Public Class frmMain
             TextBoxColumn4.Text = FormatLength(oUOM, dblColWidth)
             ClsTable.BreiteMindestmass = dblColWidth
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxColumn4.Focus()
         End If
 
     End Sub
     Private Sub CheckTextBoxColumn5()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblColWidth As Double
         Dim dblValue As Double = ParseLength(oUOM, TextBoxColumn5.Text)
 
@@ -1029,7 +1029,7 @@ Public Class frmMain
             TextBoxColumn5.Text = FormatLength(oUOM, dblColWidth)
             ClsTable.BreiteGrenzmass = dblColWidth
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxColumn5.Focus()
         End If
 
