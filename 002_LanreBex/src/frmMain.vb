@@ -58,10 +58,10 @@ Public Class frmMain
 
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim intLangId As Integer
-        Me.Text = MainNLS.GetNLString("Cmd1.CmdText", intLangId)
-        ' If intLangId is positive after the lookup, this fixed title replaces the looked-up one.
-        If intLangId > 0 Then Me.Text = "Passmaßtabelle"
+        Dim intRc As Integer
+        Me.Text = MainNLS.GetNLString("Cmd1.CmdText", intRc)
+        ' If intRc is positive after the lookup, this fixed title replaces the looked-up one.
+        If intRc > 0 Then Me.Text = "Passmaßtabelle"
 
 
         ' Must run first. Everything below is read from ClsTable, including form position, filter,
@@ -81,7 +81,7 @@ Public Class frmMain
 
             ' The value comes back through o and is kept as text. UpdateSheet hands it to
             ' SE_Dimensions.SE_ClassesFile before each redraw.
-            m_SEAppl.GetGlobalParameter(CType(99, SolidEdgeFramework_VALRETIA.ApplicationGlobalConstants), o)
+            m_SEAppl.GetGlobalParameter(SolidEdgeFramework_VALRETIA.ApplicationGlobalConstants.seApplicationGlobalClassFitsFile, o)
             ClassFitFile = CStr(o)
 
             ' The distance unit in force is saved first and then replaced by 17. Every
@@ -121,11 +121,11 @@ Public Class frmMain
 
         If WindowFloat.Checked = True Then
             WindowFloat.Image = ImagesPin.Images(1)
-            WindowFloat.ToolTipText = MainNLS.GetNLString("ToolTips.WindowBind", intLangId)
+            WindowFloat.ToolTipText = MainNLS.GetNLString("ToolTips.WindowBind", intRc)
             WindowFloat.BackColor = Color.White
         Else
             WindowFloat.Image = ImagesPin.Images(0)
-            WindowFloat.ToolTipText = MainNLS.GetNLString("ToolTips.WindowUnBind", intLangId)
+            WindowFloat.ToolTipText = MainNLS.GetNLString("ToolTips.WindowUnBind", intRc)
             WindowFloat.BackColor = Color.White
         End If
         ' The third argument is False here and True in WindowFloat_Click.
@@ -171,14 +171,14 @@ Public Class frmMain
 
     Private Sub WindowFloat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WindowFloat.Click
         ClsTable.FormFloating = WindowFloat.Checked
-        Dim intLangId As Integer
+        Dim intRc As Integer
         If WindowFloat.Checked = True Then
             WindowFloat.Image = ImagesPin.Images(1)
-            WindowFloat.ToolTipText = MainNLS.GetNLString("ToolTips.WindowBind", intLangId)
+            WindowFloat.ToolTipText = MainNLS.GetNLString("ToolTips.WindowBind", intRc)
             WindowFloat.BackColor = Color.White
         Else
             WindowFloat.Image = ImagesPin.Images(0)
-            WindowFloat.ToolTipText = MainNLS.GetNLString("ToolTips.WindowUnBind", intLangId)
+            WindowFloat.ToolTipText = MainNLS.GetNLString("ToolTips.WindowUnBind", intRc)
             WindowFloat.BackColor = Color.White
         End If
         ToolBase.SetFormMode(Me, m_SEAppl, True, ClsTable.FormFloating, ClsTable.FormLeft, ClsTable.FormTop)
@@ -330,73 +330,73 @@ Public Class frmMain
         ClsTable.UseSEValueDisplay = ChkUseSEDispValue.Checked
     End Sub
 
-    Private Sub TextBoxT1_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT1.Leave
+    Private Sub TextBoxT1_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT1.Leave
         ' Assigning Text in the check clears Modified, so leaving an untouched box does not parse
         ' it again.
         If TextBoxT1.Modified Then CheckTextBoxT1()
     End Sub
 
     Private Sub TextBoxT1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxT1.KeyDown
-        ' 13 is Enter and 9 is Tab. Focus moves to the other box of the pair EPunktAn enables, and
-        ' leaving this box runs its check.
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxT2.Focus()
+        ' Focus moves to the other box of the pair EPunktAn enables, and leaving this box runs its
+        ' check.
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT2.Focus()
 
     End Sub
 
-    Private Sub TextBoxT2_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT2.Leave
+    Private Sub TextBoxT2_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT2.Leave
         If TextBoxT2.Modified Then CheckTextBoxT2()
     End Sub
 
     Private Sub TextBoxT2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxT2.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxT1.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT1.Focus()
     End Sub
 
-    Private Sub TextBoxT3_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT3.Leave
+    Private Sub TextBoxT3_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT3.Leave
         If TextBoxT3.Modified Then CheckTextBoxT3()
     End Sub
 
     Private Sub TextBoxT3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxT3.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxT4.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT4.Focus()
     End Sub
 
-    Private Sub TextBoxT4_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT4.Leave
+    Private Sub TextBoxT4_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT4.Leave
         If TextBoxT4.Modified Then CheckTextBoxT4()
     End Sub
 
     Private Sub TextBoxT4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxT4.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxT3.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT3.Focus()
     End Sub
 
-    Private Sub TextBoxT5_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT5.Leave
+    Private Sub TextBoxT5_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT5.Leave
         If TextBoxT5.Modified Then CheckTextBoxT5()
     End Sub
 
     Private Sub TextBoxT5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxT5.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxT6.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT6.Focus()
     End Sub
 
-    Private Sub TextBoxT6_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT6.Leave
+    Private Sub TextBoxT6_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT6.Leave
         If TextBoxT6.Modified Then CheckTextBoxT6()
     End Sub
 
     Private Sub TextBoxT6_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxT6.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxT5.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT5.Focus()
     End Sub
 
-    Private Sub TextBoxT7_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT7.Leave
+    Private Sub TextBoxT7_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT7.Leave
         If TextBoxT7.Modified Then CheckTextBoxT7()
     End Sub
 
     Private Sub TextBoxT7_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxT7.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxT8.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT8.Focus()
     End Sub
 
-    Private Sub TextBoxT8_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT8.Leave
+    Private Sub TextBoxT8_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxT8.Leave
         If TextBoxT8.Modified Then CheckTextBoxT8()
     End Sub
 
     Private Sub TextBoxT8_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxT8.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxT7.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxT7.Focus()
     End Sub
 
     Private Sub TextBoxTextHeight_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxTextHeight.Leave
@@ -405,7 +405,7 @@ Public Class frmMain
 
     Private Sub TextBoxTextHeight_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxTextHeight.KeyDown
         ' Enter or Tab cycles the Format tab: font, text height, line width, then back to font.
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then cboLineWidth.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then cboLineWidth.Focus()
     End Sub
 
     Private Sub TextBoxColumn1_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxColumn1.Leave
@@ -413,7 +413,7 @@ Public Class frmMain
     End Sub
 
     Private Sub TextBoxColumn1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxColumn1.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxColumn2.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxColumn2.Focus()
     End Sub
 
     Private Sub TextBoxColumn2_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxColumn2.Leave
@@ -421,7 +421,7 @@ Public Class frmMain
     End Sub
 
     Private Sub TextBoxColumn2_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxColumn2.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxColumn3.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxColumn3.Focus()
     End Sub
 
     Private Sub TextBoxColumn3_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxColumn3.Leave
@@ -429,7 +429,7 @@ Public Class frmMain
     End Sub
 
     Private Sub TextBoxColumn3_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxColumn3.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxColumn4.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxColumn4.Focus()
     End Sub
 
     Private Sub TextBoxColumn4_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxColumn4.Leave
@@ -437,7 +437,7 @@ Public Class frmMain
     End Sub
 
     Private Sub TextBoxColumn4_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxColumn4.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxColumn5.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxColumn5.Focus()
     End Sub
 
     Private Sub TextBoxColumn5_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBoxColumn5.Leave
@@ -446,22 +446,22 @@ Public Class frmMain
 
     Private Sub TextBoxColumn5_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBoxColumn5.KeyDown
         ' The column width boxes cycle from 5 back to 1.
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxColumn1.Focus()
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxColumn1.Focus()
     End Sub
 
-    Private Sub ComboBox1_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboFont.SelectedValueChanged
+    Private Sub cboFont_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboFont.SelectedValueChanged
         'Simply recalculate
         ClsTable.Schriftart = CStr(cboFont.SelectedItem)
         ' Minimum column widths are measured with the font, so all five are checked again.
         UpdateAlleFelderBreite()
     End Sub
 
-    Private Sub ComboBox1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboFont.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then TextBoxTextHeight.Focus()
+    Private Sub cboFont_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboFont.KeyDown
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then TextBoxTextHeight.Focus()
     End Sub
 
-    Private Sub ComboBox3_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboLineWidth.SelectedValueChanged
-        Dim intLangId As Integer
+    Private Sub cboLineWidth_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboLineWidth.SelectedValueChanged
+        Dim intRc As Integer
         'Simply recalculate
         Dim dblValue As Double = ParseLength(oUOM, cboLineWidth.SelectedItem.ToString)
 
@@ -471,14 +471,14 @@ Public Class frmMain
             cboLineWidth.Text = FormatLength(oUOM, dblValue)
             ClsTable.Linienbreite = dblValue
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             cboLineWidth.Focus()
         End If
 
     End Sub
 
-    Private Sub ComboBox3_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboLineWidth.KeyDown
-        If e.KeyValue = 13 Or e.KeyValue = 9 Then cboFont.Focus()
+    Private Sub cboLineWidth_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cboLineWidth.KeyDown
+        If e.KeyValue = Keys.Enter Or e.KeyValue = Keys.Tab Then cboFont.Focus()
     End Sub
 
     Private Sub CboAlign1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CboAlign1.SelectedIndexChanged
@@ -512,7 +512,7 @@ Public Class frmMain
         ClsTable.RundenToleranz = CboDecimalsTol.SelectedIndex
     End Sub
 
-    Private Sub CboDecimalsLimit_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CboDecimalsUpper.SelectedIndexChanged
+    Private Sub CboDecimalsUpper_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CboDecimalsUpper.SelectedIndexChanged
         ' One rounding setting covers the upper, lower and limit values. The two disabled boxes
         ' only mirror the chosen text.
         ClsTable.RundenGrenze = CboDecimalsUpper.SelectedIndex
@@ -523,14 +523,14 @@ Public Class frmMain
 
 
     Private Sub InitializeForm()
-        Dim intLangId As Integer
+        Dim intRc As Integer
 
         'Tabellen Überschriften
-        ClsTable.TextHeader1 = MainNLS.GetNLString("Table.Header1", intLangId)
-        ClsTable.TextHeader2 = MainNLS.GetNLString("Table.Header2", intLangId)
-        ClsTable.TextHeader3 = MainNLS.GetNLString("Table.Header3", intLangId)
-        ClsTable.TextHeader4 = MainNLS.GetNLString("Table.Header4", intLangId)
-        ClsTable.TextHeader5 = MainNLS.GetNLString("Table.Header5", intLangId)
+        ClsTable.TextHeader1 = MainNLS.GetNLString("Table.Header1", intRc)
+        ClsTable.TextHeader2 = MainNLS.GetNLString("Table.Header2", intRc)
+        ClsTable.TextHeader3 = MainNLS.GetNLString("Table.Header3", intRc)
+        ClsTable.TextHeader4 = MainNLS.GetNLString("Table.Header4", intRc)
+        ClsTable.TextHeader5 = MainNLS.GetNLString("Table.Header5", intRc)
 
         'Filter
         ToolBarButton3.Pushed = False
@@ -545,14 +545,14 @@ Public Class frmMain
                 ToolBarButton5.Pushed = True
         End Select
 
-        LblCol1.Text = MainNLS.GetNLString("FormMainTab3.ColClass", intLangId)
-        LblCol2.Text = MainNLS.GetNLString("FormMainTab3.ColTolerance", intLangId)
-        LblCol3.Text = MainNLS.GetNLString("FormMainTab3.ColMax", intLangId)
-        LblCol4.Text = MainNLS.GetNLString("FormMainTab3.ColMin", intLangId)
-        LblCol5.Text = MainNLS.GetNLString("FormMainTab3.ColLimits", intLangId)
-        LblWidth.Text = MainNLS.GetNLString("FormMainTab3.ColWidth", intLangId)
-        LblAlign.Text = MainNLS.GetNLString("FormMainTab3.ColAlign", intLangId)
-        lblDecimals.Text = MainNLS.GetNLString("FormMainTab3.ColDecimals", intLangId)
+        LblCol1.Text = MainNLS.GetNLString("FormMainTab3.ColClass", intRc)
+        LblCol2.Text = MainNLS.GetNLString("FormMainTab3.ColTolerance", intRc)
+        LblCol3.Text = MainNLS.GetNLString("FormMainTab3.ColMax", intRc)
+        LblCol4.Text = MainNLS.GetNLString("FormMainTab3.ColMin", intRc)
+        LblCol5.Text = MainNLS.GetNLString("FormMainTab3.ColLimits", intRc)
+        LblWidth.Text = MainNLS.GetNLString("FormMainTab3.ColWidth", intRc)
+        LblAlign.Text = MainNLS.GetNLString("FormMainTab3.ColAlign", intRc)
+        lblDecimals.Text = MainNLS.GetNLString("FormMainTab3.ColDecimals", intRc)
 
 
         'Form
@@ -571,27 +571,27 @@ Public Class frmMain
 
         End Select
 
-        ToolBarButton1.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn1TT", intLangId)
-        ToolBarButton3.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn2TT", intLangId)
-        ToolBarButton4.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn3TT", intLangId)
-        ToolBarButton5.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn4TT", intLangId)
-        ToolBarButton8.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn5TT", intLangId)
-        ToolBarButton7.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn6TT", intLangId)
-        MenuItem3.Text = MainNLS.GetNLString("FormMain.ToolBarDD1", intLangId)
-        MenuItem4.Text = MainNLS.GetNLString("FormMain.ToolBarDD2", intLangId)
-        MenuItem5.Text = MainNLS.GetNLString("FormMain.ToolBarDD3", intLangId)
-        MenuItem6.Text = MainNLS.GetNLString("FormMain.ToolBarDD4", intLangId)
-        MenuItem7.Text = MainNLS.GetNLString("FormMain.ToolBarDD5", intLangId)
+        ToolBarButton1.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn1TT", intRc)
+        ToolBarButton3.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn2TT", intRc)
+        ToolBarButton4.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn3TT", intRc)
+        ToolBarButton5.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn4TT", intRc)
+        ToolBarButton8.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn5TT", intRc)
+        ToolBarButton7.ToolTipText = MainNLS.GetNLString("FormMain.ToolBarBtn6TT", intRc)
+        MenuItem3.Text = MainNLS.GetNLString("FormMain.ToolBarDD1", intRc)
+        MenuItem4.Text = MainNLS.GetNLString("FormMain.ToolBarDD2", intRc)
+        MenuItem5.Text = MainNLS.GetNLString("FormMain.ToolBarDD3", intRc)
+        MenuItem6.Text = MainNLS.GetNLString("FormMain.ToolBarDD4", intRc)
+        MenuItem7.Text = MainNLS.GetNLString("FormMain.ToolBarDD5", intRc)
 
         'Labels
         UpdateFormPictures()
 
         'Insert point
-        TabControl1.TabPages(0).Text = MainNLS.GetNLString("FormMainTab1.TabText", intLangId)
-        RadioButton1.Text = MainNLS.GetNLString("FormMainTab1.CheckInsertPoint", intLangId)
-        RadioButton2.Text = MainNLS.GetNLString("FormMainTab1.CheckInsertPoint", intLangId)
-        RadioButton3.Text = MainNLS.GetNLString("FormMainTab1.CheckInsertPoint", intLangId)
-        RadioButton4.Text = MainNLS.GetNLString("FormMainTab1.CheckInsertPoint", intLangId)
+        TabControl1.TabPages(0).Text = MainNLS.GetNLString("FormMainTab1.TabText", intRc)
+        RadioButton1.Text = MainNLS.GetNLString("FormMainTab1.CheckInsertPoint", intRc)
+        RadioButton2.Text = MainNLS.GetNLString("FormMainTab1.CheckInsertPoint", intRc)
+        RadioButton3.Text = MainNLS.GetNLString("FormMainTab1.CheckInsertPoint", intRc)
+        RadioButton4.Text = MainNLS.GetNLString("FormMainTab1.CheckInsertPoint", intRc)
 
         ' Setting Checked raises CheckedChanged, which also stores the corner and calls EPunktAn,
         ' so each case runs EPunktAn twice.
@@ -617,11 +617,11 @@ Public Class frmMain
         End Select
 
         'Format
-        TabControl1.TabPages(1).Text = MainNLS.GetNLString("FormMainTab2.TabText", intLangId)
-        Label2.Text = MainNLS.GetNLString("FormMainTab2.Font", intLangId)
-        Label3.Text = MainNLS.GetNLString("FormMainTab2.FontHeight", intLangId)
-        Label6.Text = MainNLS.GetNLString("FormMainTab2.LineWidth", intLangId)
-        GroupBox1.Text = MainNLS.GetNLString("FormMainTab2.GroupTable", intLangId)
+        TabControl1.TabPages(1).Text = MainNLS.GetNLString("FormMainTab2.TabText", intRc)
+        Label2.Text = MainNLS.GetNLString("FormMainTab2.Font", intRc)
+        Label3.Text = MainNLS.GetNLString("FormMainTab2.FontHeight", intRc)
+        Label6.Text = MainNLS.GetNLString("FormMainTab2.LineWidth", intRc)
+        GroupBox1.Text = MainNLS.GetNLString("FormMainTab2.GroupTable", intRc)
 
         'Text boxes
         cboFont.Text = ClsTable.Schriftart
@@ -638,18 +638,18 @@ Public Class frmMain
         Linienbreite()
 
         'Spaltenbreite
-        TabControl1.TabPages(2).Text = MainNLS.GetNLString("FormMainTab3.TabText", intLangId)
-        LblCol1.Text = MainNLS.GetNLString("FormMainTab3.ColClass", intLangId)
-        LblCol2.Text = MainNLS.GetNLString("FormMainTab3.ColTolerance", intLangId)
-        LblCol3.Text = MainNLS.GetNLString("FormMainTab3.ColMax", intLangId)
-        LblCol4.Text = MainNLS.GetNLString("FormMainTab3.ColMin", intLangId)
-        LblCol5.Text = MainNLS.GetNLString("FormMainTab3.ColLimits", intLangId)
-        LblWidth.Text = MainNLS.GetNLString("FormMainTab3.ColWidth", intLangId)
-        LblAlign.Text = MainNLS.GetNLString("FormMainTab3.ColAlign", intLangId)
-        lblDecimals.Text = MainNLS.GetNLString("FormMainTab3.ColDecimals", intLangId)
+        TabControl1.TabPages(2).Text = MainNLS.GetNLString("FormMainTab3.TabText", intRc)
+        LblCol1.Text = MainNLS.GetNLString("FormMainTab3.ColClass", intRc)
+        LblCol2.Text = MainNLS.GetNLString("FormMainTab3.ColTolerance", intRc)
+        LblCol3.Text = MainNLS.GetNLString("FormMainTab3.ColMax", intRc)
+        LblCol4.Text = MainNLS.GetNLString("FormMainTab3.ColMin", intRc)
+        LblCol5.Text = MainNLS.GetNLString("FormMainTab3.ColLimits", intRc)
+        LblWidth.Text = MainNLS.GetNLString("FormMainTab3.ColWidth", intRc)
+        LblAlign.Text = MainNLS.GetNLString("FormMainTab3.ColAlign", intRc)
+        lblDecimals.Text = MainNLS.GetNLString("FormMainTab3.ColDecimals", intRc)
 
         'wert anzeigen
-        ChkUseSEDispValue.Text = MainNLS.GetNLString("FormMainTab3.UseSEDisplayValue", intLangId)
+        ChkUseSEDispValue.Text = MainNLS.GetNLString("FormMainTab3.UseSEDisplayValue", intRc)
         ChkUseSEDispValue.Checked = ClsTable.UseSEValueDisplay
 
         ' ausrichten
@@ -657,9 +657,9 @@ Public Class frmMain
         ' Entries sit in index order left, center, right, whatever order they are assigned in.
         ' AddRange adds the strings to each combo, so one array feeds all five. A stored alignment
         ' outside -1 to 2 throws when assigned as SelectedIndex.
-        s(0) = MainNLS.GetNLString("FormMainTab3.ColAlignLeft", intLangId)
-        s(2) = MainNLS.GetNLString("FormMainTab3.ColAlignRight", intLangId)
-        s(1) = MainNLS.GetNLString("FormMainTab3.ColAlignCenter", intLangId)
+        s(0) = MainNLS.GetNLString("FormMainTab3.ColAlignLeft", intRc)
+        s(2) = MainNLS.GetNLString("FormMainTab3.ColAlignRight", intRc)
+        s(1) = MainNLS.GetNLString("FormMainTab3.ColAlignCenter", intRc)
         CboAlign1.Items.AddRange(s)
         CboAlign1.SelectedIndex = ClsTable.HAlignMass
         CboAlign2.Items.AddRange(s)
@@ -692,8 +692,8 @@ Public Class frmMain
 
 
         'Button
-        ButtonOK.Text = MainNLS.GetNLString("FormMain.ButtonOK", intLangId)
-        ButtonAbort.Text = MainNLS.GetNLString("FormMain.ButtonAbort", intLangId)
+        ButtonOK.Text = MainNLS.GetNLString("FormMain.ButtonOK", intRc)
+        ButtonAbort.Text = MainNLS.GetNLString("FormMain.ButtonAbort", intRc)
 
 
         'Set Textboxes
@@ -759,7 +759,7 @@ Public Class frmMain
         Dim DraftSheetSetup As SheetSetup
 
         Dim strLabel As String = ""
-        Dim intLangId As Integer
+        Dim intRc As Integer
         DraftSheetSetup = DraftSheet.SheetSetup
 
         Try
@@ -768,10 +768,10 @@ Public Class frmMain
         Catch ex As Exception
         End Try
 
-        strLabel = strLabel & MainNLS.GetNLString("FormMainTab1.Dimensions", intLangId)
+        strLabel = strLabel & MainNLS.GetNLString("FormMainTab1.Dimensions", intRc)
 
-        strLabel = strLabel & Chr(10) & MainNLS.GetNLString("FormMainTab1.SheetHeight", intLangId, FormatLength(oUOM, DraftSheetSetup.SheetHeight))
-        strLabel = strLabel & Chr(10) & MainNLS.GetNLString("FormMainTab1.SheetWidth", intLangId, FormatLength(oUOM, DraftSheetSetup.SheetWidth))
+        strLabel = strLabel & Chr(10) & MainNLS.GetNLString("FormMainTab1.SheetHeight", intRc, FormatLength(oUOM, DraftSheetSetup.SheetHeight))
+        strLabel = strLabel & Chr(10) & MainNLS.GetNLString("FormMainTab1.SheetWidth", intRc, FormatLength(oUOM, DraftSheetSetup.SheetWidth))
 
         Label1.Text = strLabel
         ToolBase.ReleaseCOM(DraftSheetSetup)
@@ -841,7 +841,7 @@ Public Class frmMain
         End Select
     End Sub
     Private Sub CheckTextBoxT1()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblValue As Double = ParseLength(oUOM, TextBoxT1.Text)
 
 
@@ -851,96 +851,96 @@ Public Class frmMain
             TextBoxT1.Text = FormatLength(oUOM, dblValue)
             ClsTable.T1 = dblValue
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxT1.Focus()
         End If
     End Sub
     Private Sub CheckTextBoxT2()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblValue As Double = ParseLength(oUOM, TextBoxT2.Text)
 
         If dblValue >= 0 Then
             TextBoxT2.Text = FormatLength(oUOM, dblValue)
             ClsTable.T2 = dblValue
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxT2.Focus()
         End If
     End Sub
     Private Sub CheckTextBoxT3()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblValue As Double = ParseLength(oUOM, TextBoxT3.Text)
 
         If dblValue >= 0 Then
             TextBoxT3.Text = FormatLength(oUOM, dblValue)
             ClsTable.T3 = dblValue
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxT3.Focus()
         End If
     End Sub
     Private Sub CheckTextBoxT4()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblValue As Double = ParseLength(oUOM, TextBoxT4.Text)
 
         If dblValue >= 0 Then
             TextBoxT4.Text = FormatLength(oUOM, dblValue)
             ClsTable.T4 = dblValue
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxT4.Focus()
         End If
     End Sub
     Private Sub CheckTextBoxT5()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblValue As Double = ParseLength(oUOM, TextBoxT5.Text)
 
         If dblValue >= 0 Then
             TextBoxT5.Text = FormatLength(oUOM, dblValue)
             ClsTable.T5 = dblValue
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxT5.Focus()
         End If
     End Sub
     Private Sub CheckTextBoxT6()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblValue As Double = ParseLength(oUOM, TextBoxT6.Text)
 
         If dblValue >= 0 Then
             TextBoxT6.Text = FormatLength(oUOM, dblValue)
             ClsTable.T6 = dblValue
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxT6.Focus()
         End If
     End Sub
     Private Sub CheckTextBoxT7()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblValue As Double = ParseLength(oUOM, TextBoxT7.Text)
 
         If dblValue >= 0 Then
             TextBoxT7.Text = FormatLength(oUOM, dblValue)
             ClsTable.T7 = dblValue
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxT7.Focus()
         End If
     End Sub
     Private Sub CheckTextBoxT8()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblValue As Double = ParseLength(oUOM, TextBoxT8.Text)
 
         If dblValue >= 0 Then
             TextBoxT8.Text = FormatLength(oUOM, dblValue)
             ClsTable.T8 = dblValue
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxT8.Focus()
         End If
     End Sub
     Private Sub CheckTextBoxTextHeight()
-        Dim intLangId As Integer
+        Dim intRc As Integer
         Dim dblValue As Double = ParseLength(oUOM, TextBoxTextHeight.Text)
 
         ' Text height must be positive. Schriftgrad is stored before CorrectRowHeight, which
@@ -952,84 +952,84 @@ Public Class frmMain
             ClsTable.ZeilenHöhe = CorrectRowHeight(oTextboxes)
             UpdateAlleFelderBreite()
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxTextHeight.Focus()
         End If
     End Sub
     Private Sub CheckTextBoxColumn1()
-        Dim intLangId As Integer
-        Dim dblvalue2 As Double
+        Dim intRc As Integer
+        Dim dblColWidth As Double
         Dim dblValue As Double = ParseLength(oUOM, TextBoxColumn1.Text)
 
         ' A width below what the header needs is raised to that minimum. For example, if 10 is
         ' typed and the padded header measures 14, then 14 is stored and shown.
         If dblValue > 0 Then
-            dblvalue2 = CorrectColWidth(oTextboxes, ClsTable.TextHeader1, dblValue)
-            TextBoxColumn1.Text = FormatLength(oUOM, dblvalue2)
-            ClsTable.BreiteMass = dblvalue2
+            dblColWidth = CorrectColWidth(oTextboxes, ClsTable.TextHeader1, dblValue)
+            TextBoxColumn1.Text = FormatLength(oUOM, dblColWidth)
+            ClsTable.BreiteMass = dblColWidth
 
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxColumn1.Focus()
         End If
 
     End Sub
     Private Sub CheckTextBoxColumn2()
-        Dim intLangId As Integer
-        Dim dblvalue2 As Double
+        Dim intRc As Integer
+        Dim dblColWidth As Double
         Dim dblValue As Double = ParseLength(oUOM, TextBoxColumn2.Text)
 
         If dblValue > 0 Then
-            dblvalue2 = CorrectColWidth(oTextboxes, ClsTable.TextHeader2, dblValue)
-            TextBoxColumn2.Text = FormatLength(oUOM, dblvalue2)
-            ClsTable.BreiteAbmass = dblvalue2
+            dblColWidth = CorrectColWidth(oTextboxes, ClsTable.TextHeader2, dblValue)
+            TextBoxColumn2.Text = FormatLength(oUOM, dblColWidth)
+            ClsTable.BreiteAbmass = dblColWidth
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxColumn2.Focus()
         End If
 
     End Sub
     Private Sub CheckTextBoxColumn3()
-        Dim intLangId As Integer
-        Dim dblvalue2 As Double
+        Dim intRc As Integer
+        Dim dblColWidth As Double
         Dim dblValue As Double = ParseLength(oUOM, TextBoxColumn3.Text)
 
         If dblValue > 0 Then
-            dblvalue2 = CorrectColWidth(oTextboxes, ClsTable.TextHeader3, dblValue)
-            TextBoxColumn3.Text = FormatLength(oUOM, dblvalue2)
-            ClsTable.BreiteHoechstmass = dblvalue2
+            dblColWidth = CorrectColWidth(oTextboxes, ClsTable.TextHeader3, dblValue)
+            TextBoxColumn3.Text = FormatLength(oUOM, dblColWidth)
+            ClsTable.BreiteHoechstmass = dblColWidth
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxColumn3.Focus()
         End If
 
     End Sub
     Private Sub CheckTextBoxColumn4()
-        Dim intLangId As Integer
-        Dim dblvalue2 As Double
+        Dim intRc As Integer
+        Dim dblColWidth As Double
         Dim dblValue As Double = ParseLength(oUOM, TextBoxColumn4.Text)
 
         If dblValue > 0 Then
-            dblvalue2 = CorrectColWidth(oTextboxes, ClsTable.TextHeader4, dblValue)
-            TextBoxColumn4.Text = FormatLength(oUOM, dblvalue2)
-            ClsTable.BreiteMindestmass = dblvalue2
+            dblColWidth = CorrectColWidth(oTextboxes, ClsTable.TextHeader4, dblValue)
+            TextBoxColumn4.Text = FormatLength(oUOM, dblColWidth)
+            ClsTable.BreiteMindestmass = dblColWidth
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxColumn4.Focus()
         End If
 
     End Sub
     Private Sub CheckTextBoxColumn5()
-        Dim intLangId As Integer
-        Dim dblvalue2 As Double
+        Dim intRc As Integer
+        Dim dblColWidth As Double
         Dim dblValue As Double = ParseLength(oUOM, TextBoxColumn5.Text)
 
         If dblValue > 0 Then
-            dblvalue2 = CorrectColWidth(oTextboxes, ClsTable.TextHeader5, dblValue)
-            TextBoxColumn5.Text = FormatLength(oUOM, dblvalue2)
-            ClsTable.BreiteGrenzmass = dblvalue2
+            dblColWidth = CorrectColWidth(oTextboxes, ClsTable.TextHeader5, dblValue)
+            TextBoxColumn5.Text = FormatLength(oUOM, dblColWidth)
+            ClsTable.BreiteGrenzmass = dblColWidth
         Else
-            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intLangId), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show(MainNLS.GetNLString("FormMain.InvalidNumber", intRc), "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             TextBoxColumn5.Focus()
         End If
 
@@ -1270,10 +1270,9 @@ Public Class frmMain
             'Einstellungswerte umschieben
             SE_Dimensions.SE_ClassesFile = ClassFitFile
 
-            ' The classes file read at load is set just above, before drawing. A local copy of the
-            ' filter is passed, so nothing done to the parameter reaches ClsTable.Filter.
-            Dim Filter_copy As SE_Dimensions.DimFilterSelection = ClsTable.Filter
-            SE_Tabelle.PasTab_Zeichnen(Filter_copy, DftDoc, DftSheet, ProgressBar1, MainNLS)
+            ' The classes file read at load is set just above, before drawing. The filter is
+            ' passed by value, so nothing done to the parameter reaches ClsTable.Filter.
+            SE_Tabelle.PasTab_Zeichnen(ClsTable.Filter, DftDoc, DftSheet, ProgressBar1, MainNLS)
         End If
         m_SEAppl.ScreenUpdating = True
         ToolBar1.Enabled = True
@@ -1327,9 +1326,7 @@ Public Class frmMain
     ''' </summary>
     Private Function ParseLength(ByRef UOM As SolidEdgeFramework_VALRETIA.UnitsOfMeasure, ByVal Text As String) As Double
         Try
-            Dim Tmp As Double = 0
-            Tmp = CDbl(UOM.ParseUnit(SolidEdgeConstants_VALRETIA.UnitTypeConstants.igDistanceUnit, Text))
-            Return Tmp
+            Return CDbl(UOM.ParseUnit(SolidEdgeConstants_VALRETIA.UnitTypeConstants.igDistanceUnit, Text))
         Catch ex As Exception
             Return -1
         End Try
