@@ -96,7 +96,7 @@ Friend Class frmMainGroups
         End If
     End Sub
 
-    Private Sub frmMain_MouseEnter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.MouseEnter
+    Private Sub frmMainGroups_MouseEnter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.MouseEnter
         Me.Focus()
     End Sub
 
@@ -157,7 +157,7 @@ Friend Class frmMainGroups
         End Try
     End Sub
 
-    Private Sub frmMain_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmMainGroups_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         GetCurrentLocation(Me, FormFloating, FormLeft, FormTop)
 
         ' Store last used dimension button selection for next start of DimEditor
