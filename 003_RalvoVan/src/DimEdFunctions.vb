@@ -931,12 +931,12 @@ Public Module DimEdFunctions
     ''' Returns the screen's horizontal pixels per inch, for example 96 at 100 % scaling.
     ''' </summary>
     Public Function GetDisplayResolution() As Integer
-        Dim Width, Hdc, hwnd As Integer
+        Dim PixelsPerInch, Hdc, hwnd As Integer
         ' hwnd is never assigned, so it is 0, and GetDC(0) returns the device context of the whole
         ' screen.
         Hdc = GetDC(hwnd)                       ' Get the device context for the screen.
-        Width = GetDeviceCaps(Hdc, LOGPIXELSX)  ' Get the horizontal resolution in pixels/inch.
+        PixelsPerInch = GetDeviceCaps(Hdc, LOGPIXELSX)  ' Get the horizontal resolution in pixels/inch.
         ReleaseDC(hwnd, Hdc)                    ' Give the screen's device context back.
-        Return Width
+        Return PixelsPerInch
     End Function
 End Module

@@ -124,11 +124,11 @@ Module ToolBase
     ''' </summary>
     Private Sub GetFormScreenPosition(ByRef xPos As Integer, ByRef yPos As Integer)
         'check if Form is visible on Main screen
-        Dim CursorLocation As Point = New Point(xPos, yPos)
+        Dim FormLocation As Point = New Point(xPos, yPos)
         Dim FormVisible As Boolean = False
 
         For Each scr As Screen In Screen.AllScreens
-            If scr.Bounds.Contains(CursorLocation) Then FormVisible = True
+            If scr.Bounds.Contains(FormLocation) Then FormVisible = True
         Next
 
         If Not FormVisible Then
