@@ -240,8 +240,8 @@ Public Module DimEdFunctions
         Dim DimType As SolidEdgeFrameworkSupport_VALRETIA.DimTypeConstants
         With SelectedDim
             Dim DisplayData As SolidEdgeFrameworkSupport_VALRETIA.DisplayData
-            Dim pLeftTermBool As Boolean
-            Dim tParams As Double : Dim tDimLeftTermStartX As Double : Dim tDimLeftTermStartY As Double : Dim tDimLeftTermEndX As Double : Dim tDimLeftTermEndY As Double : Dim TermType As SolidEdgeFrameworkSupport_VALRETIA.DimTermTypeConstants : Dim tStartX As Double : Dim tStartY As Double : Dim tEndX As Double : Dim tEndY As Double : Dim tFacet As Boolean : Dim tCLWidth As Double : Dim tCLType As Double : Dim tColor As Double
+            Dim pTermPosition As Boolean
+            Dim tParams As Double : Dim tTerm0X As Double : Dim tTerm0Y As Double : Dim tTerm1X As Double : Dim tTerm1Y As Double : Dim TermType As SolidEdgeFrameworkSupport_VALRETIA.DimTermTypeConstants : Dim tStartX As Double : Dim tStartY As Double : Dim tEndX As Double : Dim tEndY As Double : Dim tFacet As Boolean : Dim tCLWidth As Double : Dim tCLType As Double : Dim tColor As Double
             Dim nDimHeight As Double
             Dim Changed As Boolean = True
             DimType = .DimensionType
@@ -260,9 +260,9 @@ Public Module DimEdFunctions
                             ' stays at 3. A direction of -1 (terminators at the same point)
                             ' matches neither case, so it also stays at 3.
                             If DisplayData.GetTerminatorCount >= 2 Then
-                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tDimLeftTermStartX, tDimLeftTermStartY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tDimLeftTermEndX, tDimLeftTermEndY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                Dim Direction As Short = CalcVectorDirection(tDimLeftTermStartX, tDimLeftTermStartY, tDimLeftTermEndX, tDimLeftTermEndY)
+                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tTerm0X, tTerm0Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tTerm1X, tTerm1Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                Dim Direction As Short = CalcVectorDirection(tTerm0X, tTerm0Y, tTerm1X, tTerm1Y)
                                 Select Case Direction
                                     ' Codes 3 to 6 mean terminator 1 lies left of terminator 0, or
                                     ' straight below it. The left/right choice of 1 or 2 is
@@ -289,9 +289,9 @@ Public Module DimEdFunctions
                             .Style.TerminatorType = 2
                             DisplayData = .GetDisplayData
                             If DisplayData.GetTerminatorCount >= 2 Then
-                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tDimLeftTermStartX, tDimLeftTermStartY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tDimLeftTermEndX, tDimLeftTermEndY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                Dim Direction As Short = CalcVectorDirection(tDimLeftTermStartX, tDimLeftTermStartY, tDimLeftTermEndX, tDimLeftTermEndY)
+                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tTerm0X, tTerm0Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tTerm1X, tTerm1Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                Dim Direction As Short = CalcVectorDirection(tTerm0X, tTerm0Y, tTerm1X, tTerm1Y)
                                 Select Case Direction
                                     Case 3, 4, 5, 6
                                         .Style.TerminatorDisplay = 1
@@ -332,16 +332,16 @@ Public Module DimEdFunctions
                         Case 1, 5  'linear, ordinate
                             ' TerminatorPosition is captured before the style changes and written
                             ' back after them, so the user's inside/outside placement is kept.
-                            pLeftTermBool = .TerminatorPosition
+                            pTermPosition = .TerminatorPosition
                             .Style.TerminatorDisplay = 3
                             .Style.ProjectionLineDisplay = 3
                             .Style.OriginTerminatorType = 2
                             .Style.TerminatorType = 2
                             DisplayData = .GetDisplayData
                             If DisplayData.GetTerminatorCount >= 2 Then
-                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tDimLeftTermStartX, tDimLeftTermStartY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tDimLeftTermEndX, tDimLeftTermEndY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                Dim Direction As Short = CalcVectorDirection(tDimLeftTermStartX, tDimLeftTermStartY, tDimLeftTermEndX, tDimLeftTermEndY)
+                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tTerm0X, tTerm0Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tTerm1X, tTerm1Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                Dim Direction As Short = CalcVectorDirection(tTerm0X, tTerm0Y, tTerm1X, tTerm1Y)
                                 Select Case Direction
                                     Case 3, 4, 5, 6
                                         .Style.OriginTerminatorType = 7
@@ -349,18 +349,18 @@ Public Module DimEdFunctions
                                         .Style.TerminatorType = 7
                                         .Style.OriginTerminatorType = 2
                                 End Select
-                                .TerminatorPosition = pLeftTermBool
+                                .TerminatorPosition = pTermPosition
                             End If
                         Case Else
-                            pLeftTermBool = .TerminatorPosition
+                            pTermPosition = .TerminatorPosition
                             .Style.TerminatorType = 7
                             .Style.OriginTerminatorType = 2
-                            .TerminatorPosition = pLeftTermBool
+                            .TerminatorPosition = pTermPosition
                     End Select
                 Case DimFunctions.PointLeft  'Punkt links
                     Select DimType
                         Case 1, 5  'linear, ordinate
-                            pLeftTermBool = .TerminatorPosition
+                            pTermPosition = .TerminatorPosition
                             .Style.TerminatorDisplay = 3
                             .Style.ProjectionLineDisplay = 3
                             .Style.OriginTerminatorType = 2
@@ -371,9 +371,9 @@ Public Module DimEdFunctions
                             .TerminatorPosition = False
                             DisplayData = .GetDisplayData
                             If DisplayData.GetTerminatorCount >= 2 Then
-                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tDimLeftTermStartX, tDimLeftTermStartY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tDimLeftTermEndX, tDimLeftTermEndY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                Dim Direction As Short = CalcVectorDirection(tDimLeftTermStartX, tDimLeftTermStartY, tDimLeftTermEndX, tDimLeftTermEndY)
+                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tTerm0X, tTerm0Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tTerm1X, tTerm1Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                Dim Direction As Short = CalcVectorDirection(tTerm0X, tTerm0Y, tTerm1X, tTerm1Y)
                                 Select Case Direction
                                     Case 3, 4, 5, 6
                                         .Style.TerminatorType = 7
@@ -381,21 +381,21 @@ Public Module DimEdFunctions
                                     Case 0, 1, 2, 7
                                         .Style.OriginTerminatorType = 7
                                 End Select
-                                .TerminatorPosition = pLeftTermBool
+                                .TerminatorPosition = pTermPosition
                             End If
                         Case Else
-                            pLeftTermBool = .TerminatorPosition
+                            pTermPosition = .TerminatorPosition
                             .Style.OriginTerminatorType = 7
                             .Style.TerminatorType = 2
-                            .TerminatorPosition = pLeftTermBool
+                            .TerminatorPosition = pTermPosition
                     End Select
                 Case DimFunctions.PointBoth  'Punkt beidseitig
-                    pLeftTermBool = .TerminatorPosition
+                    pTermPosition = .TerminatorPosition
                     .Style.OriginTerminatorType = 7
                     .Style.TerminatorType = 7
                     .Style.TerminatorDisplay = 3
                     .Style.ProjectionLineDisplay = 3
-                    .TerminatorPosition = pLeftTermBool
+                    .TerminatorPosition = pTermPosition
                 Case DimFunctions.DiameterBent  'durchmesser gebrochen
                     Select DimType
                         Case 4, 2  'diameter, radii
@@ -436,9 +436,9 @@ Public Module DimEdFunctions
                             .Style.ProjectionLineDisplay = 3
                             DisplayData = .GetDisplayData
                             If DisplayData.GetTerminatorCount >= 2 Then
-                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tDimLeftTermStartX, tDimLeftTermStartY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tDimLeftTermEndX, tDimLeftTermEndY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                ArrowDirection = CalcVectorDirection(tDimLeftTermStartX, tDimLeftTermStartY, tDimLeftTermEndX, tDimLeftTermEndY)
+                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tTerm0X, tTerm0Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tTerm1X, tTerm1Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                ArrowDirection = CalcVectorDirection(tTerm0X, tTerm0Y, tTerm1X, tTerm1Y)
                             End If
                         Case 2  'Radial
                             ' Radial dimensions skip the geometry and are treated as direction 0.
@@ -466,9 +466,9 @@ Public Module DimEdFunctions
                             .Style.ProjectionLineDisplay = 3
                             DisplayData = .GetDisplayData
                             If DisplayData.GetTerminatorCount >= 2 Then
-                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tDimLeftTermStartX, tDimLeftTermStartY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tDimLeftTermEndX, tDimLeftTermEndY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                ArrowDirection = CalcVectorDirection(tDimLeftTermStartX, tDimLeftTermStartY, tDimLeftTermEndX, tDimLeftTermEndY)
+                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tTerm0X, tTerm0Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tTerm1X, tTerm1Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                ArrowDirection = CalcVectorDirection(tTerm0X, tTerm0Y, tTerm1X, tTerm1Y)
                             End If
                         Case 2  'Radial
                             ArrowDirection = 0
