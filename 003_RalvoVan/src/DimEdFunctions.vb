@@ -39,12 +39,12 @@ Public Module DimEdFunctions
     ''' these defaults or whatever they held before.
     ''' </summary>
     Public Sub ReadUserSettings()
-        Dim oDevEdConfig As New ConfigFile()
+        Dim oDimEdConfig As New ConfigFile()
         Dim sFave As String
-        Dim sTemp() As String
+        Dim sFaveItems() As String
 
         ' The "CurrentUser" mode keeps these settings separate for each Windows user.
-        oDevEdConfig.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
+        oDimEdConfig.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
         FormTop = Nothing
         FormLeft = Nothing
         LastFunction = -1
@@ -58,37 +58,37 @@ Public Module DimEdFunctions
         Try
             ' A missing key counts as the groups form. Any stored value other than "GroupsForm"
             ' selects the classic form.
-            If (oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_FORM_TYPE, CONF_FORM_TYPE_GROUPS) = CONF_FORM_TYPE_GROUPS) Then
+            If (oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_FORM_TYPE, CONF_FORM_TYPE_GROUPS) = CONF_FORM_TYPE_GROUPS) Then
                 FormType = FormTypes.GroupsForm
             Else
                 FormType = FormTypes.ClassicForm
             End If
-            FormTop = Integer.Parse(oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_TOP, "0"))
-            FormLeft = Integer.Parse(oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LEFT, "0"))
+            FormTop = Integer.Parse(oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_TOP, "0"))
+            FormLeft = Integer.Parse(oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LEFT, "0"))
             ' Any stored value other than "1", including a missing key, means docked.
-            FormFloating = (oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_FLOAT, "0") = "1")
-            LastFunction = Integer.Parse(oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_FUNCTION, "0"))
-            LastGroup = Integer.Parse(oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_GROUP, "0"))
-            ButtonInRow = Integer.Parse(oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_BUTTONS_IN_ROW, "4"))
+            FormFloating = (oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_FLOAT, "0") = "1")
+            LastFunction = Integer.Parse(oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_FUNCTION, "0"))
+            LastGroup = Integer.Parse(oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_GROUP, "0"))
+            ButtonInRow = Integer.Parse(oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_BUTTONS_IN_ROW, "4"))
             For i As Integer = 0 To 7
-                GroupCollapsed(i) = Boolean.Parse(oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_GROUP_COLLAPSED & i.ToString(), "False"))
+                GroupCollapsed(i) = Boolean.Parse(oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_GROUP_COLLAPSED & i.ToString(), "False"))
             Next
-            LastTolFunction = Integer.Parse(oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_TOLFUNCTION, "0"))
-            LastClassFunction = Integer.Parse(oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_CLASSFUNCTION, "0"))
-            LastHoleShaftFunction = Integer.Parse(oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_HOLE_SHAFT_FUNCTION, "0"))
-            DimCountNumber = oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_DIM_COUNT, "2")
-            sFave = oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_FAVORITES, "")
+            LastTolFunction = Integer.Parse(oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_TOLFUNCTION, "0"))
+            LastClassFunction = Integer.Parse(oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_CLASSFUNCTION, "0"))
+            LastHoleShaftFunction = Integer.Parse(oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_HOLE_SHAFT_FUNCTION, "0"))
+            DimCountNumber = oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_DIM_COUNT, "2")
+            sFave = oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_FAVORITES, "")
             ' An empty or missing value splits into one empty entry, so Favorites becomes {-1}.
             ' Example: "3;7;;12" gives {3, 7, -1, 12}.
-            sTemp = sFave.Split(";"c)
-            ReDim Favorites(sTemp.Count - 1)
-            For i As Integer = 0 To sTemp.Count - 1
-                If sTemp(i) <> "" Then
+            sFaveItems = sFave.Split(";"c)
+            ReDim Favorites(sFaveItems.Count - 1)
+            For i As Integer = 0 To sFaveItems.Count - 1
+                If sFaveItems(i) <> "" Then
                     Try
                         ' Set to -1 before the conversion so that an entry CInt rejects is left as
                         ' -1 rather than 0.
                         Favorites(i) = -1
-                        Favorites(i) = CInt(sTemp(i))
+                        Favorites(i) = CInt(sFaveItems(i))
                     Catch ex As Exception
 
                     End Try
@@ -109,44 +109,44 @@ Public Module DimEdFunctions
     ''' already be allocated, as ReadUserSettings does.
     ''' </summary>
     Public Sub SaveUserSettings()
-        Dim oDevEdConfig As New ConfigFile()
-        Dim Temp As String
+        Dim oDimEdConfig As New ConfigFile()
+        Dim sFave As String
 
-        oDevEdConfig.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
+        oDimEdConfig.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
         ' Stored as "1" or "0". On reading, only "1" counts as floating.
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_FLOAT, IIf(FormFloating, "1", "0"))
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_TOP, FormTop.ToString())
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LEFT, FormLeft.ToString())
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_FUNCTION, LastFunction.ToString())
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_TOLFUNCTION, LastTolFunction.ToString())
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_CLASSFUNCTION, LastClassFunction.ToString())
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_HOLE_SHAFT_FUNCTION, LastHoleShaftFunction.ToString())
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_GROUP, LastGroup.ToString())
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_BUTTONS_IN_ROW, ButtonInRow.ToString())
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_FLOAT, IIf(FormFloating, "1", "0"))
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_TOP, FormTop.ToString())
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LEFT, FormLeft.ToString())
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_FUNCTION, LastFunction.ToString())
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_TOLFUNCTION, LastTolFunction.ToString())
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_CLASSFUNCTION, LastClassFunction.ToString())
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_HOLE_SHAFT_FUNCTION, LastHoleShaftFunction.ToString())
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_GROUP, LastGroup.ToString())
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_BUTTONS_IN_ROW, ButtonInRow.ToString())
         If FormType = FormTypes.GroupsForm Then
-            oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_FORM_TYPE, CONF_FORM_TYPE_GROUPS)
+            oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_FORM_TYPE, CONF_FORM_TYPE_GROUPS)
         Else
-            oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_FORM_TYPE, CONF_FORM_TYPE_CLASSIC)
+            oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_FORM_TYPE, CONF_FORM_TYPE_CLASSIC)
         End If
         For i As Integer = 0 To 7
             ' Boolean.ToString writes "True" or "False", which Boolean.Parse in ReadUserSettings
             ' accepts.
-            oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_GROUP_COLLAPSED & i.ToString(), GroupCollapsed(i).ToString())
+            oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_GROUP_COLLAPSED & i.ToString(), GroupCollapsed(i).ToString())
         Next
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_DIM_COUNT, DimCountNumber)
-        Temp = ""
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_DIM_COUNT, DimCountNumber)
+        sFave = ""
         For i As Integer = 0 To Favorites.Count - 1
             ' Negative entries, including the -1 placeholders, are dropped. Example: {3, -1, 12}
             ' is saved as "3;12", so positions are not preserved across a save.
             If Favorites(i) >= 0 Then
-                If Temp = "" Then
-                    Temp &= Favorites(i).ToString()
+                If sFave = "" Then
+                    sFave &= Favorites(i).ToString()
                 Else
-                    Temp = Temp & ";" & Favorites(i).ToString()
+                    sFave = sFave & ";" & Favorites(i).ToString()
                 End If
             End If
         Next
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_FAVORITES, Temp)
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_FAVORITES, sFave)
     End Sub
     
     ''' <summary>
