@@ -55,7 +55,7 @@ Partial Friend Class frmMain
         Dim Col As Integer
         Dim Row As Integer
         Dim FunctionNr As Integer
-        Dim FunctionNrTxt As String
+        Dim ThisToolTip As String
         Dim FunctionSet As Boolean = False
 
         Dim ThisButton As Button
@@ -65,9 +65,6 @@ Partial Friend Class frmMain
         Me.Text = MainNLS.GetNLString("Cmd1.CmdText", Result)
         ' A positive Result from the lookup means no text was returned, so a fixed title is used.
         If Result > 0 Then Me.Text = "Bemaßungseditor"
-
-        'Get Application pointer
-        Dim MyApplication = SEAppl
 
         'Set dimension of the button controls
         ButtonLayoutPanel.Width = 148
@@ -108,14 +105,14 @@ Partial Friend Class frmMain
             ThisButton.Anchor = Windows.Forms.AnchorStyles.Top Or Windows.Forms.AnchorStyles.Left Or Windows.Forms.AnchorStyles.Bottom Or Windows.Forms.AnchorStyles.Right
 
             'Tooltips für Funktionen einrichten
-            FunctionNrTxt = MainNLS.GetNLString("ToolTips.Button" & Format(CellPos.Row * 100 + CellPos.Column, "0000"), Result)
+            ThisToolTip = MainNLS.GetNLString("ToolTips.Button" & Format(CellPos.Row * 100 + CellPos.Column, "0000"), Result)
 
             ' The two counter functions show the current counter value in their tooltip, e.g.
             ' "...-->[5]".
             If FunctionNr = 1002 Or FunctionNr = 1202 Then
-                ToolTip.SetToolTip(ButtonLayoutPanel.Controls.Item(Row), FunctionNrTxt & "-->[" & DimEdFunctions.DimCountNumber & "]")
+                ToolTip.SetToolTip(ButtonLayoutPanel.Controls.Item(Row), ThisToolTip & "-->[" & DimEdFunctions.DimCountNumber & "]")
             Else
-                ToolTip.SetToolTip(ButtonLayoutPanel.Controls.Item(Row), FunctionNrTxt)
+                ToolTip.SetToolTip(ButtonLayoutPanel.Controls.Item(Row), ThisToolTip)
             End If
             If DimEdFunctions.LastFunction = FunctionNr Then
                 FunctionSet = True
@@ -200,7 +197,6 @@ Partial Friend Class frmMain
     Private Sub Buttons_ButtonClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Button000.Click, Button001.Click, Button002.Click, Button003.Click, Button010.Click, Button011.Click, Button020.Click, Button021.Click, Button022.Click, Button030.Click, Button031.Click, Button040.Click, Button041.Click, Button042.Click, Button050.Click, Button051.Click, Button052.Click, Button060.Click, Button061.Click, Button062.Click, Button063.Click, Button070.Click, Button071.Click, Button072.Click, Button073.Click, Button080.Click, Button081.Click, Button082.Click, Button083.Click, Button090.Click, Button091.Click, Button092.Click, Button093.Click, Button100.Click, Button101.Click, Button102.Click, Button103.Click, Button110.Click, Button111.Click, Button113.Click, Button120.Click, Button121.Click, Button122.Click, Button130.Click, Button131.Click, Button132.Click, Button133.Click, Button140.Click, Button141.Click, Button142.Click, Button143.Click
         Dim ActButton As Button
         Dim CellPos As TableLayoutPanelCellPosition
-        Dim FunctionNrTxt As String
         Dim Result As Integer
 
         ActButton = eventSender
