@@ -32,11 +32,11 @@ Partial Friend Class frmMain
                 ' m_Mouse is declared WithEvents, so this assignment also connects Mouse_MouseDown
                 ' to the new command's mouse. Setting the command to Nothing leaves m_Mouse as it
                 ' was.
-                m_Mouse = CType(m_SECommand, SolidEdgeFramework_VALRETIA.DISECommand).Mouse
-                CType(m_Mouse, SolidEdgeFramework_VALRETIA.DISEMouse).WindowTypes = 1
-                CType(m_Mouse, SolidEdgeFramework_VALRETIA.DISEMouse).LocateMode = 1
-                CType(m_Mouse, SolidEdgeFramework_VALRETIA.DISEMouse).ClearLocateFilter()
-                CType(m_Mouse, SolidEdgeFramework_VALRETIA.DISEMouse).AddToLocateFilter(34)
+                m_Mouse = m_SECommand.Mouse
+                m_Mouse.WindowTypes = 1
+                m_Mouse.LocateMode = 1
+                m_Mouse.ClearLocateFilter()
+                m_Mouse.AddToLocateFilter(34)
             End If
         End Set
     End Property
@@ -187,7 +187,7 @@ Partial Friend Class frmMain
         RalvoVan.ToolBase.ReleaseCOM(m_Mouse)
         ' Ending the command may fail once the application is gone, so the error is ignored.
         Try
-            CType(m_SECommand, SolidEdgeFramework_VALRETIA.DISECommand).Done = True
+            m_SECommand.Done = True
         Catch ex As Exception
 
         End Try
