@@ -47,7 +47,7 @@ Public Module DimEdFunctions
         oDimEdConfig.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
         FormTop = Nothing
         FormLeft = Nothing
-        LastFunction = -1
+        LastFunction = DimFunctions.NoFunction
         ' LastFunction defaults to -1 (NoFunction) if reading fails. When the key is simply
         ' missing, the registry default "0" is parsed instead.
         LastTolFunction = Nothing

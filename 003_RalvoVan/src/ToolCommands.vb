@@ -3,7 +3,7 @@ Option Explicit On
 
 
 ''' <summary>
-''' Runs one host command and shows frmMainGroups when FormType is 1, otherwise frmMain. The
+''' Runs one host command and shows frmMainGroups when FormType is GroupsForm, otherwise frmMain. The
 ''' command's Activate, Deactivate and Terminate events control the form's lifetime.
 ''' </summary>
 Friend Class ToolCommands
@@ -79,7 +79,7 @@ Friend Class ToolCommands
         Try
 
             Select Case FormType
-                Case 1
+                Case FormTypes.GroupsForm
                     ' The form is reused across activations until Terminate disposes it.
                     If m_GForm Is Nothing Then
                         m_GForm = New frmMainGroups
@@ -111,7 +111,7 @@ Friend Class ToolCommands
         ' FormType must not change between Activate and these handlers. Otherwise the other form
         ' field is used, and it may be Nothing.
         Select Case FormType
-            Case 1
+            Case FormTypes.GroupsForm
                 m_GForm.Hide()
             Case Else
                 'must always work due to event
@@ -125,7 +125,7 @@ Friend Class ToolCommands
         ' References are cleared and the form is disposed, so the next Activate builds a fresh
         ' form.
         Select Case FormType
-            Case 1
+            Case FormTypes.GroupsForm
                 m_GForm.Close()
                 m_GForm.MainNLS = Nothing
                 m_GForm.SECmd = Nothing

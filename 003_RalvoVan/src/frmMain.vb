@@ -109,7 +109,7 @@ Partial Friend Class frmMain
 
             ' The two counter functions show the current counter value in their tooltip, e.g.
             ' "...-->[5]".
-            If FunctionNr = 1002 Or FunctionNr = 1202 Then
+            If FunctionNr = DimFunctions.PostXn Or FunctionNr = DimFunctions.PreXn Then
                 ToolTip.SetToolTip(ButtonLayoutPanel.Controls.Item(Row), ThisToolTip & "-->[" & DimEdFunctions.DimCountNumber & "]")
             Else
                 ToolTip.SetToolTip(ButtonLayoutPanel.Controls.Item(Row), ThisToolTip)
@@ -134,7 +134,7 @@ Partial Friend Class frmMain
         Next
 
         'Reset the last function if no button matches it
-        If FunctionSet = False Then DimEdFunctions.LastFunction = -1
+        If FunctionSet = False Then DimEdFunctions.LastFunction = DimFunctions.NoFunction
 
         ' The form is sized to fit its content. Width is the panel plus 6 px. Height is the
         ' dropdown bottom plus 3 px, plus the border and caption height (Height minus
@@ -216,7 +216,7 @@ Partial Friend Class frmMain
 
         'Spezielle Vorbereitung Maßzähler
         Select Case DimEdFunctions.LastFunction
-            Case 1002, 1202 'Maßzähler oder Maßzähler mit Präfix
+            Case DimFunctions.PostXn, DimFunctions.PreXn 'Maßzähler oder Maßzähler mit Präfix
                 ' One counter dialog is created and reused on later clicks. It is shown modally,
                 ' 50 px in from the palette's top-left corner.
                 If DimCount Is Nothing Then
@@ -225,7 +225,7 @@ Partial Friend Class frmMain
                 End If
                 DimCount.XPos = Me.Left + 50
                 DimCount.YPos = Me.Top + 50
-                If DimEdFunctions.LastFunction = 1002 Then
+                If DimEdFunctions.LastFunction = DimFunctions.PostXn Then
                     DimCount.GetPrefix = False
                 Else
                     DimCount.GetPrefix = True
@@ -298,11 +298,11 @@ Partial Friend Class frmMain
     Private Sub DropDwnToleranceDisplay_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DropDwnToleranceDisplay.SelectionChangeCommitted
         ' The choice is remembered per function, so InitToleranceDropDown can restore it when that
         ' button is pressed again.
-        If DimEdFunctions.LastFunction = 1401 Then
+        If DimEdFunctions.LastFunction = DimFunctions.DimValueTolerance Then
             DimEdFunctions.LastTolFunction = DropDwnToleranceDisplay.SelectedIndex
-        ElseIf DimEdFunctions.LastFunction = 1402 Then
+        ElseIf DimEdFunctions.LastFunction = DimFunctions.DimValueTolClass Then
             DimEdFunctions.LastClassFunction = DropDwnToleranceDisplay.SelectedIndex
-        ElseIf DimEdFunctions.LastFunction = 1403 Then
+        ElseIf DimEdFunctions.LastFunction = DimFunctions.DimValueHoleShaft Then
             DimEdFunctions.LastHoleShaftFunction = DropDwnToleranceDisplay.SelectedIndex
         End If
         '17.02.2011 Anzeige Text als Tooltip hinzugefügt
@@ -333,11 +333,11 @@ Partial Friend Class frmMain
         Select Case ButtonNumber
             ' Functions that need a particular dimension kind ask for it in the status bar. All
             ' others ask for any dimension.
-            Case 300, 301
+            Case DimFunctions.DiameterBent, DimFunctions.DiameterNotBent
                 m_SEAppl.StatusBar = HelpText & ", " & MainNLS.GetNLString("MessageText.SelectRadiusOrDiameterDim", Result)
-            Case 400, 401, 402, 703
+            Case DimFunctions.RadiusLineNotConnect, DimFunctions.RadiusLineConnect, DimFunctions.RadiusLineConnInside, DimFunctions.PrefixSphereRadius
                 m_SEAppl.StatusBar = HelpText & ", " & MainNLS.GetNLString("MessageText.SelectRadiusDim", Result)
-            Case 800
+            Case DimFunctions.PrefixArcLength
                 m_SEAppl.StatusBar = HelpText & ", " & MainNLS.GetNLString("MessageText.SelectArclenDim", Result)
             Case Else
                 m_SEAppl.StatusBar = HelpText & ", " & MainNLS.GetNLString("MessageText.SelectDim", Result)
@@ -380,7 +380,7 @@ Partial Friend Class frmMain
     End Sub
     Private Sub InitToleranceDropDown(ByVal ThisCombo As ComboBox, ByVal CurrentFunction As Integer)
         Select Case CurrentFunction
-            Case 1401 '  ToleranceOnly
+            Case DimFunctions.DimValueTolerance '  ToleranceOnly
                 ThisCombo.DataSource = TolListTexts
                 ThisCombo.DropDownWidth = DropDwnToleranceDisplay.Width + 50
                 ' The stored index must lie within the bound list: only 0 for tolerance, 0 to 3
@@ -388,13 +388,13 @@ Partial Friend Class frmMain
                 ThisCombo.SelectedIndex = DimEdFunctions.LastTolFunction
                 ThisCombo.Enabled = True
                 ToolTip.SetToolTip(ThisCombo, DropDwnToleranceDisplay.SelectedItem.ToString)
-            Case 1402
+            Case DimFunctions.DimValueTolClass
                 ThisCombo.DataSource = ClassListTexts
                 ThisCombo.DropDownWidth = DropDwnToleranceDisplay.Width + 50
                 ThisCombo.SelectedIndex = DimEdFunctions.LastClassFunction
                 ThisCombo.Enabled = True
                 ToolTip.SetToolTip(ThisCombo, DropDwnToleranceDisplay.SelectedItem.ToString)
-            Case 1403
+            Case DimFunctions.DimValueHoleShaft
                 ThisCombo.DataSource = HoleShaftListTexts
                 ThisCombo.DropDownWidth = DropDwnToleranceDisplay.Width + 50
                 ThisCombo.SelectedIndex = DimEdFunctions.LastHoleShaftFunction

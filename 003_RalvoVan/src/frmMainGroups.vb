@@ -125,8 +125,8 @@ Friend Class frmMainGroups
         If Not SelButton Is Nothing Then
             ButtonAppearance(SelButton, True)
         Else
-            LastFunction = 0
-            LastGroup = 1
+            LastFunction = DimFunctions.LineArrowLeft
+            LastGroup = NavGroups.NGLinesAndSymbols
             SelButton = GetButton(LastGroup, LastFunction)
             ButtonAppearance(SelButton, True)
         End If
@@ -366,7 +366,7 @@ Friend Class frmMainGroups
         InitToleranceDropDown(DropDwnToleranceDisplay, LastFunction)
         If (DropDwnToleranceDisplay.Enabled) Then
             DropDwnToleranceDisplay.Focus()
-            If LastGroup = 0 Then
+            If LastGroup = NavGroups.NGFavorites Then
                 ' This will keep dimension button group open during selection of dimension
                 ' otherwise always use the last function and with shift from 0 to 1..8
                 ' changes Lastfunction to first function of next group
@@ -537,8 +537,8 @@ Friend Class frmMainGroups
             If Not MyButton Is Nothing Then
                 ButtonAppearance(MyButton, True)
             Else
-                LastFunction = 0
-                LastGroup = 1
+                LastFunction = DimFunctions.LineArrowLeft
+                LastGroup = NavGroups.NGLinesAndSymbols
                 MyButton = GetButton(LastGroup, LastFunction)
                 ButtonAppearance(MyButton, True)
             End If
@@ -610,7 +610,7 @@ Friend Class frmMainGroups
         Next
 
         ' GetFavorites is number 8 because of collapse/expand history
-        ThisGrp = 0
+        ThisGrp = NavGroups.NGFavorites
         ThisFormControl = "NaviGroup" & CStr(ThisGrp + 1)
         ThisNaviGroup = CType(Me.Controls.Item(Me.Controls.IndexOfKey(ThisFormControl)), NaviGroup)
 
