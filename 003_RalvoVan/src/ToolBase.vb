@@ -144,28 +144,28 @@ Module ToolBase
     ''' </summary>
     Private Sub GetFormAppPosition(ByRef oApp As SolidEdgeFramework_VALRETIA.Application, ByRef xPos As Integer, ByRef yPos As Integer)
         Dim FormLocation As Point
-        Dim MainWindowSize As Rectangle
+        Dim MainWindowRect As Rectangle
 
-        MainWindowSize = GetWindowRectangle(oApp.hWnd)
+        MainWindowRect = GetWindowRectangle(oApp.hWnd)
         'Bei mir befindet sich der Menübalken an der Position 357,177
 
-        FormLocation = New Point(xPos + 4 + MainWindowSize.Left, yPos + 65 + MainWindowSize.Top)
-        If MainWindowSize.Width = 0 And MainWindowSize.Height = 0 Then
+        FormLocation = New Point(xPos + 4 + MainWindowRect.Left, yPos + 65 + MainWindowRect.Top)
+        If MainWindowRect.Width = 0 And MainWindowRect.Height = 0 Then
             xPos = 0
             yPos = 0
         Else
-            If MainWindowSize.Width > FORM_DEF_X Then
-                MainWindowSize.Width -= FORM_DEF_X
+            If MainWindowRect.Width > FORM_DEF_X Then
+                MainWindowRect.Width -= FORM_DEF_X
             End If
-            If MainWindowSize.Height > FORM_DEF_X Then
-                MainWindowSize.Height -= FORM_DEF_X
+            If MainWindowRect.Height > FORM_DEF_X Then
+                MainWindowRect.Height -= FORM_DEF_X
             End If
-            If Not MainWindowSize.Contains(FormLocation) Then
+            If Not MainWindowRect.Contains(FormLocation) Then
                 xPos = 0
                 yPos = 0
             End If
         End If
-        MainWindowSize = New Rectangle
+        MainWindowRect = New Rectangle
         FormLocation = New Point
     End Sub
 #End Region

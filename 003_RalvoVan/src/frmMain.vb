@@ -315,10 +315,10 @@ Partial Friend Class frmMain
     ''' </summary>
     Private Sub HighlightPressedButton(ByVal ClickedButtonName As String)
         Dim ThisButton As Button
-        Dim Row As Integer
+        Dim i As Integer
 
-        For Row = 0 To ButtonLayoutPanel.Controls.Count - 1
-            ThisButton = ButtonLayoutPanel.Controls.Item(Row)
+        For i = 0 To ButtonLayoutPanel.Controls.Count - 1
+            ThisButton = ButtonLayoutPanel.Controls.Item(i)
             If ThisButton.Name = ClickedButtonName Then
                 ThisButton.FlatAppearance.BorderColor = System.Drawing.Color.OrangeRed
             Else
