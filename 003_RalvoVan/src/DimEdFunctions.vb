@@ -1,3 +1,4 @@
+Imports SolidEdgeFrameworkSupport_VALRETIA
 Public Module DimEdFunctions
     Friend FormType As Integer
     Friend FormTop As Integer
@@ -39,15 +40,15 @@ Public Module DimEdFunctions
     ''' these defaults or whatever they held before.
     ''' </summary>
     Public Sub ReadUserSettings()
-        Dim oDevEdConfig As New ConfigFile()
+        Dim oDimEdConfig As New ConfigFile()
         Dim sFave As String
-        Dim sTemp() As String
+        Dim sFaveItems() As String
 
         ' The "CurrentUser" mode keeps these settings separate for each Windows user.
-        oDevEdConfig.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
+        oDimEdConfig.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
         FormTop = Nothing
         FormLeft = Nothing
-        LastFunction = -1
+        LastFunction = DimFunctions.NoFunction
         ' LastFunction defaults to -1 (NoFunction) if reading fails. When the key is simply
         ' missing, the registry default "0" is parsed instead.
         LastTolFunction = Nothing
@@ -58,37 +59,37 @@ Public Module DimEdFunctions
         Try
             ' A missing key counts as the groups form. Any stored value other than "GroupsForm"
             ' selects the classic form.
-            If (oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_FORM_TYPE, CONF_FORM_TYPE_GROUPS) = CONF_FORM_TYPE_GROUPS) Then
+            If (oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_FORM_TYPE, CONF_FORM_TYPE_GROUPS) = CONF_FORM_TYPE_GROUPS) Then
                 FormType = FormTypes.GroupsForm
             Else
                 FormType = FormTypes.ClassicForm
             End If
-            FormTop = Integer.Parse(oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_TOP, "0"))
-            FormLeft = Integer.Parse(oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LEFT, "0"))
+            FormTop = Integer.Parse(oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_TOP, "0"))
+            FormLeft = Integer.Parse(oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LEFT, "0"))
             ' Any stored value other than "1", including a missing key, means docked.
-            FormFloating = (oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_FLOAT, "0") = "1")
-            LastFunction = Integer.Parse(oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_FUNCTION, "0"))
-            LastGroup = Integer.Parse(oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_GROUP, "0"))
-            ButtonInRow = Integer.Parse(oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_BUTTONS_IN_ROW, "4"))
+            FormFloating = (oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_FLOAT, "0") = "1")
+            LastFunction = Integer.Parse(oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_FUNCTION, "0"))
+            LastGroup = Integer.Parse(oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_GROUP, "0"))
+            ButtonInRow = Integer.Parse(oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_BUTTONS_IN_ROW, "4"))
             For i As Integer = 0 To 7
-                GroupCollapsed(i) = Boolean.Parse(oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_GROUP_COLLAPSED & i.ToString(), "False"))
+                GroupCollapsed(i) = Boolean.Parse(oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_GROUP_COLLAPSED & i.ToString(), "False"))
             Next
-            LastTolFunction = Integer.Parse(oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_TOLFUNCTION, "0"))
-            LastClassFunction = Integer.Parse(oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_CLASSFUNCTION, "0"))
-            LastHoleShaftFunction = Integer.Parse(oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_HOLE_SHAFT_FUNCTION, "0"))
-            DimCountNumber = oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_DIM_COUNT, "2")
-            sFave = oDevEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_FAVORITES, "")
+            LastTolFunction = Integer.Parse(oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_TOLFUNCTION, "0"))
+            LastClassFunction = Integer.Parse(oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_CLASSFUNCTION, "0"))
+            LastHoleShaftFunction = Integer.Parse(oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_LAST_HOLE_SHAFT_FUNCTION, "0"))
+            DimCountNumber = oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_DIM_COUNT, "2")
+            sFave = oDimEdConfig.GetConfigString(ToolBase.RegistryPath(), CONF_FAVORITES, "")
             ' An empty or missing value splits into one empty entry, so Favorites becomes {-1}.
             ' Example: "3;7;;12" gives {3, 7, -1, 12}.
-            sTemp = sFave.Split(";"c)
-            ReDim Favorites(sTemp.Count - 1)
-            For i As Integer = 0 To sTemp.Count - 1
-                If sTemp(i) <> "" Then
+            sFaveItems = sFave.Split(";"c)
+            ReDim Favorites(sFaveItems.Count - 1)
+            For i As Integer = 0 To sFaveItems.Count - 1
+                If sFaveItems(i) <> "" Then
                     Try
                         ' Set to -1 before the conversion so that an entry CInt rejects is left as
                         ' -1 rather than 0.
                         Favorites(i) = -1
-                        Favorites(i) = CInt(sTemp(i))
+                        Favorites(i) = CInt(sFaveItems(i))
                     Catch ex As Exception
 
                     End Try
@@ -109,44 +110,44 @@ Public Module DimEdFunctions
     ''' already be allocated, as ReadUserSettings does.
     ''' </summary>
     Public Sub SaveUserSettings()
-        Dim oDevEdConfig As New ConfigFile()
-        Dim Temp As String
+        Dim oDimEdConfig As New ConfigFile()
+        Dim sFave As String
 
-        oDevEdConfig.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
+        oDimEdConfig.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
         ' Stored as "1" or "0". On reading, only "1" counts as floating.
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_FLOAT, IIf(FormFloating, "1", "0"))
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_TOP, FormTop.ToString())
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LEFT, FormLeft.ToString())
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_FUNCTION, LastFunction.ToString())
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_TOLFUNCTION, LastTolFunction.ToString())
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_CLASSFUNCTION, LastClassFunction.ToString())
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_HOLE_SHAFT_FUNCTION, LastHoleShaftFunction.ToString())
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_GROUP, LastGroup.ToString())
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_BUTTONS_IN_ROW, ButtonInRow.ToString())
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_FLOAT, IIf(FormFloating, "1", "0"))
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_TOP, FormTop.ToString())
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LEFT, FormLeft.ToString())
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_FUNCTION, LastFunction.ToString())
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_TOLFUNCTION, LastTolFunction.ToString())
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_CLASSFUNCTION, LastClassFunction.ToString())
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_HOLE_SHAFT_FUNCTION, LastHoleShaftFunction.ToString())
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_LAST_GROUP, LastGroup.ToString())
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_BUTTONS_IN_ROW, ButtonInRow.ToString())
         If FormType = FormTypes.GroupsForm Then
-            oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_FORM_TYPE, CONF_FORM_TYPE_GROUPS)
+            oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_FORM_TYPE, CONF_FORM_TYPE_GROUPS)
         Else
-            oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_FORM_TYPE, CONF_FORM_TYPE_CLASSIC)
+            oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_FORM_TYPE, CONF_FORM_TYPE_CLASSIC)
         End If
         For i As Integer = 0 To 7
             ' Boolean.ToString writes "True" or "False", which Boolean.Parse in ReadUserSettings
             ' accepts.
-            oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_GROUP_COLLAPSED & i.ToString(), GroupCollapsed(i).ToString())
+            oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_GROUP_COLLAPSED & i.ToString(), GroupCollapsed(i).ToString())
         Next
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_DIM_COUNT, DimCountNumber)
-        Temp = ""
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_DIM_COUNT, DimCountNumber)
+        sFave = ""
         For i As Integer = 0 To Favorites.Count - 1
             ' Negative entries, including the -1 placeholders, are dropped. Example: {3, -1, 12}
             ' is saved as "3;12", so positions are not preserved across a save.
             If Favorites(i) >= 0 Then
-                If Temp = "" Then
-                    Temp &= Favorites(i).ToString()
+                If sFave = "" Then
+                    sFave &= Favorites(i).ToString()
                 Else
-                    Temp = Temp & ";" & Favorites(i).ToString()
+                    sFave = sFave & ";" & Favorites(i).ToString()
                 End If
             End If
         Next
-        oDevEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_FAVORITES, Temp)
+        oDimEdConfig.SetConfigString(ToolBase.RegistryPath(), CONF_FAVORITES, sFave)
     End Sub
     
     ''' <summary>
@@ -232,7 +233,7 @@ Public Module DimEdFunctions
     End Enum
 
     ''' <summary>
-    ''' Applies one function to one dimension. DimType is compared against the raw numbers noted
+    ''' Applies one function to one dimension. DimType is compared against the dimension types noted
     ''' beside each case. Functions that do not fit the dimension's type leave it unchanged.
     ''' SubFunction is used only by the 1401 to 1403 cases.
     ''' </summary>
@@ -240,8 +241,8 @@ Public Module DimEdFunctions
         Dim DimType As SolidEdgeFrameworkSupport_VALRETIA.DimTypeConstants
         With SelectedDim
             Dim DisplayData As SolidEdgeFrameworkSupport_VALRETIA.DisplayData
-            Dim pLeftTermBool As Boolean
-            Dim tParams As Double : Dim tDimLeftTermStartX As Double : Dim tDimLeftTermStartY As Double : Dim tDimLeftTermEndX As Double : Dim tDimLeftTermEndY As Double : Dim TermType As SolidEdgeFrameworkSupport_VALRETIA.DimTermTypeConstants : Dim tStartX As Double : Dim tStartY As Double : Dim tEndX As Double : Dim tEndY As Double : Dim tFacet As Boolean : Dim tCLWidth As Double : Dim tCLType As Double : Dim tColor As Double
+            Dim pTermPosition As Boolean
+            Dim tParams As Double : Dim tTerm0X As Double : Dim tTerm0Y As Double : Dim tTerm1X As Double : Dim tTerm1Y As Double : Dim TermType As SolidEdgeFrameworkSupport_VALRETIA.DimTermTypeConstants : Dim tStartX As Double : Dim tStartY As Double : Dim tEndX As Double : Dim tEndY As Double : Dim tFacet As Boolean : Dim tCLWidth As Double : Dim tCLType As Double : Dim tColor As Double
             Dim nDimHeight As Double
             Dim Changed As Boolean = True
             DimType = .DimensionType
@@ -249,20 +250,20 @@ Public Module DimEdFunctions
                 Case DimFunctions.NoFunction
                 Case DimFunctions.LineArrowLeft
                     Select Case True  'Linepfeil Links
-                        Case DimType = 1 Or DimType = 5  'linear, ordinate
+                        Case DimType = DimTypeConstants.igLinear Or DimType = DimTypeConstants.igOrdinate  'linear, ordinate
                             .Style.TerminatorDisplay = 3
                             .Style.ProjectionLineDisplay = 3
-                            .Style.OriginTerminatorType = 2
-                            .Style.TerminatorType = 2
+                            .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
+                            .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
                             DisplayData = .GetDisplayData
                             ' Both terminators were just switched on with TerminatorDisplay 3, so
                             ' the display data should list two. With fewer than two, the style
                             ' stays at 3. A direction of -1 (terminators at the same point)
                             ' matches neither case, so it also stays at 3.
                             If DisplayData.GetTerminatorCount >= 2 Then
-                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tDimLeftTermStartX, tDimLeftTermStartY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tDimLeftTermEndX, tDimLeftTermEndY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                Dim Direction As Short = CalcVectorDirection(tDimLeftTermStartX, tDimLeftTermStartY, tDimLeftTermEndX, tDimLeftTermEndY)
+                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tTerm0X, tTerm0Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tTerm1X, tTerm1Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                Dim Direction As Short = CalcVectorDirection(tTerm0X, tTerm0Y, tTerm1X, tTerm1Y)
                                 Select Case Direction
                                     ' Codes 3 to 6 mean terminator 1 lies left of terminator 0, or
                                     ' straight below it. The left/right choice of 1 or 2 is
@@ -282,16 +283,16 @@ Public Module DimEdFunctions
                     End Select
                 Case DimFunctions.LineArrowRight 'Linienpfeil Rechts
                     Select Case True   'Linienpfeil rechts
-                        Case DimType = 1 Or DimType = 5  'linear, ordinate
+                        Case DimType = DimTypeConstants.igLinear Or DimType = DimTypeConstants.igOrdinate  'linear, ordinate
                             .Style.TerminatorDisplay = 3
                             .Style.ProjectionLineDisplay = 3
-                            .Style.OriginTerminatorType = 2
-                            .Style.TerminatorType = 2
+                            .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
+                            .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
                             DisplayData = .GetDisplayData
                             If DisplayData.GetTerminatorCount >= 2 Then
-                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tDimLeftTermStartX, tDimLeftTermStartY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tDimLeftTermEndX, tDimLeftTermEndY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                Dim Direction As Short = CalcVectorDirection(tDimLeftTermStartX, tDimLeftTermStartY, tDimLeftTermEndX, tDimLeftTermEndY)
+                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tTerm0X, tTerm0Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tTerm1X, tTerm1Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                Dim Direction As Short = CalcVectorDirection(tTerm0X, tTerm0Y, tTerm1X, tTerm1Y)
                                 Select Case Direction
                                     Case 3, 4, 5, 6
                                         .Style.TerminatorDisplay = 1
@@ -308,119 +309,119 @@ Public Module DimEdFunctions
                 Case DimFunctions.LineArrowBoth  'Linienpfeile beidseitig
                     .Style.TerminatorDisplay = 3
                     .Style.ProjectionLineDisplay = 3
-                    .Style.OriginTerminatorType = 2
-                    .Style.TerminatorType = 2
+                    .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
+                    .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
                 Case DimFunctions.LineArrowNone  'Linienpfeile keine
                     .Style.TerminatorDisplay = 3
                     .Style.ProjectionLineDisplay = 0
-                    .Style.OriginTerminatorType = 2
-                    .Style.TerminatorType = 2
+                    .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
+                    .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
                 Case DimFunctions.LineArrowsInside  'Linienpfeile innen
                     .Style.TerminatorDisplay = 3
                     .Style.ProjectionLineDisplay = 3
-                    .Style.OriginTerminatorType = 2
-                    .Style.TerminatorType = 2
+                    .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
+                    .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
                     .TerminatorPosition = False
                 Case DimFunctions.LineArrowsOutside  'Linienpfeile aussen
                     .Style.TerminatorDisplay = 3
                     .Style.ProjectionLineDisplay = 3
-                    .Style.OriginTerminatorType = 2
-                    .Style.TerminatorType = 2
+                    .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
+                    .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
                     .TerminatorPosition = True
                 Case DimFunctions.PointRight  'Punkt rechts
                     Select DimType
-                        Case 1, 5  'linear, ordinate
+                        Case DimTypeConstants.igLinear, DimTypeConstants.igOrdinate  'linear, ordinate
                             ' TerminatorPosition is captured before the style changes and written
                             ' back after them, so the user's inside/outside placement is kept.
-                            pLeftTermBool = .TerminatorPosition
+                            pTermPosition = .TerminatorPosition
                             .Style.TerminatorDisplay = 3
                             .Style.ProjectionLineDisplay = 3
-                            .Style.OriginTerminatorType = 2
-                            .Style.TerminatorType = 2
+                            .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
+                            .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
                             DisplayData = .GetDisplayData
                             If DisplayData.GetTerminatorCount >= 2 Then
-                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tDimLeftTermStartX, tDimLeftTermStartY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tDimLeftTermEndX, tDimLeftTermEndY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                Dim Direction As Short = CalcVectorDirection(tDimLeftTermStartX, tDimLeftTermStartY, tDimLeftTermEndX, tDimLeftTermEndY)
+                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tTerm0X, tTerm0Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tTerm1X, tTerm1Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                Dim Direction As Short = CalcVectorDirection(tTerm0X, tTerm0Y, tTerm1X, tTerm1Y)
                                 Select Case Direction
                                     Case 3, 4, 5, 6
-                                        .Style.OriginTerminatorType = 7
+                                        .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermDot
                                     Case 0, 1, 2, 7
-                                        .Style.TerminatorType = 7
-                                        .Style.OriginTerminatorType = 2
+                                        .Style.TerminatorType = DimTermTypeConstants.igDimTermDot
+                                        .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
                                 End Select
-                                .TerminatorPosition = pLeftTermBool
+                                .TerminatorPosition = pTermPosition
                             End If
                         Case Else
-                            pLeftTermBool = .TerminatorPosition
-                            .Style.TerminatorType = 7
-                            .Style.OriginTerminatorType = 2
-                            .TerminatorPosition = pLeftTermBool
+                            pTermPosition = .TerminatorPosition
+                            .Style.TerminatorType = DimTermTypeConstants.igDimTermDot
+                            .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
+                            .TerminatorPosition = pTermPosition
                     End Select
                 Case DimFunctions.PointLeft  'Punkt links
                     Select DimType
-                        Case 1, 5  'linear, ordinate
-                            pLeftTermBool = .TerminatorPosition
+                        Case DimTypeConstants.igLinear, DimTypeConstants.igOrdinate  'linear, ordinate
+                            pTermPosition = .TerminatorPosition
                             .Style.TerminatorDisplay = 3
                             .Style.ProjectionLineDisplay = 3
-                            .Style.OriginTerminatorType = 2
-                            .Style.TerminatorType = 2
+                            .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
+                            .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
                             ' The position is forced to False before the display data is read, so
                             ' the terminator coordinates are taken in that layout. The saved value
                             ' is restored after.
                             .TerminatorPosition = False
                             DisplayData = .GetDisplayData
                             If DisplayData.GetTerminatorCount >= 2 Then
-                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tDimLeftTermStartX, tDimLeftTermStartY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tDimLeftTermEndX, tDimLeftTermEndY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                Dim Direction As Short = CalcVectorDirection(tDimLeftTermStartX, tDimLeftTermStartY, tDimLeftTermEndX, tDimLeftTermEndY)
+                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tTerm0X, tTerm0Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tTerm1X, tTerm1Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                Dim Direction As Short = CalcVectorDirection(tTerm0X, tTerm0Y, tTerm1X, tTerm1Y)
                                 Select Case Direction
                                     Case 3, 4, 5, 6
-                                        .Style.TerminatorType = 7
-                                        .Style.OriginTerminatorType = 2
+                                        .Style.TerminatorType = DimTermTypeConstants.igDimTermDot
+                                        .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
                                     Case 0, 1, 2, 7
-                                        .Style.OriginTerminatorType = 7
+                                        .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermDot
                                 End Select
-                                .TerminatorPosition = pLeftTermBool
+                                .TerminatorPosition = pTermPosition
                             End If
                         Case Else
-                            pLeftTermBool = .TerminatorPosition
-                            .Style.OriginTerminatorType = 7
-                            .Style.TerminatorType = 2
-                            .TerminatorPosition = pLeftTermBool
+                            pTermPosition = .TerminatorPosition
+                            .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermDot
+                            .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
+                            .TerminatorPosition = pTermPosition
                     End Select
                 Case DimFunctions.PointBoth  'Punkt beidseitig
-                    pLeftTermBool = .TerminatorPosition
-                    .Style.OriginTerminatorType = 7
-                    .Style.TerminatorType = 7
+                    pTermPosition = .TerminatorPosition
+                    .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermDot
+                    .Style.TerminatorType = DimTermTypeConstants.igDimTermDot
                     .Style.TerminatorDisplay = 3
                     .Style.ProjectionLineDisplay = 3
-                    .TerminatorPosition = pLeftTermBool
+                    .TerminatorPosition = pTermPosition
                 Case DimFunctions.DiameterBent  'durchmesser gebrochen
                     Select DimType
-                        Case 4, 2  'diameter, radii
+                        Case DimTypeConstants.igDiameter, DimTypeConstants.igRadius  'diameter, radii
                             .Style.TextOrientation = 1
                     End Select
                 Case DimFunctions.DiameterNotBent  'durchmesser gerade
                     Select DimType
-                        Case 4, 2  'diameter, radii
+                        Case DimTypeConstants.igDiameter, DimTypeConstants.igRadius  'diameter, radii
                             .Style.TextOrientation = 3
                     End Select
                 Case DimFunctions.RadiusLineNotConnect  'Radiuslinie nicht verbunden
                     Select DimType
-                        Case 2  'Radial
+                        Case DimTypeConstants.igRadius  'Radial
                             .Style.LineConnect = False
                             .TerminatorPosition = False
                     End Select
                 Case DimFunctions.RadiusLineConnect  'Radiuslinie verbunden
                     Select DimType
-                        Case 2  'radial
+                        Case DimTypeConstants.igRadius  'radial
                             .Style.LineConnect = True
                             .TerminatorPosition = False
                     End Select
                 Case DimFunctions.RadiusLineConnInside  'Radiuslinie verbunden innen
                     Select DimType
-                        Case 2  'radial
+                        Case DimTypeConstants.igRadius  'radial
                             .TerminatorPosition = True
                     End Select
                 Case DimFunctions.ValueCenter  'Wert zentrieren
@@ -431,16 +432,16 @@ Public Module DimEdFunctions
                     ' dimensions without two terminators, are left unchanged.
                     Dim ArrowDirection As Short = -1
                     Select Case DimType
-                        Case 1, 5  'linear, ordinate
+                        Case DimTypeConstants.igLinear, DimTypeConstants.igOrdinate  'linear, ordinate
                             .Style.TerminatorDisplay = 3
                             .Style.ProjectionLineDisplay = 3
                             DisplayData = .GetDisplayData
                             If DisplayData.GetTerminatorCount >= 2 Then
-                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tDimLeftTermStartX, tDimLeftTermStartY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tDimLeftTermEndX, tDimLeftTermEndY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                ArrowDirection = CalcVectorDirection(tDimLeftTermStartX, tDimLeftTermStartY, tDimLeftTermEndX, tDimLeftTermEndY)
+                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tTerm0X, tTerm0Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tTerm1X, tTerm1Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                ArrowDirection = CalcVectorDirection(tTerm0X, tTerm0Y, tTerm1X, tTerm1Y)
                             End If
-                        Case 2  'Radial
+                        Case DimTypeConstants.igRadius  'Radial
                             ' Radial dimensions skip the geometry and are treated as direction 0.
                             ArrowDirection = 0
                     End Select
@@ -461,16 +462,16 @@ Public Module DimEdFunctions
                 Case DimFunctions.ValueLeft  'Wert linksbündig
                     Dim ArrowDirection As Short = -1
                     Select Case DimType
-                        Case 1, 5  'linear, ordinate
+                        Case DimTypeConstants.igLinear, DimTypeConstants.igOrdinate  'linear, ordinate
                             .Style.TerminatorDisplay = 3
                             .Style.ProjectionLineDisplay = 3
                             DisplayData = .GetDisplayData
                             If DisplayData.GetTerminatorCount >= 2 Then
-                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tDimLeftTermStartX, tDimLeftTermStartY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tDimLeftTermEndX, tDimLeftTermEndY, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
-                                ArrowDirection = CalcVectorDirection(tDimLeftTermStartX, tDimLeftTermStartY, tDimLeftTermEndX, tDimLeftTermEndY)
+                                DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tTerm0X, tTerm0Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tTerm1X, tTerm1Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
+                                ArrowDirection = CalcVectorDirection(tTerm0X, tTerm0Y, tTerm1X, tTerm1Y)
                             End If
-                        Case 2  'Radial
+                        Case DimTypeConstants.igRadius  'Radial
                             ArrowDirection = 0
                     End Select
                     Select Case ArrowDirection  'direction of arrows
@@ -485,7 +486,7 @@ Public Module DimEdFunctions
                     End Select
                 Case DimFunctions.PrefixDiamOn  'Präfix Durchmesser
                     Select Case DimType
-                        Case 1  'linear
+                        Case DimTypeConstants.igLinear  'linear
                             ' The superfix, subfix, prefix and suffix are all cleared first, so
                             ' the new prefix replaces any earlier text instead of adding to it.
                             .SuperfixString = ""
@@ -493,28 +494,28 @@ Public Module DimEdFunctions
                             .PrefixString = ""
                             .SuffixString = ""
                             .PrefixString = "%DI"
-                        Case 2, 4, 5, 9  'radial, diameter, ordinate, angular
+                        Case DimTypeConstants.igRadius, DimTypeConstants.igDiameter, DimTypeConstants.igOrdinate, DimTypeConstants.igAngular  'radial, diameter, ordinate, angular
                             .Style.AutoSuppressDiameter = False
                     End Select
                 Case DimFunctions.PrefixDiamOff  'Präfix Durchmesser aus
                     Select Case DimType
-                        Case 1  'linear
+                        Case DimTypeConstants.igLinear  'linear
                             .SuperfixString = ""
                             .SubfixString = ""
                             .PrefixString = ""
                             .SuffixString = ""
-                        Case 2, 4, 5, 9  'radial, diameter, ordinate, angular
+                        Case DimTypeConstants.igRadius, DimTypeConstants.igDiameter, DimTypeConstants.igOrdinate, DimTypeConstants.igAngular  'radial, diameter, ordinate, angular
                             .Style.AutoSuppressDiameter = True
                     End Select
                 Case DimFunctions.PrefixSquare  'Präfix Quadrat
                     Select Case DimType
-                        Case 1  'linear
+                        Case DimTypeConstants.igLinear  'linear
                             .SuperfixString = ""
                             .SubfixString = ""
                             .PrefixString = ""
                             .SuffixString = ""
                             .PrefixString = "%SQ"
-                        Case 9  'angular
+                        Case DimTypeConstants.igAngular  'angular
                             ' Angular dimensions get the square prefix only when SymbolPosition is
                             ' 1. Otherwise the dimension is left as it was.
                             If .Style.SymbolPosition = 1 Then
@@ -526,7 +527,7 @@ Public Module DimEdFunctions
                             End If
                     End Select
                 Case DimFunctions.PrefixWidthFlats  'Präfix Schlüsselweite
-                    If DimType = 1 Then  'linear
+                    If DimType = DimTypeConstants.igLinear Then  'linear
                         .SuperfixString = ""
                         .SubfixString = ""
                         .PrefixString = ""
@@ -547,7 +548,7 @@ Public Module DimEdFunctions
                     .PrefixString = "Sys"
                 Case DimFunctions.PrefixSphereDiameter  'Präfix Kugeldurchmesser
                     Select Case DimType
-                        Case 1, 4, 5, 9  'linear, diameter, ordinate, angular
+                        Case DimTypeConstants.igLinear, DimTypeConstants.igDiameter, DimTypeConstants.igOrdinate, DimTypeConstants.igAngular  'linear, diameter, ordinate, angular
                             .SuperfixString = ""
                             .SubfixString = ""
                             .PrefixString = ""
@@ -556,14 +557,14 @@ Public Module DimEdFunctions
                     End Select
                 Case DimFunctions.PrefixSphereRadius  'Präfix Kugelradius
                     Select Case DimType
-                        Case 2  'radial
+                        Case DimTypeConstants.igRadius  'radial
                             ' Only the prefix is replaced here. Any existing superfix, subfix and
                             ' suffix stay.
                             .PrefixString = "S"
                     End Select
                 Case DimFunctions.PrefixArcLength  'Präfix Bogenlänge
                     Select Case DimType
-                        Case 6
+                        Case DimTypeConstants.igArcLength
                             .SuperfixString = ""
                             .SubfixString = ""
                             .PrefixString = ""
@@ -572,7 +573,7 @@ Public Module DimEdFunctions
                     End Select
                 Case DimFunctions.PrefixDevelopedLength  'Präfix Abwicklung
                     Select Case DimType
-                        Case 1  'linear
+                        Case DimTypeConstants.igLinear  'linear
                             .SuperfixString = ""
                             .SubfixString = ""
                             .PrefixString = ""
@@ -658,7 +659,7 @@ Public Module DimEdFunctions
                     End Select
                 Case DimFunctions.HoleCallout  'Holecallout
                     Select Case DimType
-                        Case 4, 5, 1, 2  'diameter, ordinate, linear, radial
+                        Case DimTypeConstants.igDiameter, DimTypeConstants.igOrdinate, DimTypeConstants.igLinear, DimTypeConstants.igRadius  'diameter, ordinate, linear, radial
                             ' Only an exact "%TS" prefix is removed. Any other prefix is kept when
                             ' the type changes to 12.
                             If .PrefixString = "%TS" Then
@@ -702,12 +703,12 @@ Public Module DimEdFunctions
                     .Inspection = False
                     .OverrideString = ""
                     .Style.NTSSymbol = 1
-                    .Style.TerminatorType = 2
-                    .Style.OriginTerminatorType = 2
+                    .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
+                    .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
                     .Style.TerminatorDisplay = 3
                     .Style.ProjectionLineDisplay = 3
-                    .Style.OriginTerminatorType = 2
-                    .Style.TerminatorType = 2
+                    .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
+                    .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
                     .Style.SymbolPosition = 2
                     .TerminatorPosition = False
                     ' Besides text and style, this also empties both tolerances and the tolerance
@@ -931,12 +932,12 @@ Public Module DimEdFunctions
     ''' Returns the screen's horizontal pixels per inch, for example 96 at 100 % scaling.
     ''' </summary>
     Public Function GetDisplayResolution() As Integer
-        Dim Width, Hdc, hwnd As Integer
+        Dim PixelsPerInch, Hdc, hwnd As Integer
         ' hwnd is never assigned, so it is 0, and GetDC(0) returns the device context of the whole
         ' screen.
         Hdc = GetDC(hwnd)                       ' Get the device context for the screen.
-        Width = GetDeviceCaps(Hdc, LOGPIXELSX)  ' Get the horizontal resolution in pixels/inch.
+        PixelsPerInch = GetDeviceCaps(Hdc, LOGPIXELSX)  ' Get the horizontal resolution in pixels/inch.
         ReleaseDC(hwnd, Hdc)                    ' Give the screen's device context back.
-        Return Width
+        Return PixelsPerInch
     End Function
 End Module

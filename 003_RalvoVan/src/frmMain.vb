@@ -32,11 +32,11 @@ Partial Friend Class frmMain
                 ' m_Mouse is declared WithEvents, so this assignment also connects Mouse_MouseDown
                 ' to the new command's mouse. Setting the command to Nothing leaves m_Mouse as it
                 ' was.
-                m_Mouse = CType(m_SECommand, SolidEdgeFramework_VALRETIA.DISECommand).Mouse
-                CType(m_Mouse, SolidEdgeFramework_VALRETIA.DISEMouse).WindowTypes = 1
-                CType(m_Mouse, SolidEdgeFramework_VALRETIA.DISEMouse).LocateMode = 1
-                CType(m_Mouse, SolidEdgeFramework_VALRETIA.DISEMouse).ClearLocateFilter()
-                CType(m_Mouse, SolidEdgeFramework_VALRETIA.DISEMouse).AddToLocateFilter(34)
+                m_Mouse = m_SECommand.Mouse
+                m_Mouse.WindowTypes = 1
+                m_Mouse.LocateMode = 1
+                m_Mouse.ClearLocateFilter()
+                m_Mouse.AddToLocateFilter(34)
             End If
         End Set
     End Property
@@ -55,7 +55,7 @@ Partial Friend Class frmMain
         Dim Col As Integer
         Dim Row As Integer
         Dim FunctionNr As Integer
-        Dim FunctionNrTxt As String
+        Dim ThisToolTip As String
         Dim FunctionSet As Boolean = False
 
         Dim ThisButton As Button
@@ -65,9 +65,6 @@ Partial Friend Class frmMain
         Me.Text = MainNLS.GetNLString("Cmd1.CmdText", Result)
         ' A positive Result from the lookup means no text was returned, so a fixed title is used.
         If Result > 0 Then Me.Text = "Bemaßungseditor"
-
-        'Get Application pointer
-        Dim MyApplication = SEAppl
 
         'Set dimension of the button controls
         ButtonLayoutPanel.Width = 148
@@ -108,14 +105,14 @@ Partial Friend Class frmMain
             ThisButton.Anchor = Windows.Forms.AnchorStyles.Top Or Windows.Forms.AnchorStyles.Left Or Windows.Forms.AnchorStyles.Bottom Or Windows.Forms.AnchorStyles.Right
 
             'Tooltips für Funktionen einrichten
-            FunctionNrTxt = MainNLS.GetNLString("ToolTips.Button" & Format(CellPos.Row * 100 + CellPos.Column, "0000"), Result)
+            ThisToolTip = MainNLS.GetNLString("ToolTips.Button" & Format(CellPos.Row * 100 + CellPos.Column, "0000"), Result)
 
             ' The two counter functions show the current counter value in their tooltip, e.g.
             ' "...-->[5]".
-            If FunctionNr = 1002 Or FunctionNr = 1202 Then
-                ToolTip.SetToolTip(ButtonLayoutPanel.Controls.Item(Row), FunctionNrTxt & "-->[" & DimEdFunctions.DimCountNumber & "]")
+            If FunctionNr = DimFunctions.PostXn Or FunctionNr = DimFunctions.PreXn Then
+                ToolTip.SetToolTip(ButtonLayoutPanel.Controls.Item(Row), ThisToolTip & "-->[" & DimEdFunctions.DimCountNumber & "]")
             Else
-                ToolTip.SetToolTip(ButtonLayoutPanel.Controls.Item(Row), FunctionNrTxt)
+                ToolTip.SetToolTip(ButtonLayoutPanel.Controls.Item(Row), ThisToolTip)
             End If
             If DimEdFunctions.LastFunction = FunctionNr Then
                 FunctionSet = True
@@ -137,7 +134,7 @@ Partial Friend Class frmMain
         Next
 
         'Reset the last function if no button matches it
-        If FunctionSet = False Then DimEdFunctions.LastFunction = -1
+        If FunctionSet = False Then DimEdFunctions.LastFunction = DimFunctions.NoFunction
 
         ' The form is sized to fit its content. Width is the panel plus 6 px. Height is the
         ' dropdown bottom plus 3 px, plus the border and caption height (Height minus
@@ -190,7 +187,7 @@ Partial Friend Class frmMain
         RalvoVan.ToolBase.ReleaseCOM(m_Mouse)
         ' Ending the command may fail once the application is gone, so the error is ignored.
         Try
-            CType(m_SECommand, SolidEdgeFramework_VALRETIA.DISECommand).Done = True
+            m_SECommand.Done = True
         Catch ex As Exception
 
         End Try
@@ -200,7 +197,6 @@ Partial Friend Class frmMain
     Private Sub Buttons_ButtonClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Button000.Click, Button001.Click, Button002.Click, Button003.Click, Button010.Click, Button011.Click, Button020.Click, Button021.Click, Button022.Click, Button030.Click, Button031.Click, Button040.Click, Button041.Click, Button042.Click, Button050.Click, Button051.Click, Button052.Click, Button060.Click, Button061.Click, Button062.Click, Button063.Click, Button070.Click, Button071.Click, Button072.Click, Button073.Click, Button080.Click, Button081.Click, Button082.Click, Button083.Click, Button090.Click, Button091.Click, Button092.Click, Button093.Click, Button100.Click, Button101.Click, Button102.Click, Button103.Click, Button110.Click, Button111.Click, Button113.Click, Button120.Click, Button121.Click, Button122.Click, Button130.Click, Button131.Click, Button132.Click, Button133.Click, Button140.Click, Button141.Click, Button142.Click, Button143.Click
         Dim ActButton As Button
         Dim CellPos As TableLayoutPanelCellPosition
-        Dim FunctionNrTxt As String
         Dim Result As Integer
 
         ActButton = eventSender
@@ -220,7 +216,7 @@ Partial Friend Class frmMain
 
         'Spezielle Vorbereitung Maßzähler
         Select Case DimEdFunctions.LastFunction
-            Case 1002, 1202 'Maßzähler oder Maßzähler mit Präfix
+            Case DimFunctions.PostXn, DimFunctions.PreXn 'Maßzähler oder Maßzähler mit Präfix
                 ' One counter dialog is created and reused on later clicks. It is shown modally,
                 ' 50 px in from the palette's top-left corner.
                 If DimCount Is Nothing Then
@@ -229,7 +225,7 @@ Partial Friend Class frmMain
                 End If
                 DimCount.XPos = Me.Left + 50
                 DimCount.YPos = Me.Top + 50
-                If DimEdFunctions.LastFunction = 1002 Then
+                If DimEdFunctions.LastFunction = DimFunctions.PostXn Then
                     DimCount.GetPrefix = False
                 Else
                     DimCount.GetPrefix = True
@@ -302,11 +298,11 @@ Partial Friend Class frmMain
     Private Sub DropDwnToleranceDisplay_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles DropDwnToleranceDisplay.SelectionChangeCommitted
         ' The choice is remembered per function, so InitToleranceDropDown can restore it when that
         ' button is pressed again.
-        If DimEdFunctions.LastFunction = 1401 Then
+        If DimEdFunctions.LastFunction = DimFunctions.DimValueTolerance Then
             DimEdFunctions.LastTolFunction = DropDwnToleranceDisplay.SelectedIndex
-        ElseIf DimEdFunctions.LastFunction = 1402 Then
+        ElseIf DimEdFunctions.LastFunction = DimFunctions.DimValueTolClass Then
             DimEdFunctions.LastClassFunction = DropDwnToleranceDisplay.SelectedIndex
-        ElseIf DimEdFunctions.LastFunction = 1403 Then
+        ElseIf DimEdFunctions.LastFunction = DimFunctions.DimValueHoleShaft Then
             DimEdFunctions.LastHoleShaftFunction = DropDwnToleranceDisplay.SelectedIndex
         End If
         '17.02.2011 Anzeige Text als Tooltip hinzugefügt
@@ -319,10 +315,10 @@ Partial Friend Class frmMain
     ''' </summary>
     Private Sub HighlightPressedButton(ByVal ClickedButtonName As String)
         Dim ThisButton As Button
-        Dim Row As Integer
+        Dim i As Integer
 
-        For Row = 0 To ButtonLayoutPanel.Controls.Count - 1
-            ThisButton = ButtonLayoutPanel.Controls.Item(Row)
+        For i = 0 To ButtonLayoutPanel.Controls.Count - 1
+            ThisButton = ButtonLayoutPanel.Controls.Item(i)
             If ThisButton.Name = ClickedButtonName Then
                 ThisButton.FlatAppearance.BorderColor = System.Drawing.Color.OrangeRed
             Else
@@ -337,11 +333,11 @@ Partial Friend Class frmMain
         Select Case ButtonNumber
             ' Functions that need a particular dimension kind ask for it in the status bar. All
             ' others ask for any dimension.
-            Case 300, 301
+            Case DimFunctions.DiameterBent, DimFunctions.DiameterNotBent
                 m_SEAppl.StatusBar = HelpText & ", " & MainNLS.GetNLString("MessageText.SelectRadiusOrDiameterDim", Result)
-            Case 400, 401, 402, 703
+            Case DimFunctions.RadiusLineNotConnect, DimFunctions.RadiusLineConnect, DimFunctions.RadiusLineConnInside, DimFunctions.PrefixSphereRadius
                 m_SEAppl.StatusBar = HelpText & ", " & MainNLS.GetNLString("MessageText.SelectRadiusDim", Result)
-            Case 800
+            Case DimFunctions.PrefixArcLength
                 m_SEAppl.StatusBar = HelpText & ", " & MainNLS.GetNLString("MessageText.SelectArclenDim", Result)
             Case Else
                 m_SEAppl.StatusBar = HelpText & ", " & MainNLS.GetNLString("MessageText.SelectDim", Result)
@@ -384,7 +380,7 @@ Partial Friend Class frmMain
     End Sub
     Private Sub InitToleranceDropDown(ByVal ThisCombo As ComboBox, ByVal CurrentFunction As Integer)
         Select Case CurrentFunction
-            Case 1401 '  ToleranceOnly
+            Case DimFunctions.DimValueTolerance '  ToleranceOnly
                 ThisCombo.DataSource = TolListTexts
                 ThisCombo.DropDownWidth = DropDwnToleranceDisplay.Width + 50
                 ' The stored index must lie within the bound list: only 0 for tolerance, 0 to 3
@@ -392,13 +388,13 @@ Partial Friend Class frmMain
                 ThisCombo.SelectedIndex = DimEdFunctions.LastTolFunction
                 ThisCombo.Enabled = True
                 ToolTip.SetToolTip(ThisCombo, DropDwnToleranceDisplay.SelectedItem.ToString)
-            Case 1402
+            Case DimFunctions.DimValueTolClass
                 ThisCombo.DataSource = ClassListTexts
                 ThisCombo.DropDownWidth = DropDwnToleranceDisplay.Width + 50
                 ThisCombo.SelectedIndex = DimEdFunctions.LastClassFunction
                 ThisCombo.Enabled = True
                 ToolTip.SetToolTip(ThisCombo, DropDwnToleranceDisplay.SelectedItem.ToString)
-            Case 1403
+            Case DimFunctions.DimValueHoleShaft
                 ThisCombo.DataSource = HoleShaftListTexts
                 ThisCombo.DropDownWidth = DropDwnToleranceDisplay.Width + 50
                 ThisCombo.SelectedIndex = DimEdFunctions.LastHoleShaftFunction
