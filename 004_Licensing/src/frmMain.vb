@@ -22,7 +22,7 @@ Public Class frmMain
 
     Private Const REG_KEY_TOOLS_BASE = "VALRETIA\SE Tools"           'Registryschlüssel für Einstellungen / Tracemodus / letzter Lizenzpfad
     Private Const REG_STD_CULTURE = "DefaultCulture"
-    Private Const REV_VAL_LICFILEPATH = "LastUsedLicPath"
+    Private Const REG_VAL_LICFILEPATH = "LastUsedLicPath"
 
     Private Sub FrmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
@@ -43,7 +43,7 @@ Public Class frmMain
         End If
 
         ConfigFile.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")              'CurrentUser weil der Lizenzpfad nur für den konkreten Nutzer sein kann
-        LastOpenDir = ConfigFile.GetConfigString(REG_KEY_TOOLS_BASE, REV_VAL_LICFILEPATH, "")
+        LastOpenDir = ConfigFile.GetConfigString(REG_KEY_TOOLS_BASE, REG_VAL_LICFILEPATH, "")
         If LastOpenDir = "" Then LastOpenDir = My.Computer.FileSystem.SpecialDirectories.MyDocuments
 
         ConfigFile = Nothing
@@ -84,7 +84,7 @@ Public Class frmMain
                 ConfigFile.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
                 ' The folder of the chosen file becomes the start folder of the next dialog; it is
                 ' stored only after OpenLicenseFile returned.
-                ConfigFile.SetConfigString(REG_KEY_TOOLS_BASE, REV_VAL_LICFILEPATH, Directory.GetParent(OpenFileDialog.FileName).FullName)
+                ConfigFile.SetConfigString(REG_KEY_TOOLS_BASE, REG_VAL_LICFILEPATH, Directory.GetParent(OpenFileDialog.FileName).FullName)
                 ConfigFile = Nothing
         End Select
     End Sub
