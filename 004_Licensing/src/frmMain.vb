@@ -746,10 +746,10 @@ Public Class frmMain
                 Next
 
                 ' Licenzen suchen und anzeigen für Tools ohne gefundene Lizenz
-                Dim VALRETIATool As cToolInfo, i2 As Integer
+                Dim Tool As cToolInfo, i2 As Integer
                 For i2 = 0 To m_Tools.Tools.Count - 1
-                    VALRETIATool = m_Tools.Tools.Values(i2)
-                    With VALRETIATool
+                    Tool = m_Tools.Tools.Values(i2)
+                    With Tool
                         ' Second pass: licensable tools (index below 100) that no licence matched
                         ' get a wheat row. The gray foreground set below is what ItemChecked uses
                         ' to refuse ticking them; red rows can be ticked but SaveToolChecksToReg
