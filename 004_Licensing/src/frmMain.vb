@@ -844,15 +844,13 @@ Public Class frmMain
             LanguageIni As String = "",
             SystemLanguage As String = "",
             TheLanguage As String = "",
-            ConfigFile As New ConfigFile,
-            Path As String
+            ConfigFile As New ConfigFile
 
         'Holen Ini
         ConfigFile.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
-        Path = REG_KEY_TOOLS_BASE
 
         Try
-            LanguageIni = ConfigFile.GetConfigString(Path, REG_STD_CULTURE, "")
+            LanguageIni = ConfigFile.GetConfigString(REG_KEY_TOOLS_BASE, REG_STD_CULTURE, "")
         Catch ex As Exception
         End Try
         LanguageFromBS = CultureInfo.CurrentUICulture.Name
@@ -883,7 +881,7 @@ Public Class frmMain
         ElseIf LanguageIni = "" And SystemLanguage <> "" Then ' ISO Language gefunden
 
             ' The SE language is stored so that later starts find it in the registry.
-            ConfigFile.SetConfigString(Path, REG_STD_CULTURE, SystemLanguage)
+            ConfigFile.SetConfigString(REG_KEY_TOOLS_BASE, REG_STD_CULTURE, SystemLanguage)
             TheLanguage = SystemLanguage
 
         Else 'Sonderfall SystemLanguage nicht gefunden
@@ -898,13 +896,11 @@ Public Class frmMain
     End Function
 
     Private Sub SetLanguage(ByVal NewLanguage As String)
-        Dim ConfigFile As New ConfigFile,
-            Path As String
+        Dim ConfigFile As New ConfigFile
 
         ConfigFile.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
-        Path = REG_KEY_TOOLS_BASE
         Try
-            ConfigFile.SetConfigString(Path, REG_STD_CULTURE, NewLanguage)
+            ConfigFile.SetConfigString(REG_KEY_TOOLS_BASE, REG_STD_CULTURE, NewLanguage)
         Catch ex As Exception
         End Try
     End Sub
