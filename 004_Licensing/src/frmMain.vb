@@ -22,7 +22,7 @@ Public Class frmMain
 
     Private Const REG_KEY_TOOLS_BASE = "VALRETIA\SE Tools"           'Registryschlüssel für Einstellungen / Tracemodus / letzter Lizenzpfad
     Private Const REG_STD_CULTURE = "DefaultCulture"
-    Private Const REV_VAL_LICFILEPATH = "LastUsedLicPath"
+    Private Const REG_VAL_LICFILEPATH = "LastUsedLicPath"
 
     Private Sub FrmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
@@ -43,7 +43,7 @@ Public Class frmMain
         End If
 
         ConfigFile.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")              'CurrentUser weil der Lizenzpfad nur für den konkreten Nutzer sein kann
-        LastOpenDir = ConfigFile.GetConfigString(REG_KEY_TOOLS_BASE, REV_VAL_LICFILEPATH, "")
+        LastOpenDir = ConfigFile.GetConfigString(REG_KEY_TOOLS_BASE, REG_VAL_LICFILEPATH, "")
         If LastOpenDir = "" Then LastOpenDir = My.Computer.FileSystem.SpecialDirectories.MyDocuments
 
         ConfigFile = Nothing
@@ -84,7 +84,7 @@ Public Class frmMain
                 ConfigFile.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
                 ' The folder of the chosen file becomes the start folder of the next dialog; it is
                 ' stored only after OpenLicenseFile returned.
-                ConfigFile.SetConfigString(REG_KEY_TOOLS_BASE, REV_VAL_LICFILEPATH, Directory.GetParent(OpenFileDialog.FileName).FullName)
+                ConfigFile.SetConfigString(REG_KEY_TOOLS_BASE, REG_VAL_LICFILEPATH, Directory.GetParent(OpenFileDialog.FileName).FullName)
                 ConfigFile = Nothing
         End Select
     End Sub
@@ -746,10 +746,10 @@ Public Class frmMain
                 Next
 
                 ' Licenzen suchen und anzeigen für Tools ohne gefundene Lizenz
-                Dim VALRETIATool As cToolInfo, i2 As Integer
+                Dim Tool As cToolInfo, i2 As Integer
                 For i2 = 0 To m_Tools.Tools.Count - 1
-                    VALRETIATool = m_Tools.Tools.Values(i2)
-                    With VALRETIATool
+                    Tool = m_Tools.Tools.Values(i2)
+                    With Tool
                         ' Second pass: licensable tools (index below 100) that no licence matched
                         ' get a wheat row. The gray foreground set below is what ItemChecked uses
                         ' to refuse ticking them; red rows can be ticked but SaveToolChecksToReg
@@ -844,15 +844,13 @@ Public Class frmMain
             LanguageIni As String = "",
             SystemLanguage As String = "",
             TheLanguage As String = "",
-            ConfigFile As New ConfigFile,
-            Path As String
+            ConfigFile As New ConfigFile
 
         'Holen Ini
         ConfigFile.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
-        Path = REG_KEY_TOOLS_BASE
 
         Try
-            LanguageIni = ConfigFile.GetConfigString(Path, REG_STD_CULTURE, "")
+            LanguageIni = ConfigFile.GetConfigString(REG_KEY_TOOLS_BASE, REG_STD_CULTURE, "")
         Catch ex As Exception
         End Try
         LanguageFromBS = CultureInfo.CurrentUICulture.Name
@@ -883,7 +881,7 @@ Public Class frmMain
         ElseIf LanguageIni = "" And SystemLanguage <> "" Then ' ISO Language gefunden
 
             ' The SE language is stored so that later starts find it in the registry.
-            ConfigFile.SetConfigString(Path, REG_STD_CULTURE, SystemLanguage)
+            ConfigFile.SetConfigString(REG_KEY_TOOLS_BASE, REG_STD_CULTURE, SystemLanguage)
             TheLanguage = SystemLanguage
 
         Else 'Sonderfall SystemLanguage nicht gefunden
@@ -898,13 +896,11 @@ Public Class frmMain
     End Function
 
     Private Sub SetLanguage(ByVal NewLanguage As String)
-        Dim ConfigFile As New ConfigFile,
-            Path As String
+        Dim ConfigFile As New ConfigFile
 
         ConfigFile.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
-        Path = REG_KEY_TOOLS_BASE
         Try
-            ConfigFile.SetConfigString(Path, REG_STD_CULTURE, NewLanguage)
+            ConfigFile.SetConfigString(REG_KEY_TOOLS_BASE, REG_STD_CULTURE, NewLanguage)
         Catch ex As Exception
         End Try
     End Sub
