@@ -44,8 +44,8 @@ Module SE_Draw
     Private pStart2 As Point2
     Private pEnd1 As Point2
     Private pEnd2 As Point2
-    Private Line2d_1 As Line2
-    Private Line2d_2 As Line2
+    Private InfiniteLine1 As Line2
+    Private InfiniteLine2 As Line2
 
 #Region "Lokale Funktionen"
     ''' <summary>
@@ -218,7 +218,7 @@ Module SE_Draw
         Dim oPointOfIntersection As Point2
 
         ' False means there is no intersection point, which is reported as parallel lines.
-        If (V2PointOfIntersectionLineLine(Line2d_1, Line2d_2, oPointOfIntersection) = True) Then
+        If (V2PointOfIntersectionLineLine(InfiniteLine1, InfiniteLine2, oPointOfIntersection) = True) Then
             dParameter1 = V2ParameterOfPointOnLineFromPointToPoint(oPointOfIntersection, pStart1, pEnd1)
             dParameter2 = V2ParameterOfPointOnLineFromPointToPoint(oPointOfIntersection, pStart2, pEnd2)
 
@@ -381,7 +381,7 @@ Module SE_Draw
 
             oSelectedDVLine1.GetStartPoint(pStart1.x, pStart1.y)
             oSelectedDVLine1.GetEndPoint(pEnd1.x, pEnd1.y)
-            Line2d_1 = V2LineThroughTwoPoints(pStart1, pEnd1)
+            InfiniteLine1 = V2LineThroughTwoPoints(pStart1, pEnd1)
         ElseIf CmdStep = CommandStep.STEP_SECOND_LINE Then
             If bLineInView = True Then
                 ' -- Anlegen einer Bemaßung setzt stets bemaßbare 2D-Grafik (ungleich Blöcke/Symbole) einer Ansicht voraus
@@ -403,7 +403,7 @@ Module SE_Draw
 
                 oSelectedDVLine2.GetStartPoint(pStart2.x, pStart2.y)
                 oSelectedDVLine2.GetEndPoint(pEnd2.x, pEnd2.y)
-                Line2d_2 = V2LineThroughTwoPoints(pStart2, pEnd2)
+                InfiniteLine2 = V2LineThroughTwoPoints(pStart2, pEnd2)
             Else
                 MsgBox(gCmdNLS.GetNLString("Cmd1.MsgNoViewAllowed", lRet), MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.SystemModal, gsLocalToolName)
             End If
@@ -434,7 +434,7 @@ ReturnValue:
 
             oSelectedLine1.GetStartPoint(pStart1.x, pStart1.y)
             oSelectedLine1.GetEndPoint(pEnd1.x, pEnd1.y)
-            Line2d_1 = V2LineThroughTwoPoints(pStart1, pEnd1)
+            InfiniteLine1 = V2LineThroughTwoPoints(pStart1, pEnd1)
         ElseIf CmdStep = CommandStep.STEP_SECOND_LINE Then
             If bLineInView = True Then
                 ' -- Die erste Linie ist in einer Ansicht, somit muss die zweite Linie in der selben Ansicht sein 
@@ -448,7 +448,7 @@ ReturnValue:
 
                 oSelectedLine2.GetStartPoint(pStart2.x, pStart2.y)
                 oSelectedLine2.GetEndPoint(pEnd2.x, pEnd2.y)
-                Line2d_2 = V2LineThroughTwoPoints(pStart2, pEnd2)
+                InfiniteLine2 = V2LineThroughTwoPoints(pStart2, pEnd2)
             End If
         End If
 
