@@ -47,7 +47,7 @@ Public Class VALRETIATool
         Catch exception As Exception
         End Try
         ' SE-Version prüfen
-        Me.m_CommandsUnlocked = Me.CheckSEVersion(Me.m_SEApplication, 105)
+        Me.m_CommandsUnlocked = Me.CheckSEVersion(Me.m_SEApplication, MY_SE_VERSION)
 
         ' ---- Multilanguage start
         If m_Nls Is Nothing Then m_Nls = New NLS
