@@ -54,7 +54,6 @@ Public Const MY_TOOL_DEFAULT_LANGUAGE As String = "de-DE"
     ' --------------------------------------------------------------------------------------------------
     Friend Function GetLanguageSource(ByVal Startpath As String) As String
 
-        Dim sLanguageSource As String = ""
         Dim M_Dir As New System.IO.DirectoryInfo(Startpath)
 
         Dim strPath As String
@@ -70,11 +69,10 @@ Public Const MY_TOOL_DEFAULT_LANGUAGE As String = "de-DE"
 
         strPath = strPath & "\Languages"
 
-        sLanguageSource = strPath
         M_Dir = Nothing
 
 
-        Return sLanguageSource
+        Return strPath
 
     End Function
 
@@ -87,8 +85,7 @@ Public Const MY_TOOL_DEFAULT_LANGUAGE As String = "de-DE"
     Friend Function RegistryPath() As String
         ' Gives a key ending in "Version 105\Tools\RndTan". It must match UREG_TOOLS_BASE plus the
         ' short name.
-        Dim regKey As String = "VALRETIA\SE Tools\Version " & MY_SE_VERSION & "\Tools\" & MY_SHORT_NAME
-        Return regKey
+        Return "VALRETIA\SE Tools\Version " & MY_SE_VERSION & "\Tools\" & MY_SHORT_NAME
     End Function
 
     ' -- release standard COM object
