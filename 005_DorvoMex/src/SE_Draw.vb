@@ -157,10 +157,10 @@ Module SE_Draw
 
                 ocolLineStyles.Add(TANGENT_LINE_STYLE, sStandardLineStyle)
                 ' The width is read before oLineStyle is released and reused for the new style.
-                Dim d As Object = oLineStyle.Width
+                Dim StdWidth As Object = oLineStyle.Width
                 ReleaseCOM(oLineStyle)
                 oLineStyle = ocolLineStyles.Item(TANGENT_LINE_STYLE)
-                oLineStyle.Width = d / 2
+                oLineStyle.Width = StdWidth / 2
             Catch
             End Try
         Finally
