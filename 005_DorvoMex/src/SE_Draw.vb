@@ -365,15 +365,15 @@ Module SE_Draw
     ''' The second pick is accepted only if the first was in a view and both views have the same
     ''' Name. The second line is not highlighted.
     ''' </summary>
-    Private Function SaveAndHighlightDVLine(ByRef oLine As SolidEdgeFramework_VALRETIA.Reference, ByVal CmdStep As CommandStep) As Boolean
+    Private Function SaveAndHighlightDVLine(ByRef oLineRef As SolidEdgeFramework_VALRETIA.Reference, ByVal CmdStep As CommandStep) As Boolean
         Dim lRet As Integer
         Dim oView As SolidEdgeDraft_VALRETIA.DrawingView = Nothing
         Dim ReturnValue As Boolean = False
 
         If CmdStep = CommandStep.STEP_FIRST_LINE Then
             bLineInView = True
-            oSelectedView = oLine.ImmediateParent
-            oSelectedDVLine1 = oLine.Object
+            oSelectedView = oLineRef.ImmediateParent
+            oSelectedDVLine1 = oLineRef.Object
             sLineName1 = oSelectedDVLine1.Name
 
             Do2DHighlight(oSelectedDVLine1, True)
@@ -387,7 +387,7 @@ Module SE_Draw
                 ' -- Anlegen einer Bemaßung setzt stets bemaßbare 2D-Grafik (ungleich Blöcke/Symbole) einer Ansicht voraus
                 ' -- Zur ersten Linie müssen wir die zweite Linie in einer Ansicht auswählen
                 ' -- Eine zweite Linie sollte auch in der gleichen Ansicht wie die erste Ansicht liegen
-                oView = oLine.ImmediateParent
+                oView = oLineRef.ImmediateParent
 
                 ' -- Überprüfen ob die zweite Linie in der vorher gewählten Ansicht liegt
                 If (oView.Name) <> (oSelectedView.Name) Then
@@ -397,7 +397,7 @@ Module SE_Draw
                     GoTo ReturnValue
                 End If
 
-                oSelectedDVLine2 = oLine.Object
+                oSelectedDVLine2 = oLineRef.Object
                 sLineName2 = oSelectedDVLine2.Name
                 ReturnValue = True
 
