@@ -148,7 +148,7 @@ Friend Class NLS
     Public Function GetNLString(ByVal [Key] As String, ByRef [RC] As Integer, ByVal ParamArray SubData() As String) As String
         Dim I As Integer
         Dim SearchKey As String
-        Dim sKey As String
+        Dim sText As String
         Dim sFields() As String
         Dim nSubCount As Integer
         Dim sRes As String = ""
@@ -164,14 +164,14 @@ Friend Class NLS
 
         SearchKey = [Key].ToLower
         If MyStrings.ContainsKey(SearchKey) Then
-            sKey = MyStrings.GetByIndex(MyStrings.IndexOfKey(SearchKey))
+            sText = MyStrings.GetByIndex(MyStrings.IndexOfKey(SearchKey))
         Else
             RC = NLERR_NO_STRING
             Return "?" & [Key] & "?"
         End If
 
         ' Example: "A\nB" splits into "A" and "nB" and becomes "A", a newline, then "B".
-        sFields = sKey.Split(New Char() {"\"c})
+        sFields = sText.Split(New Char() {"\"c})
 
         For I = 0 To sFields.Length - 1
             ' An empty inner field comes from "\\". The backslash added here makes the next
@@ -217,20 +217,20 @@ Friend Class NLS
         Dim TmpData As String
         Dim SearchKey As String
         sLastError = ""
-        [RC] = 0
+        [RC] = NLERR_NO_ERROR
 
         SearchKey = [Key].ToLower
         If MyStrings.ContainsKey(SearchKey) Then
             TmpData = MyStrings.GetByIndex(MyStrings.IndexOfKey(SearchKey)).ToString
         Else
-            [RC] = 1
+            [RC] = NLERR_NO_STRING
             Return 0
         End If
 
         Try
             MyInt = Integer.Parse(TmpData)
         Catch ex As Exception
-            [RC] = 3
+            [RC] = NLERR_NO_VALID_NUMBER
         End Try
 
         Return MyInt
