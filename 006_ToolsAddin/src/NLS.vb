@@ -252,8 +252,7 @@ Friend Class NLS
 
 #Region "Private Functions"
     Private Function LangFileString(ByVal App As String, ByVal Culture As String) As String
-        Dim s As String = App & "_lan_" & Culture & ".txt"
-        Return s
+        Return App & "_lan_" & Culture & ".txt"
 
     End Function
 
@@ -262,9 +261,7 @@ Friend Class NLS
     ''' App_lan_de-??.txt. Culture needs at least two characters.
     ''' </summary>
     Private Function LangSearchFileString(ByVal App As String, ByVal Culture As String) As String
-        Dim s As String
-        s = App & "_lan_" & Culture.Substring(0, 2) & "-??.txt"
-        Return s
+        Return App & "_lan_" & Culture.Substring(0, 2) & "-??.txt"
 
     End Function
 

@@ -387,12 +387,10 @@ Public Class CLS_Logging
 
     Public Property LoggingMethod() As LogMethod
         Get
-            Dim methodTemp As LogMethod = mLogMethod
-            Return methodTemp
+            Return mLogMethod
         End Get
         Set(ByVal Value As LogMethod)
-            Dim methodTemp As LogMethod = Value
-            Select Case methodTemp
+            Select Case Value
 
                 ' Any assignment clears the file name, so LoggingFilename must be set after
                 ' the method. Out-of-range values fall back to the text file.
@@ -406,8 +404,7 @@ Public Class CLS_Logging
     End Property
     Public Property LoggingFilename() As String
         Get
-            Dim filenameTemp As String = mLogFileName
-            Return filenameTemp
+            Return mLogFileName
         End Get
         Set(ByVal Value As String)
             mLogFileName = Value
@@ -419,8 +416,7 @@ Public Class CLS_Logging
     End Property
     Public ReadOnly Property LoggingIndent() As Int16
         Get
-            Dim indentTemp As Int16 = mLogIndent
-            Return indentTemp
+            Return mLogIndent
         End Get
     End Property
     Public Property LoggingIndentString() As String
@@ -433,8 +429,7 @@ Public Class CLS_Logging
     End Property
     Public Property LoggingLevelMax() As Int32
         Get
-            Dim levelMaxTemp As Int32 = mLogLevelMax
-            Return levelMaxTemp
+            Return mLogLevelMax
         End Get
         Set(ByVal Value As Int32)
             ' Negative levels are clamped to 0.
@@ -447,8 +442,7 @@ Public Class CLS_Logging
     End Property
     Public Property LoggingLevel() As Int32
         Get
-            Dim levelTemp As Int32 = mLogLevel
-            Return levelTemp
+            Return mLogLevel
         End Get
         Set(ByVal Value As Int32)
             If Value >= 0 Then
@@ -460,8 +454,7 @@ Public Class CLS_Logging
     End Property
     Public Property LoggingModule() As String
         Get
-            Dim moduleTemp As String = mLogModule
-            Return moduleTemp
+            Return mLogModule
         End Get
         Set(ByVal Value As String)
             mLogModule = Value
@@ -469,8 +462,7 @@ Public Class CLS_Logging
     End Property
     Public Property ShowIndents() As Boolean
         Get
-            Dim boolTemp As Boolean = mLogShowIndents
-            Return boolTemp
+            Return mLogShowIndents
         End Get
         Set(ByVal Value As Boolean)
             mLogShowIndents = Value

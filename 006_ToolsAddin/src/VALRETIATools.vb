@@ -90,12 +90,10 @@ Friend Class VALRETIATools
         Dim Tool As VALRETIATool.VALRETIAToolInterfaces.IPBUTool = Nothing
         Dim ToolVersionString As String = ""
         Dim ToolVersion As Integer = 0
-        Dim ReturnString As String = ""
         Dim AllFiles As New Collections.ObjectModel.Collection(Of String)
 
         If m_ToolPath = "" Then
-            ReturnString = "Directory not set"
-            Return ReturnString
+            Return "Directory not set"
         End If
 
         'Get the tool files.
@@ -287,8 +285,7 @@ Friend Class VALRETIATools
                 End If
             End If
         Next
-        ReturnString = Result
-        Return ReturnString
+        Return Result
     End Function
     ''' <summary>
     ''' Re-reads every flag from the registry. Tools with version 0 use the current SEVersion.
