@@ -119,33 +119,33 @@ Public Class PBUAddin
 
             ' The lookup is keyed by the lower-case category ID, so the keys in SeEnvInfos must be
             ' stored in lower case.
-            Dim licmd As cEnvironmentInfo = m_Environments.SeEnvInfos.Item(EnvCatID.ToLower)
+            Dim SeEnvInfo As cEnvironmentInfo = m_Environments.SeEnvInfos.Item(EnvCatID.ToLower)
 
             Try
                 With m_addin
                     ' A failure here is ignored, and the buttons below are still attempted.
-                    .SetAddInInfo(ResourceHandle, EnvCatID, MENU_NAME, , , , , licmd.CommandCount, _
+                    .SetAddInInfo(ResourceHandle, EnvCatID, MENU_NAME, , , , , SeEnvInfo.CommandCount, _
                                   m_CommandText, m_CommandIDs)
                 End With
             Catch ex As Exception
 
             End Try
 
-            For i = 0 To licmd.CommandCount - 1
+            For i = 0 To SeEnvInfo.CommandCount - 1
                 ' Each button has its own Try, so one failing command does not stop the rest.
                 Try
                     ' A negative command ID means no button is created for that entry.
-                    If licmd.CommandIds(i) >= 0 Then
-                        licmd.Buttons(i) = m_addin.AddCommandBarButton(EnvCatID, licmd.GroupNames(i), licmd.CommandIds(i))
-                        licmd.Buttons(i).LoadFace(licmd.CommandIcons(i))
-                        licmd.Buttons(i).Style = licmd.CommandStyles(i)
+                    If SeEnvInfo.CommandIds(i) >= 0 Then
+                        SeEnvInfo.Buttons(i) = m_addin.AddCommandBarButton(EnvCatID, SeEnvInfo.GroupNames(i), SeEnvInfo.CommandIds(i))
+                        SeEnvInfo.Buttons(i).LoadFace(SeEnvInfo.CommandIcons(i))
+                        SeEnvInfo.Buttons(i).Style = SeEnvInfo.CommandStyles(i)
                     End If
                 Catch ex As Exception
 
                 End Try
             Next
 
-            licmd = Nothing
+            SeEnvInfo = Nothing
 
         End If
 

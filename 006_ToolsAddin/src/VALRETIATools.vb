@@ -10,8 +10,8 @@ Friend Class VALRETIATools
     ''' </summary>
     Public Tools As New SortedList(Of Integer, cToolInfo)
 
-    Private Const VALRETIA_TOOL_INTERFACE_NAME As String = "VALRETIAToolInfo"
-    Private Const VALRETIA_TOOL_COMMAND_INTERFACE_NAME As String = "VALRETIATool"
+    Private Const VALRETIA_TOOL_INFO_TYPE_NAME As String = "VALRETIAToolInfo"
+    Private Const VALRETIA_TOOL_TYPE_NAME As String = "VALRETIATool"
 
     Private Const REG_KEY_TOOLS_BASE As String = "VALRETIA\SE Tools\Version "
     Private Const REG_KEY_TOOLS As String = "\Tools\"
@@ -407,7 +407,7 @@ Friend Class VALRETIATools
             Dim MyType As System.Type = Ass.GetType(MyTypes(Count).FullName)
             ' Types are matched by simple name in any namespace. If several match, the last one
             ' created wins.
-            If MyTypes(Count).Name = VALRETIA_TOOL_INTERFACE_NAME Then
+            If MyTypes(Count).Name = VALRETIA_TOOL_INFO_TYPE_NAME Then
 
                 Try
                     'Try and create the tool info object reference and return it.
@@ -423,7 +423,7 @@ Friend Class VALRETIATools
                     MsgBox("Error loading Toolinfo:" & vbCrLf & thisFile & vbCrLf & ex.Message)
                 End Try
 
-            ElseIf MyTypes(Count).Name = VALRETIA_TOOL_COMMAND_INTERFACE_NAME Then
+            ElseIf MyTypes(Count).Name = VALRETIA_TOOL_TYPE_NAME Then
 
                 Try
                     ToolObject = System.Activator.CreateInstance(MyType)

@@ -122,7 +122,7 @@ Module mod_Commands
     Public Function GenerateEnvironmentCommands(ByVal CurrentEnvironment As String) As Boolean
         Dim m_EnvExist As Boolean
         Dim m_UBoundCommands As Integer
-        Dim m_ToolCounter As Integer = 0              'Zählt die Tools in der Environment um jedes Tool einer eigenen Buttonleistengruppe zuweisen zu können
+        Dim m_CommandCounter As Integer = 0           'Zählt die Tools in der Environment um jedes Tool einer eigenen Buttonleistengruppe zuweisen zu können
         Dim m_ToolIndex As Integer
         Dim m_ToolCmdIndex As Short
         Dim m_CmdShortName As String
@@ -144,26 +144,26 @@ Module mod_Commands
                     ' loop through the group commands
                     For m_CmdListIndex As Integer = 0 To .Groups.Values(m_GroupIndex).CmdList.Count - 1
                         'get command code
-                        .GroupNames(m_ToolCounter) = .Groups.Values(m_GroupIndex).GroupName
-                        .CommandIds(m_ToolCounter) = .Groups.Values(m_GroupIndex).CmdList.Values(m_CmdListIndex)
-                        m_CommandIDs(m_ToolCounter) = .CommandIds(m_ToolCounter)
+                        .GroupNames(m_CommandCounter) = .Groups.Values(m_GroupIndex).GroupName
+                        .CommandIds(m_CommandCounter) = .Groups.Values(m_GroupIndex).CmdList.Values(m_CmdListIndex)
+                        m_CommandIDs(m_CommandCounter) = .CommandIds(m_CommandCounter)
                         ' Set the tool name corresponding to the index
-                        If m_CommandIDs(m_ToolCounter) >= 0 Then
+                        If m_CommandIDs(m_CommandCounter) >= 0 Then
                             .Groups.Values(m_GroupIndex).CommandByIndex(m_CmdListIndex, m_ToolIndex, m_ToolCmdIndex)
                             m_CmdShortName = m_Tools.Tools.Item(m_ToolIndex).ShortName
-                            m_CommandText(m_ToolCounter) = ADDIN_CMD_NAME & m_CmdShortName & Format(m_ToolCmdIndex, "00") + ControlChars.Lf + m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandText(m_ToolCmdIndex)
+                            m_CommandText(m_CommandCounter) = ADDIN_CMD_NAME & m_CmdShortName & Format(m_ToolCmdIndex, "00") + ControlChars.Lf + m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandText(m_ToolCmdIndex)
                             ' Add Tools to the commandbar
-                            Dim m_ToolString As String = m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandDescription(m_ToolCmdIndex)
-                            If m_ToolString.Contains(ControlChars.Lf) Then
-                                m_CommandText(m_ToolCounter) += ControlChars.Lf + m_ToolString
+                            Dim m_CmdDescription As String = m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandDescription(m_ToolCmdIndex)
+                            If m_CmdDescription.Contains(ControlChars.Lf) Then
+                                m_CommandText(m_CommandCounter) += ControlChars.Lf + m_CmdDescription
                             Else
-                                m_CommandText(m_ToolCounter) += ControlChars.Lf + m_ToolString
-                                m_CommandText(m_ToolCounter) += ControlChars.Lf + m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandText(m_ToolCmdIndex)
+                                m_CommandText(m_CommandCounter) += ControlChars.Lf + m_CmdDescription
+                                m_CommandText(m_CommandCounter) += ControlChars.Lf + m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandText(m_ToolCmdIndex)
                             End If
-                            .CommandIcons(m_ToolCounter) = GetIconPath(m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandIconFile(m_ToolCmdIndex))
-                            .CommandStyles(m_ToolCounter) = m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandStyle(m_ToolCmdIndex)
+                            .CommandIcons(m_CommandCounter) = GetIconPath(m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandIconFile(m_ToolCmdIndex))
+                            .CommandStyles(m_CommandCounter) = m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandStyle(m_ToolCmdIndex)
                         End If
-                        m_ToolCounter += 1
+                        m_CommandCounter += 1
                     Next m_CmdListIndex
                 Next m_GroupIndex
             End With
