@@ -243,15 +243,13 @@ Module mod_Commands
         Dim m_ConfigFile As New ConfigFile()
         Dim m_CfgCulture As String = ""
         Dim m_SeCulture As String = ""
-        Dim m_RegToolsKey As String
         Dim m_Culture As String = ""
         Dim m_SolidEdgeInstallData As SolidEdgeInstallData_VALRETIA.SEInstallData = Nothing
 
         LangFound = ""
         m_ConfigFile.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
-        m_RegToolsKey = REG_KEY_TOOLS_BASE
         Try
-            m_CfgCulture = m_ConfigFile.GetConfigString(m_RegToolsKey, REG_STD_CULTURE, "")
+            m_CfgCulture = m_ConfigFile.GetConfigString(REG_KEY_TOOLS_BASE, REG_STD_CULTURE, "")
         Catch ex As Exception
 
         End Try
@@ -267,11 +265,11 @@ Module mod_Commands
         End If
         If m_CfgCulture = "" And m_SeCulture = "" Then
             m_Culture = m_OsCulture
-            m_ConfigFile.SetConfigString(m_RegToolsKey, REG_STD_CULTURE, m_OsCulture)
+            m_ConfigFile.SetConfigString(REG_KEY_TOOLS_BASE, REG_STD_CULTURE, m_OsCulture)
             m_CfgCulture = m_OsCulture
         End If
         If m_CfgCulture = "" And m_SeCulture <> "" Then
-            m_ConfigFile.SetConfigString(m_RegToolsKey, REG_STD_CULTURE, m_SeCulture)
+            m_ConfigFile.SetConfigString(REG_KEY_TOOLS_BASE, REG_STD_CULTURE, m_SeCulture)
             m_Culture = m_SeCulture
         Else
             m_Culture = m_CfgCulture
@@ -283,7 +281,6 @@ Module mod_Commands
     Private Function GetTestMode() As Boolean
         Dim m_Result As Boolean
         Dim m_ConfigFile As New ConfigFile()
-        Dim m_RegToolsKey As String
         Dim m_Test As String = "0"
 
         m_Result = False
@@ -291,9 +288,8 @@ Module mod_Commands
         ' set test mode, normally false
         '----------------------------------------------
         m_ConfigFile.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
-        m_RegToolsKey = REG_KEY_TOOLS_BASE
         Try
-            m_Test = m_ConfigFile.GetConfigString(m_RegToolsKey, REG_TEST_MODE, "")
+            m_Test = m_ConfigFile.GetConfigString(REG_KEY_TOOLS_BASE, REG_TEST_MODE, "")
         Catch ex As Exception
 
         End Try
