@@ -214,21 +214,21 @@ Friend Class NLS
     ''' </summary>
     Public Function GetNLInt(ByVal [Key] As String, ByRef [RC] As Integer) As Integer
         Dim MyInt As Integer = 0
-        Dim TmpData As String
+        Dim sText As String
         Dim SearchKey As String
         sLastError = ""
         [RC] = NLERR_NO_ERROR
 
         SearchKey = [Key].ToLower
         If MyStrings.ContainsKey(SearchKey) Then
-            TmpData = MyStrings.GetByIndex(MyStrings.IndexOfKey(SearchKey)).ToString
+            sText = MyStrings.GetByIndex(MyStrings.IndexOfKey(SearchKey)).ToString
         Else
             [RC] = NLERR_NO_STRING
             Return 0
         End If
 
         Try
-            MyInt = Integer.Parse(TmpData)
+            MyInt = Integer.Parse(sText)
         Catch ex As Exception
             [RC] = NLERR_NO_VALID_NUMBER
         End Try
@@ -279,7 +279,7 @@ Friend Class NLS
     ' 
     ' </remarks>
     Private Function GetLangFilename(ByVal Appl As String, ByVal Culture As String, ByVal Path As String, ByRef ResultCulture As String) As String
-        Dim Tmpstr As String, lanString As String
+        Dim FoundFile As String, lanString As String
         Dim LangFile As FileInfo
         ResultCulture = ""
 
@@ -296,12 +296,12 @@ Friend Class NLS
 
 
                     ' When several files match, the last one enumerated wins.
-                    For Each Tmpstr In IO.Directory.GetFiles(Path, LangSearchFileString(Appl, Culture), SearchOption.TopDirectoryOnly)
-                        LangFile = New FileInfo(Tmpstr)
+                    For Each FoundFile In IO.Directory.GetFiles(Path, LangSearchFileString(Appl, Culture), SearchOption.TopDirectoryOnly)
+                        LangFile = New FileInfo(FoundFile)
                         GetLangFilename = LangFile.Name
                         ' Takes the five characters before ".txt", which is the "xy-XY"
                         ' culture code of the matched file.
-                        ResultCulture = Tmpstr.Substring(Tmpstr.ToLower.IndexOf(".txt") - 5, 5)
+                        ResultCulture = FoundFile.Substring(FoundFile.ToLower.IndexOf(".txt") - 5, 5)
                     Next
                     If GetLangFilename = "" Then
                         sLastError = "No file found, looking for:" & vbNewLine & lanString & " or " & LangSearchFileString(Appl, Culture) & vbNewLine & "in" & vbNewLine & Path
