@@ -148,7 +148,7 @@ Friend Class NLS
     Public Function GetNLString(ByVal [Key] As String, ByRef [RC] As Integer, ByVal ParamArray SubData() As String) As String
         Dim I As Integer
         Dim SearchKey As String
-        Dim sKey As String
+        Dim sText As String
         Dim sFields() As String
         Dim nSubCount As Integer
         Dim sRes As String = ""
@@ -164,14 +164,14 @@ Friend Class NLS
 
         SearchKey = [Key].ToLower
         If MyStrings.ContainsKey(SearchKey) Then
-            sKey = MyStrings.GetByIndex(MyStrings.IndexOfKey(SearchKey))
+            sText = MyStrings.GetByIndex(MyStrings.IndexOfKey(SearchKey))
         Else
             RC = NLERR_NO_STRING
             Return "?" & [Key] & "?"
         End If
 
         ' Example: "A\nB" splits into "A" and "nB" and becomes "A", a newline, then "B".
-        sFields = sKey.Split(New Char() {"\"c})
+        sFields = sText.Split(New Char() {"\"c})
 
         For I = 0 To sFields.Length - 1
             ' An empty inner field comes from "\\". The backslash added here makes the next
@@ -214,23 +214,23 @@ Friend Class NLS
     ''' </summary>
     Public Function GetNLInt(ByVal [Key] As String, ByRef [RC] As Integer) As Integer
         Dim MyInt As Integer = 0
-        Dim TmpData As String
+        Dim sText As String
         Dim SearchKey As String
         sLastError = ""
-        [RC] = 0
+        [RC] = NLERR_NO_ERROR
 
         SearchKey = [Key].ToLower
         If MyStrings.ContainsKey(SearchKey) Then
-            TmpData = MyStrings.GetByIndex(MyStrings.IndexOfKey(SearchKey)).ToString
+            sText = MyStrings.GetByIndex(MyStrings.IndexOfKey(SearchKey)).ToString
         Else
-            [RC] = 1
+            [RC] = NLERR_NO_STRING
             Return 0
         End If
 
         Try
-            MyInt = Integer.Parse(TmpData)
+            MyInt = Integer.Parse(sText)
         Catch ex As Exception
-            [RC] = 3
+            [RC] = NLERR_NO_VALID_NUMBER
         End Try
 
         Return MyInt
@@ -252,8 +252,7 @@ Friend Class NLS
 
 #Region "Private Functions"
     Private Function LangFileString(ByVal App As String, ByVal Culture As String) As String
-        Dim s As String = App & "_lan_" & Culture & ".txt"
-        Return s
+        Return App & "_lan_" & Culture & ".txt"
 
     End Function
 
@@ -262,9 +261,7 @@ Friend Class NLS
     ''' App_lan_de-??.txt. Culture needs at least two characters.
     ''' </summary>
     Private Function LangSearchFileString(ByVal App As String, ByVal Culture As String) As String
-        Dim s As String
-        s = App & "_lan_" & Culture.Substring(0, 2) & "-??.txt"
-        Return s
+        Return App & "_lan_" & Culture.Substring(0, 2) & "-??.txt"
 
     End Function
 
@@ -282,7 +279,7 @@ Friend Class NLS
     ' 
     ' </remarks>
     Private Function GetLangFilename(ByVal Appl As String, ByVal Culture As String, ByVal Path As String, ByRef ResultCulture As String) As String
-        Dim Tmpstr As String, lanString As String
+        Dim FoundFile As String, lanString As String
         Dim LangFile As FileInfo
         ResultCulture = ""
 
@@ -299,12 +296,12 @@ Friend Class NLS
 
 
                     ' When several files match, the last one enumerated wins.
-                    For Each Tmpstr In IO.Directory.GetFiles(Path, LangSearchFileString(Appl, Culture), SearchOption.TopDirectoryOnly)
-                        LangFile = New FileInfo(Tmpstr)
+                    For Each FoundFile In IO.Directory.GetFiles(Path, LangSearchFileString(Appl, Culture), SearchOption.TopDirectoryOnly)
+                        LangFile = New FileInfo(FoundFile)
                         GetLangFilename = LangFile.Name
                         ' Takes the five characters before ".txt", which is the "xy-XY"
                         ' culture code of the matched file.
-                        ResultCulture = Tmpstr.Substring(Tmpstr.ToLower.IndexOf(".txt") - 5, 5)
+                        ResultCulture = FoundFile.Substring(FoundFile.ToLower.IndexOf(".txt") - 5, 5)
                     Next
                     If GetLangFilename = "" Then
                         sLastError = "No file found, looking for:" & vbNewLine & lanString & " or " & LangSearchFileString(Appl, Culture) & vbNewLine & "in" & vbNewLine & Path

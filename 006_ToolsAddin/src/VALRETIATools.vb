@@ -10,8 +10,8 @@ Friend Class VALRETIATools
     ''' </summary>
     Public Tools As New SortedList(Of Integer, cToolInfo)
 
-    Private Const VALRETIA_TOOL_INTERFACE_NAME As String = "VALRETIAToolInfo"
-    Private Const VALRETIA_TOOL_COMMAND_INTERFACE_NAME As String = "VALRETIATool"
+    Private Const VALRETIA_TOOL_INFO_TYPE_NAME As String = "VALRETIAToolInfo"
+    Private Const VALRETIA_TOOL_TYPE_NAME As String = "VALRETIATool"
 
     Private Const REG_KEY_TOOLS_BASE As String = "VALRETIA\SE Tools\Version "
     Private Const REG_KEY_TOOLS As String = "\Tools\"
@@ -90,12 +90,10 @@ Friend Class VALRETIATools
         Dim Tool As VALRETIATool.VALRETIAToolInterfaces.IPBUTool = Nothing
         Dim ToolVersionString As String = ""
         Dim ToolVersion As Integer = 0
-        Dim ReturnString As String = ""
         Dim AllFiles As New Collections.ObjectModel.Collection(Of String)
 
         If m_ToolPath = "" Then
-            ReturnString = "Directory not set"
-            Return ReturnString
+            Return "Directory not set"
         End If
 
         'Get the tool files.
@@ -287,8 +285,7 @@ Friend Class VALRETIATools
                 End If
             End If
         Next
-        ReturnString = Result
-        Return ReturnString
+        Return Result
     End Function
     ''' <summary>
     ''' Re-reads every flag from the registry. Tools with version 0 use the current SEVersion.
@@ -410,7 +407,7 @@ Friend Class VALRETIATools
             Dim MyType As System.Type = Ass.GetType(MyTypes(Count).FullName)
             ' Types are matched by simple name in any namespace. If several match, the last one
             ' created wins.
-            If MyTypes(Count).Name = VALRETIA_TOOL_INTERFACE_NAME Then
+            If MyTypes(Count).Name = VALRETIA_TOOL_INFO_TYPE_NAME Then
 
                 Try
                     'Try and create the tool info object reference and return it.
@@ -426,7 +423,7 @@ Friend Class VALRETIATools
                     MsgBox("Error loading Toolinfo:" & vbCrLf & thisFile & vbCrLf & ex.Message)
                 End Try
 
-            ElseIf MyTypes(Count).Name = VALRETIA_TOOL_COMMAND_INTERFACE_NAME Then
+            ElseIf MyTypes(Count).Name = VALRETIA_TOOL_TYPE_NAME Then
 
                 Try
                     ToolObject = System.Activator.CreateInstance(MyType)

@@ -122,7 +122,7 @@ Module mod_Commands
     Public Function GenerateEnvironmentCommands(ByVal CurrentEnvironment As String) As Boolean
         Dim m_EnvExist As Boolean
         Dim m_UBoundCommands As Integer
-        Dim m_ToolCounter As Integer = 0              'Zählt die Tools in der Environment um jedes Tool einer eigenen Buttonleistengruppe zuweisen zu können
+        Dim m_CommandCounter As Integer = 0           'Zählt die Tools in der Environment um jedes Tool einer eigenen Buttonleistengruppe zuweisen zu können
         Dim m_ToolIndex As Integer
         Dim m_ToolCmdIndex As Short
         Dim m_CmdShortName As String
@@ -144,26 +144,26 @@ Module mod_Commands
                     ' loop through the group commands
                     For m_CmdListIndex As Integer = 0 To .Groups.Values(m_GroupIndex).CmdList.Count - 1
                         'get command code
-                        .GroupNames(m_ToolCounter) = .Groups.Values(m_GroupIndex).GroupName
-                        .CommandIds(m_ToolCounter) = .Groups.Values(m_GroupIndex).CmdList.Values(m_CmdListIndex)
-                        m_CommandIDs(m_ToolCounter) = .CommandIds(m_ToolCounter)
+                        .GroupNames(m_CommandCounter) = .Groups.Values(m_GroupIndex).GroupName
+                        .CommandIds(m_CommandCounter) = .Groups.Values(m_GroupIndex).CmdList.Values(m_CmdListIndex)
+                        m_CommandIDs(m_CommandCounter) = .CommandIds(m_CommandCounter)
                         ' Set the tool name corresponding to the index
-                        If m_CommandIDs(m_ToolCounter) >= 0 Then
+                        If m_CommandIDs(m_CommandCounter) >= 0 Then
                             .Groups.Values(m_GroupIndex).CommandByIndex(m_CmdListIndex, m_ToolIndex, m_ToolCmdIndex)
                             m_CmdShortName = m_Tools.Tools.Item(m_ToolIndex).ShortName
-                            m_CommandText(m_ToolCounter) = ADDIN_CMD_NAME & m_CmdShortName & Format(m_ToolCmdIndex, "00") + ControlChars.Lf + m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandText(m_ToolCmdIndex)
+                            m_CommandText(m_CommandCounter) = ADDIN_CMD_NAME & m_CmdShortName & Format(m_ToolCmdIndex, "00") + ControlChars.Lf + m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandText(m_ToolCmdIndex)
                             ' Add Tools to the commandbar
-                            Dim m_ToolString As String = m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandDescription(m_ToolCmdIndex)
-                            If m_ToolString.Contains(ControlChars.Lf) Then
-                                m_CommandText(m_ToolCounter) += ControlChars.Lf + m_ToolString
+                            Dim m_CmdDescription As String = m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandDescription(m_ToolCmdIndex)
+                            If m_CmdDescription.Contains(ControlChars.Lf) Then
+                                m_CommandText(m_CommandCounter) += ControlChars.Lf + m_CmdDescription
                             Else
-                                m_CommandText(m_ToolCounter) += ControlChars.Lf + m_ToolString
-                                m_CommandText(m_ToolCounter) += ControlChars.Lf + m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandText(m_ToolCmdIndex)
+                                m_CommandText(m_CommandCounter) += ControlChars.Lf + m_CmdDescription
+                                m_CommandText(m_CommandCounter) += ControlChars.Lf + m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandText(m_ToolCmdIndex)
                             End If
-                            .CommandIcons(m_ToolCounter) = GetIconPath(m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandIconFile(m_ToolCmdIndex))
-                            .CommandStyles(m_ToolCounter) = m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandStyle(m_ToolCmdIndex)
+                            .CommandIcons(m_CommandCounter) = GetIconPath(m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandIconFile(m_ToolCmdIndex))
+                            .CommandStyles(m_CommandCounter) = m_Tools.Tools.Item(m_ToolIndex).Tool.GetCommandStyle(m_ToolCmdIndex)
                         End If
-                        m_ToolCounter += 1
+                        m_CommandCounter += 1
                     Next m_CmdListIndex
                 Next m_GroupIndex
             End With
@@ -243,15 +243,13 @@ Module mod_Commands
         Dim m_ConfigFile As New ConfigFile()
         Dim m_CfgCulture As String = ""
         Dim m_SeCulture As String = ""
-        Dim m_RegToolsKey As String
         Dim m_Culture As String = ""
         Dim m_SolidEdgeInstallData As SolidEdgeInstallData_VALRETIA.SEInstallData = Nothing
 
         LangFound = ""
         m_ConfigFile.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
-        m_RegToolsKey = REG_KEY_TOOLS_BASE
         Try
-            m_CfgCulture = m_ConfigFile.GetConfigString(m_RegToolsKey, REG_STD_CULTURE, "")
+            m_CfgCulture = m_ConfigFile.GetConfigString(REG_KEY_TOOLS_BASE, REG_STD_CULTURE, "")
         Catch ex As Exception
 
         End Try
@@ -267,11 +265,11 @@ Module mod_Commands
         End If
         If m_CfgCulture = "" And m_SeCulture = "" Then
             m_Culture = m_OsCulture
-            m_ConfigFile.SetConfigString(m_RegToolsKey, REG_STD_CULTURE, m_OsCulture)
+            m_ConfigFile.SetConfigString(REG_KEY_TOOLS_BASE, REG_STD_CULTURE, m_OsCulture)
             m_CfgCulture = m_OsCulture
         End If
         If m_CfgCulture = "" And m_SeCulture <> "" Then
-            m_ConfigFile.SetConfigString(m_RegToolsKey, REG_STD_CULTURE, m_SeCulture)
+            m_ConfigFile.SetConfigString(REG_KEY_TOOLS_BASE, REG_STD_CULTURE, m_SeCulture)
             m_Culture = m_SeCulture
         Else
             m_Culture = m_CfgCulture
@@ -283,7 +281,6 @@ Module mod_Commands
     Private Function GetTestMode() As Boolean
         Dim m_Result As Boolean
         Dim m_ConfigFile As New ConfigFile()
-        Dim m_RegToolsKey As String
         Dim m_Test As String = "0"
 
         m_Result = False
@@ -291,9 +288,8 @@ Module mod_Commands
         ' set test mode, normally false
         '----------------------------------------------
         m_ConfigFile.InitConfigMode(ConfigFile.ConfigMode.ConfigModeRegistry, "CurrentUser")
-        m_RegToolsKey = REG_KEY_TOOLS_BASE
         Try
-            m_Test = m_ConfigFile.GetConfigString(m_RegToolsKey, REG_TEST_MODE, "")
+            m_Test = m_ConfigFile.GetConfigString(REG_KEY_TOOLS_BASE, REG_TEST_MODE, "")
         Catch ex As Exception
 
         End Try
