@@ -49,8 +49,8 @@ Module SE_DrawBead
     Private m_oHighlight2 As Object
     Private m_LineStyleSichtbar As String
     Private m_LineStyleVerdeckt As String
-    Private m_HighlightColor As Integer
-    Private m_SelectedElementColor As Integer = RGB(0, 255, 255)
+    Private m_SelectedElementColor As Integer
+    Private m_HighlightedElementColor As Integer = RGB(0, 255, 255)
     Private m_BeadCount As Short
     Private m_LineLenght As Double
     Private m_lLine As cls2DArithmetik.Line2D
@@ -77,11 +77,11 @@ Module SE_DrawBead
         ' Bead size in metres times the square root of two. The group name formats BeadSize / 1000
         ' as a distance. Example: BeadSize 5 gives 0.005 * 1.41421 = 0.0070711.
         gdBeadSize = Weld2D.BeadSize / 1000 * Math.Sqrt(2)
-        ' m_HighlightColor receives the application's selected-element colour and
-        ' m_SelectedElementColor its highlighted-element colour. The cyan default only stands
+        ' m_SelectedElementColor receives the application's selected-element colour and
+        ' m_HighlightedElementColor its highlighted-element colour. The cyan default only stands
         ' until this call.
-        oAppl.GetGlobalParameter(SolidEdgeFramework_VALRETIA.ApplicationGlobalConstants.seApplicationGlobalSelectedElementColor, m_HighlightColor)
-        oAppl.GetGlobalParameter(SolidEdgeFramework_VALRETIA.ApplicationGlobalConstants.seApplicationGlobalHighlightedElementColor, m_SelectedElementColor)
+        oAppl.GetGlobalParameter(SolidEdgeFramework_VALRETIA.ApplicationGlobalConstants.seApplicationGlobalSelectedElementColor, m_SelectedElementColor)
+        oAppl.GetGlobalParameter(SolidEdgeFramework_VALRETIA.ApplicationGlobalConstants.seApplicationGlobalHighlightedElementColor, m_HighlightedElementColor)
         oStyles = ActiveDoc.LinearStyles
         ' Saved so RestoreSEEnvironment can make this style active again when the command ends.
         m_sOldLinearStyle = oStyles.Active
@@ -212,7 +212,7 @@ Module SE_DrawBead
         Dim oStyle As GeometryStyle2d = Nothing
         If Not oObject Is Nothing Then
             oStyle = oObject.Style
-            oStyle.LinearColor = m_SelectedElementColor
+            oStyle.LinearColor = m_HighlightedElementColor
             oStyle.Width = 0.0005
         Else
             If Not m_oArrow1 Is Nothing Then
@@ -323,7 +323,7 @@ Module SE_DrawBead
             End If
         End If
         oStyle = m_oArrow1.Style
-        oStyle.LinearColor = m_HighlightColor
+        oStyle.LinearColor = m_SelectedElementColor
         oStyle.Width = 0.0005
 
         lGeneralLine = Nothing
@@ -561,11 +561,11 @@ Module SE_DrawBead
                         End If
                 End Select
                 oStyle = m_oArrow1.Style
-                oStyle.LinearColor = m_HighlightColor
+                oStyle.LinearColor = m_SelectedElementColor
                 oStyle.Width = 0.0005
                 ToolBase.ReleaseCOM(oStyle)
                 oStyle = m_oArrow2.Style
-                oStyle.LinearColor = m_HighlightColor
+                oStyle.LinearColor = m_SelectedElementColor
                 oStyle.Width = 0.0005
                 ToolBase.ReleaseCOM(oStyle)
             Else
@@ -582,7 +582,7 @@ Module SE_DrawBead
                         m_oArrow1 = oLines2d.AddBy2Points(pArrow1ScreenEnd.x, pArrow1ScreenEnd.y, pArrow1ScreenStart.x, pArrow1ScreenStart.y)
                 End Select
                 oStyle = m_oArrow1.Style
-                oStyle.LinearColor = m_HighlightColor
+                oStyle.LinearColor = m_SelectedElementColor
                 oStyle.Width = 0.0005
                 ToolBase.ReleaseCOM(oStyle)
             End If
@@ -695,7 +695,7 @@ Module SE_DrawBead
 
                 If Not m_oHighlight2 Is Nothing Then
                     oStyle = m_oHighlight2.Style
-                    oStyle.LinearColor = m_HighlightColor
+                    oStyle.LinearColor = m_SelectedElementColor
                     oStyle.Width = 0.0005
                     ToolBase.ReleaseCOM(oStyle)
                 End If
@@ -827,7 +827,7 @@ Module SE_DrawBead
                     'Highlight Anfangslinie
                     m_oHighlight1 = oLines2d.AddBy2Points(pTemp1ScreenStart.x, pTemp1ScreenStart.y, pTemp1ScreenEnd.x, pTemp1ScreenEnd.y)
                     oStyle = m_oHighlight1.Style
-                    oStyle.LinearColor = m_SelectedElementColor
+                    oStyle.LinearColor = m_HighlightedElementColor
                     oStyle.Width = 0.0005
 
                 End If
@@ -870,7 +870,7 @@ Module SE_DrawBead
                     oCircles2d = oSheet.Circles2d
                     m_oHighlight1 = oCircles2d.AddByCenterRadius(pTempScreenCenter.x, pTempScreenCenter.y, m_dScaledRadius)
                     oStyle = m_oHighlight1.Style
-                    oStyle.LinearColor = m_SelectedElementColor
+                    oStyle.LinearColor = m_HighlightedElementColor
                     oStyle.Width = 0.0005
                 End If
             Case SolidEdgeConstants_VALRETIA.ObjectType.igArc2d, SolidEdgeConstants_VALRETIA.ObjectType.igDVArc2d
@@ -952,7 +952,7 @@ Module SE_DrawBead
                     oArcs2d = oSheet.Arcs2d
                     m_oHighlight1 = oArcs2d.AddByCenterStartEnd(pTempScreenCenter.x, pTempScreenCenter.y, pTempStart.x, pTempStart.y, pTempEnd.x, pTempEnd.y)
                     oStyle = m_oHighlight1.Style
-                    oStyle.LinearColor = m_SelectedElementColor
+                    oStyle.LinearColor = m_HighlightedElementColor
                     oStyle.Width = 0.0005
                 End If
         End Select
