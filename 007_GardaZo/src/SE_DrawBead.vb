@@ -52,7 +52,7 @@ Module SE_DrawBead
     Private m_SelectedElementColor As Integer
     Private m_HighlightedElementColor As Integer = RGB(0, 255, 255)
     Private m_BeadCount As Short
-    Private m_LineLenght As Double
+    Private m_LineLength As Double
     Private m_lLine As cls2DArithmetik.Line2D
     Private m_dArcStartAngle As Double
     Private m_dArcEndAngle As Double
@@ -785,10 +785,10 @@ Module SE_DrawBead
         Select Case nObjectType
             Case SolidEdgeConstants_VALRETIA.ObjectType.igLine2d, SolidEdgeConstants_VALRETIA.ObjectType.igDVLine2d
                 Weld2D.gObjectType = Weld2D.DrawMode.MODE_LINE
-                m_LineLenght = m_oSelectedObject.Length
+                m_LineLength = m_oSelectedObject.Length
                 ' The count is checked before any geometry is stored. On zero the message has
                 ' already been shown and the function returns False.
-                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLenght, gdBeadSize, FunctionName)
+                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLength, gdBeadSize, FunctionName)
                 If m_BeadCount = 0 Then
                     Exit Function
                 Else
@@ -833,8 +833,8 @@ Module SE_DrawBead
                 End If
             Case SolidEdgeConstants_VALRETIA.ObjectType.igCircle2d, SolidEdgeConstants_VALRETIA.ObjectType.igDVCircle2d
                 Weld2D.gObjectType = Weld2D.DrawMode.MODE_CIRCLE
-                m_LineLenght = m_oSelectedObject.Circumference
-                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLenght, gdBeadSize, FunctionName)
+                m_LineLength = m_oSelectedObject.Circumference
+                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLength, gdBeadSize, FunctionName)
                 If m_BeadCount = 0 Then
                     Exit Function
                 Else
@@ -878,9 +878,9 @@ Module SE_DrawBead
                 m_dCircleRadius = m_oSelectedObject.Radius
                 ' Arc length is sweep in radians times radius. Example: radius 0.02 and sweep pi/2
                 ' give 0.031416.
-                m_LineLenght = m_oSelectedObject.SweepAngle * m_dCircleRadius
+                m_LineLength = m_oSelectedObject.SweepAngle * m_dCircleRadius
 
-                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLenght, gdBeadSize, FunctionName)
+                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLength, gdBeadSize, FunctionName)
                 If m_BeadCount = 0 Then
                     Exit Function
                 Else
@@ -1102,10 +1102,10 @@ Module SE_DrawBead
             pDrawStart = New cls2DArithmetik.Point2D(m_pStart)
             pDrawEnd = New cls2DArithmetik.Point2D(m_pEnd)
             If Weld2D.DoPartial Then
-                m_LineLenght = pDrawStart.DistanceBetweenPoints(pDrawEnd)
+                m_LineLength = pDrawStart.DistanceBetweenPoints(pDrawEnd)
                 ' A section changes the length, so the count is taken again. Start and end at the
                 ' same point give 0 beads and the too-small message.
-                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLenght, gdBeadSize, FunctionName)
+                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLength, gdBeadSize, FunctionName)
             End If
             If m_BeadCount > 0 Then
                 'Punkte vertauschen, wenn oberer Strich gewählt ist
@@ -1117,12 +1117,12 @@ Module SE_DrawBead
                 m_lLine.ThroughTwoPoints(pDrawStart, pDrawEnd)
                 ' dAngle and dBeadAngle hold the x and y step between beads: the line direction
                 ' scaled to one bead size.
-                dAngle = (pDrawEnd.x - pDrawStart.x) * gdBeadSize / m_LineLenght 'Winkel
-                dBeadAngle = (pDrawEnd.y - pDrawStart.y) * gdBeadSize / m_LineLenght
+                dAngle = (pDrawEnd.x - pDrawStart.x) * gdBeadSize / m_LineLength 'Winkel
+                dBeadAngle = (pDrawEnd.y - pDrawStart.y) * gdBeadSize / m_LineLength
                 ' Fraction of the line left free before the first bead, so the beads are centred.
                 ' Example: length 0.05 with 7 beads of 0.0070711 leaves 0.0075736, and 0.0075736 /
                 ' 0.1 = 0.0757, i.e. 3.79 mm at each end.
-                dRadius = (m_LineLenght - gdBeadSize * (m_BeadCount - 1)) / (2 * m_LineLenght) 'auf linie bezogen
+                dRadius = (m_LineLength - gdBeadSize * (m_BeadCount - 1)) / (2 * m_LineLength) 'auf linie bezogen
                 pTemp = pDrawStart.LinearInterpolatedVector(pDrawEnd, dRadius) 'Startpunkt der Start-linie
                 lGeneralLine.SetExplicit(pTemp, m_lLine.pV.Perpendicular.Normalize)
                 ' The middle side puts the chord half a bead size to each side of the line. The
@@ -1210,17 +1210,17 @@ Module SE_DrawBead
                     End If
                 End If
             End If
-            m_LineLenght = m_dCircleRadius * dArcSweepAngle
+            m_LineLength = m_dCircleRadius * dArcSweepAngle
             If Weld2D.DoPartial Then
                 ' A section is always counted with rounding, even on a circle.
-                m_BeadCount = GetBeadArcCount(Weld2D.DrawMode.MODE_ARC, m_LineLenght, gdBeadSize, FunctionName)
+                m_BeadCount = GetBeadArcCount(Weld2D.DrawMode.MODE_ARC, m_LineLength, gdBeadSize, FunctionName)
             Else
-                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLenght, gdBeadSize, FunctionName)
+                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLength, gdBeadSize, FunctionName)
             End If
 
             If m_BeadCount > 0 Then
                 'Winkelgröße errechenen
-                dArcHalfSweepAngle = dArcSweepAngle * gdBeadSize / m_LineLenght
+                dArcHalfSweepAngle = dArcSweepAngle * gdBeadSize / m_LineLength
                 ' dScaledRadius here is an angle: half the sweep not used by the bead steps.
                 ' Example: sweep pi/2 with 4 beads gives (1.5708 - 3 * 0.35355) / 2 = 0.25507 rad.
                 dScaledRadius = (dArcSweepAngle - dArcHalfSweepAngle * (m_BeadCount - 1)) / 2 'auf Kurve bezogen
