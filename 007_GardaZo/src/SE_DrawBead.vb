@@ -1058,13 +1058,13 @@ Module SE_DrawBead
         Dim dStartAngle, dEndAngle As Double
         Dim dHighAngle, dLowAngle As Double
         Dim dArcSweepAngle As Double
-        Dim dArcHalfSweepAngle As Double
-        Dim dRadius As Double
-        Dim dScaledRadius As Double
+        Dim dBeadStepAngle As Double
+        Dim dStartFraction As Double
+        Dim dMarginAngle As Double
         Dim dOutRadius As Double
         Dim dInRadius As Double
-        Dim dAngle As Double
-        Dim dBeadAngle As Double
+        Dim dStepX As Double
+        Dim dStepY As Double
         Dim lPerpendicularLine As New cls2DArithmetik.Line2D
         Dim lGeneralLine As New cls2DArithmetik.Line2D
         Dim pTemp As cls2DArithmetik.Point2D
@@ -1115,15 +1115,15 @@ Module SE_DrawBead
                     pDrawEnd = pSwap
                 End If
                 m_lLine.ThroughTwoPoints(pDrawStart, pDrawEnd)
-                ' dAngle and dBeadAngle hold the x and y step between beads: the line direction
+                ' dStepX and dStepY hold the x and y step between beads: the line direction
                 ' scaled to one bead size.
-                dAngle = (pDrawEnd.x - pDrawStart.x) * gdBeadSize / m_LineLength 'Winkel
-                dBeadAngle = (pDrawEnd.y - pDrawStart.y) * gdBeadSize / m_LineLength
+                dStepX = (pDrawEnd.x - pDrawStart.x) * gdBeadSize / m_LineLength 'Winkel
+                dStepY = (pDrawEnd.y - pDrawStart.y) * gdBeadSize / m_LineLength
                 ' Fraction of the line left free before the first bead, so the beads are centred.
                 ' Example: length 0.05 with 7 beads of 0.0070711 leaves 0.0075736, and 0.0075736 /
                 ' 0.1 = 0.0757, i.e. 3.79 mm at each end.
-                dRadius = (m_LineLength - gdBeadSize * (m_BeadCount - 1)) / (2 * m_LineLength) 'auf linie bezogen
-                pTemp = pDrawStart.LinearInterpolatedVector(pDrawEnd, dRadius) 'Startpunkt der Start-linie
+                dStartFraction = (m_LineLength - gdBeadSize * (m_BeadCount - 1)) / (2 * m_LineLength) 'auf linie bezogen
+                pTemp = pDrawStart.LinearInterpolatedVector(pDrawEnd, dStartFraction) 'Startpunkt der Start-linie
                 lGeneralLine.SetExplicit(pTemp, m_lLine.pV.Perpendicular.Normalize)
                 ' The middle side puts the chord half a bead size to each side of the line. The
                 ' other sides run the chord from the line out to one bead size.
@@ -1147,7 +1147,7 @@ Module SE_DrawBead
 
                 oGroup(0) = oGroups.Add
                 For nBeadCounter = 0 To m_BeadCount - 1
-                    oArc2d(0) = oArcs2d.AddByCenterStartEnd(pTempInEnd.x + nBeadCounter * dAngle, pTempInEnd.y + nBeadCounter * dBeadAngle, pTemp.x + nBeadCounter * dAngle, pTemp.y + nBeadCounter * dBeadAngle, pTempEnd.x + nBeadCounter * dAngle, pTempEnd.y + nBeadCounter * dBeadAngle)
+                    oArc2d(0) = oArcs2d.AddByCenterStartEnd(pTempInEnd.x + nBeadCounter * dStepX, pTempInEnd.y + nBeadCounter * dStepY, pTemp.x + nBeadCounter * dStepX, pTemp.y + nBeadCounter * dStepY, pTempEnd.x + nBeadCounter * dStepX, pTempEnd.y + nBeadCounter * dStepY)
                     oGroup(0).AddToGroup(1, oArc2d)
                     ToolBase.ReleaseCOM(oArc2d(0))
                 Next nBeadCounter
@@ -1220,10 +1220,10 @@ Module SE_DrawBead
 
             If m_BeadCount > 0 Then
                 'Winkelgröße errechenen
-                dArcHalfSweepAngle = dArcSweepAngle * gdBeadSize / m_LineLength
-                ' dScaledRadius here is an angle: half the sweep not used by the bead steps.
+                dBeadStepAngle = dArcSweepAngle * gdBeadSize / m_LineLength
+                ' dMarginAngle is half the sweep not used by the bead steps.
                 ' Example: sweep pi/2 with 4 beads gives (1.5708 - 3 * 0.35355) / 2 = 0.25507 rad.
-                dScaledRadius = (dArcSweepAngle - dArcHalfSweepAngle * (m_BeadCount - 1)) / 2 'auf Kurve bezogen
+                dMarginAngle = (dArcSweepAngle - dBeadStepAngle * (m_BeadCount - 1)) / 2 'auf Kurve bezogen
                 Select Case m_nBeadSide
                     Case 1
                         'Start oben
@@ -1237,8 +1237,8 @@ Module SE_DrawBead
                         'Start unten
                         dOutRadius = m_dCircleRadius + gdBeadSize / 2
                         dInRadius = m_dCircleRadius + gdBeadSize
-                        dArcHalfSweepAngle = -dArcHalfSweepAngle
-                        dScaledRadius = -dScaledRadius
+                        dBeadStepAngle = -dBeadStepAngle
+                        dMarginAngle = -dMarginAngle
                     Case 3
                         'center
                         dOutRadius = m_dCircleRadius
@@ -1246,8 +1246,8 @@ Module SE_DrawBead
                         ' m_dCircleRadius is lowered in place, so it no longer holds the picked
                         ' radius after this. GetSelectedObject sets it again.
                         m_dCircleRadius = m_dCircleRadius - gdBeadSize / 2 '_ zurückstezen
-                        dArcHalfSweepAngle = -dArcHalfSweepAngle
-                        dScaledRadius = -dScaledRadius
+                        dBeadStepAngle = -dBeadStepAngle
+                        dMarginAngle = -dMarginAngle
 
                 End Select
 
@@ -1264,7 +1264,7 @@ Module SE_DrawBead
 
                 ' Applies the margin. For sides 2 and 3 it is negative and is taken off the high
                 ' angle.
-                dHighAngle = dHighAngle + dScaledRadius
+                dHighAngle = dHighAngle + dMarginAngle
                 Dim pTempCurve As New cls2DArithmetik.Point2D
                 Dim pTempEndCurve As New cls2DArithmetik.Point2D
                 Dim pTempInEndCurve As New cls2DArithmetik.Point2D
@@ -1272,7 +1272,7 @@ Module SE_DrawBead
 
                 oGroup(0) = oGroups.Add
                 For nBeadCounter = 0 To m_BeadCount - 1
-                    dCreatedArcEndAngle = dHighAngle + nBeadCounter * dArcHalfSweepAngle
+                    dCreatedArcEndAngle = dHighAngle + nBeadCounter * dBeadStepAngle
                     pTempCurve.Copy(pTemp.RotatePoint(dCreatedArcEndAngle))
                     pTempEndCurve.Copy(pTempEnd.RotatePoint(dCreatedArcEndAngle))
                     pTempInEndCurve.Copy(pTempInEnd.RotatePoint(dCreatedArcEndAngle))
@@ -1286,7 +1286,7 @@ Module SE_DrawBead
             End If
         ElseIf Weld2D.gObjectType = Weld2D.DrawMode.MODE_CIRCLE Then
             'Vollständiger Kreis
-            dArcHalfSweepAngle = 2 * Math.PI / m_BeadCount
+            dBeadStepAngle = 2 * Math.PI / m_BeadCount
             Select Case m_nBeadSide
                 Case 1
                     'Start oben
@@ -1319,7 +1319,7 @@ Module SE_DrawBead
 
             oGroup(0) = oGroups.Add
             For nBeadCounter = 0 To m_BeadCount - 1
-                dCreatedArcEndAngle = nBeadCounter * dArcHalfSweepAngle
+                dCreatedArcEndAngle = nBeadCounter * dBeadStepAngle
                 pTempCurve.Copy(pTemp.RotatePoint(dCreatedArcEndAngle))
                 pTempEndCurve.Copy(pTempEnd.RotatePoint(dCreatedArcEndAngle))
                 pTempInEndCurve.Copy(pTempInEnd.RotatePoint(dCreatedArcEndAngle))
