@@ -241,9 +241,9 @@ Module SE_DrawBead
     ''' </summary>
     Public Sub ShowSectionStart(ByRef nMode As Short, ByRef oDoc As DraftDocument, ByVal dXClick As Double, ByVal dYClick As Double, ByVal FunctionName As String)
         Dim lGeneralLine As New cls2DArithmetik.Line2D
-        Dim oSheetPoint As New cls2DArithmetik.Point2D
-        Dim pTempClick As New cls2DArithmetik.Point2D
-        Dim pTempEnd As New cls2DArithmetik.Point2D
+        Dim pViewPoint As New cls2DArithmetik.Point2D
+        Dim pSheetLeft As New cls2DArithmetik.Point2D
+        Dim pSheetRight As New cls2DArithmetik.Point2D
         Dim dSin, dCos As Double
         Dim oSheet As Sheet = Nothing
         Dim oLines2d As Lines2d = Nothing
@@ -255,9 +255,9 @@ Module SE_DrawBead
         If m_bObjectInView Then
             ' Stored geometry lives in view space, so the click is taken into the view before
             ' projecting.
-            m_oSelectedView.SheetToView(m_pSectionStartClick.x, m_pSectionStartClick.y, oSheetPoint.x, oSheetPoint.y)
+            m_oSelectedView.SheetToView(m_pSectionStartClick.x, m_pSectionStartClick.y, pViewPoint.x, pViewPoint.y)
         Else
-            oSheetPoint.Copy(m_pSectionStartClick)
+            pViewPoint.Copy(m_pSectionStartClick)
         End If
 
         'Pfeil 2 löschen
@@ -274,7 +274,7 @@ Module SE_DrawBead
         oLines2d = oSheet.Lines2d
         If nMode = Weld2D.DrawMode.MODE_LINE Then
             'Punkt auf Linie bestimmen
-            m_pArrowStart1.Copy(m_lLine.PointOnLineNearestPoint(oSheetPoint))
+            m_pArrowStart1.Copy(m_lLine.PointOnLineNearestPoint(pViewPoint))
             ' m_pStart becomes the projected start. DrawBead later runs the beads from this point,
             ' not from the real line end.
             m_pStart.Copy(m_pArrowStart1)
@@ -288,16 +288,16 @@ Module SE_DrawBead
             m_pArrowEndLeft1.y = lGeneralLine.pU.y + lGeneralLine.pV.y * gdBeadSize
 
             If m_bObjectInView Then
-                m_oSelectedView.ViewToSheet(m_pArrowEndLeft1.x, m_pArrowEndLeft1.y, pTempClick.x, pTempClick.y)
-                m_oSelectedView.ViewToSheet(m_pArrowEndRight1.x, m_pArrowEndRight1.y, pTempEnd.x, pTempEnd.y)
-                m_oArrow1 = oLines2d.AddBy2Points(pTempEnd.x, pTempEnd.y, pTempClick.x, pTempClick.y)
+                m_oSelectedView.ViewToSheet(m_pArrowEndLeft1.x, m_pArrowEndLeft1.y, pSheetLeft.x, pSheetLeft.y)
+                m_oSelectedView.ViewToSheet(m_pArrowEndRight1.x, m_pArrowEndRight1.y, pSheetRight.x, pSheetRight.y)
+                m_oArrow1 = oLines2d.AddBy2Points(pSheetRight.x, pSheetRight.y, pSheetLeft.x, pSheetLeft.y)
             Else
                 m_oArrow1 = oLines2d.AddBy2Points(m_pArrowEndRight1.x, m_pArrowEndRight1.y, m_pArrowEndLeft1.x, m_pArrowEndLeft1.y)
             End If
 
         ElseIf (nMode = Weld2D.DrawMode.MODE_CIRCLE Or nMode = Weld2D.DrawMode.MODE_ARC) Then
             ' Angle of the click seen from the centre, in the same space as m_pCenter.
-            m_dSectionStartAngle = m_pCenter.LineAngle(oSheetPoint)
+            m_dSectionStartAngle = m_pCenter.LineAngle(pViewPoint)
             dSin = Math.Sin(m_dSectionStartAngle)
             dCos = Math.Cos(m_dSectionStartAngle)
 
@@ -315,9 +315,9 @@ Module SE_DrawBead
             ' Preview lines are always created on the sheet, so every point is taken out of view
             ' space first.
             If m_bObjectInView Then
-                m_oSelectedView.ViewToSheet(m_pArrowEndLeft1.x, m_pArrowEndLeft1.y, pTempClick.x, pTempClick.y)
-                m_oSelectedView.ViewToSheet(m_pArrowEndRight1.x, m_pArrowEndRight1.y, pTempEnd.x, pTempEnd.y)
-                m_oArrow1 = oLines2d.AddBy2Points(pTempEnd.x, pTempEnd.y, pTempClick.x, pTempClick.y)
+                m_oSelectedView.ViewToSheet(m_pArrowEndLeft1.x, m_pArrowEndLeft1.y, pSheetLeft.x, pSheetLeft.y)
+                m_oSelectedView.ViewToSheet(m_pArrowEndRight1.x, m_pArrowEndRight1.y, pSheetRight.x, pSheetRight.y)
+                m_oArrow1 = oLines2d.AddBy2Points(pSheetRight.x, pSheetRight.y, pSheetLeft.x, pSheetLeft.y)
             Else
                 m_oArrow1 = oLines2d.AddBy2Points(m_pArrowEndRight1.x, m_pArrowEndRight1.y, m_pArrowEndLeft1.x, m_pArrowEndLeft1.y)
             End If
@@ -327,9 +327,9 @@ Module SE_DrawBead
         oStyle.Width = 0.0005
 
         lGeneralLine = Nothing
-        oSheetPoint = Nothing
-        pTempClick = Nothing
-        pTempEnd = Nothing
+        pViewPoint = Nothing
+        pSheetLeft = Nothing
+        pSheetRight = Nothing
         ToolBase.ReleaseCOM(oStyle)
         ToolBase.ReleaseCOM(oLines2d)
         ToolBase.ReleaseCOM(oSheet)
@@ -340,9 +340,9 @@ Module SE_DrawBead
     ''' </summary>
     Public Sub ShowSectionEnd(ByRef nMode As Short, ByRef oDoc As DraftDocument, ByVal dXClick As Double, ByVal dYClick As Double, ByVal FunctionName As String)
         Dim lGeneralLine As New cls2DArithmetik.Line2D
-        Dim oSheetPoint As New cls2DArithmetik.Point2D
-        Dim pTempClick As New cls2DArithmetik.Point2D
-        Dim pTempEnd As New cls2DArithmetik.Point2D
+        Dim pViewPoint As New cls2DArithmetik.Point2D
+        Dim pSheetLeft As New cls2DArithmetik.Point2D
+        Dim pSheetRight As New cls2DArithmetik.Point2D
         Dim dSin, dCos As Double
         Dim oSheet As Sheet = Nothing
         Dim oLines2d As Lines2d = Nothing
@@ -352,9 +352,9 @@ Module SE_DrawBead
         m_pSectionEndClick.x = dXClick
         m_pSectionEndClick.y = dYClick
         If m_bObjectInView Then
-            m_oSelectedView.SheetToView(m_pSectionEndClick.x, m_pSectionEndClick.y, oSheetPoint.x, oSheetPoint.y)
+            m_oSelectedView.SheetToView(m_pSectionEndClick.x, m_pSectionEndClick.y, pViewPoint.x, pViewPoint.y)
         Else
-            oSheetPoint.Copy(m_pSectionEndClick)
+            pViewPoint.Copy(m_pSectionEndClick)
         End If
 
         If m_pArrowStart2 Is Nothing Then m_pArrowStart2 = New cls2DArithmetik.Point2D
@@ -364,7 +364,7 @@ Module SE_DrawBead
         oLines2d = oSheet.Lines2d
         If nMode = Weld2D.DrawMode.MODE_LINE Then
             'Punkt auf Linie bestimmen
-            m_pArrowStart2.Copy(m_lLine.PointOnLineNearestPoint(oSheetPoint))
+            m_pArrowStart2.Copy(m_lLine.PointOnLineNearestPoint(pViewPoint))
             m_pEnd.Copy(m_pArrowStart2)
             m_dLineAngle = m_pStart.LineAngle(m_pEnd)
             ' m_lLine now runs from the section start to the section end. If the end click
@@ -388,15 +388,15 @@ Module SE_DrawBead
             m_pArrowEndLeft2.y = lGeneralLine.pU.y + lGeneralLine.pV.y * gdBeadSize
 
             If m_bObjectInView Then
-                m_oSelectedView.ViewToSheet(m_pArrowEndLeft2.x, m_pArrowEndLeft2.y, pTempClick.x, pTempClick.y)
-                m_oSelectedView.ViewToSheet(m_pArrowEndRight2.x, m_pArrowEndRight2.y, pTempEnd.x, pTempEnd.y)
-                m_oArrow2 = oLines2d.AddBy2Points(pTempEnd.x, pTempEnd.y, pTempClick.x, pTempClick.y)
+                m_oSelectedView.ViewToSheet(m_pArrowEndLeft2.x, m_pArrowEndLeft2.y, pSheetLeft.x, pSheetLeft.y)
+                m_oSelectedView.ViewToSheet(m_pArrowEndRight2.x, m_pArrowEndRight2.y, pSheetRight.x, pSheetRight.y)
+                m_oArrow2 = oLines2d.AddBy2Points(pSheetRight.x, pSheetRight.y, pSheetLeft.x, pSheetLeft.y)
             Else
                 m_oArrow2 = oLines2d.AddBy2Points(m_pArrowEndRight2.x, m_pArrowEndRight2.y, m_pArrowEndLeft2.x, m_pArrowEndLeft2.y)
             End If
 
         ElseIf (nMode = Weld2D.DrawMode.MODE_CIRCLE Or nMode = Weld2D.DrawMode.MODE_ARC) Then
-            m_dSectionEndAngle = m_pCenter.LineAngle(oSheetPoint)
+            m_dSectionEndAngle = m_pCenter.LineAngle(pViewPoint)
             dSin = Math.Sin(m_dSectionEndAngle)
             dCos = Math.Cos(m_dSectionEndAngle)
 
@@ -412,9 +412,9 @@ Module SE_DrawBead
         End If
 
         lGeneralLine = Nothing
-        oSheetPoint = Nothing
-        pTempClick = Nothing
-        pTempEnd = Nothing
+        pViewPoint = Nothing
+        pSheetLeft = Nothing
+        pSheetRight = Nothing
         ToolBase.ReleaseCOM(oStyle)
         ToolBase.ReleaseCOM(oLines2d)
         ToolBase.ReleaseCOM(oSheet)
@@ -740,7 +740,7 @@ Module SE_DrawBead
         Dim oStyle As GeometryStyle2d = Nothing
         Dim oObject As Object
         Dim pDirection As cls2DArithmetik.Point2D
-        Dim pFirstGallop As New cls2DArithmetik.Point2D
+        Dim pSwap As New cls2DArithmetik.Point2D
 
         ' Any earlier selection is dropped first, so a failed pick leaves nothing selected.
         ToolBase.ReleaseCOM(m_oSelectedObject)
@@ -899,9 +899,9 @@ Module SE_DrawBead
                 ' After this block m_pStart and m_pEnd match m_dArcStartAngle and m_dArcEndAngle,
                 ' and the end angle is the start angle plus SweepAngle in both branches.
                 If m_oSelectedObject.Orientation = 0 Then
-                    pFirstGallop.Copy(m_pStart)
+                    pSwap.Copy(m_pStart)
                     m_pStart.Copy(m_pEnd)
-                    m_pEnd.Copy(pFirstGallop)
+                    m_pEnd.Copy(pSwap)
 
                     m_dArcEndAngle = m_dArcStartAngle
                     m_dArcStartAngle = m_dArcEndAngle - m_oSelectedObject.SweepAngle
@@ -958,7 +958,7 @@ Module SE_DrawBead
         End Select
         UpdateHighlight(oSheet.Application, m_oHighlight1)
 
-        pFirstGallop = Nothing
+        pSwap = Nothing
         pDirection = Nothing
         ToolBase.ReleaseCOM(oStyle)
         ToolBase.ReleaseCOM(oLines2d)
@@ -973,7 +973,7 @@ Module SE_DrawBead
     ''' return 0 after a message. A zero bead size returns 1.
     ''' </summary>
     Private Function GetBeadArcCount(ByRef nObjectType As Short, ByRef LengthIn As Double, ByRef BeadSizeMeter As Double, ByVal FunctionName As String) As Short
-        Dim lAfterPointCount As Integer
+        Dim RC As Integer
         GetBeadArcCount = 0
         If BeadSizeMeter = 0 Then
             GetBeadArcCount = 1
@@ -990,10 +990,10 @@ Module SE_DrawBead
             End Select
             Select Case GetBeadArcCount
                 Case 0
-                    MsgBox(Weld2D.gCmdNLS.GetNLString("Cmd1.MsgBeadLengthTooSmall", lAfterPointCount), MsgBoxStyle.Information, FunctionName)
+                    MsgBox(Weld2D.gCmdNLS.GetNLString("Cmd1.MsgBeadLengthTooSmall", RC), MsgBoxStyle.Information, FunctionName)
                 Case Is > 998
                     GetBeadArcCount = 0
-                    MsgBox(Weld2D.gCmdNLS.GetNLString("Cmd1.MsgBeadLengthTooLarge", lAfterPointCount), MsgBoxStyle.Information, FunctionName)
+                    MsgBox(Weld2D.gCmdNLS.GetNLString("Cmd1.MsgBeadLengthTooLarge", RC), MsgBoxStyle.Information, FunctionName)
             End Select
         End If
     End Function
@@ -1006,7 +1006,7 @@ Module SE_DrawBead
     Public Sub InitLineStyle(ByRef oDoc As DraftDocument, ByVal DrawHidden As Boolean)
         Dim oStyles As SolidEdgeFramework_VALRETIA.LinearStyles = Nothing
         Dim oStyle As SolidEdgeFramework_VALRETIA.LinearStyle = Nothing
-        Dim dTempDouble As Object
+        Dim dBaseWidth As Object
 
         Try
             oStyles = oDoc.LinearStyles
@@ -1026,12 +1026,12 @@ Module SE_DrawBead
                 Else
                     oStyles.Add(BEAD_LINE_STYLE, m_LineStyleSichtbar)
                     oStyle = oStyles.Item(m_LineStyleSichtbar)
-                    dTempDouble = oStyle.Width
+                    dBaseWidth = oStyle.Width
                     ToolBase.ReleaseCOM(oStyle)
                     oStyle = oStyles.Item(BEAD_LINE_STYLE)
                     ' A new visible bead style gets half the width of its base style. A new hidden
                     ' one keeps the base width.
-                    oStyle.Width = dTempDouble / 2
+                    oStyle.Width = dBaseWidth / 2
                 End If
             Catch ex As Exception
 
