@@ -87,23 +87,23 @@ Module Weld2D
     ''' ErrorMessage. Formated and ErrorMessage are assigned only on their own branch.
     ''' </summary>
     Public Function TestBeadSize(ByVal UserInput As String, ByRef Formated As String, ByRef ErrorMessage As String) As Double
-        Dim BeadSize As Double = 0
+        Dim BeadSizeMeter As Double = 0
         Dim RC As Integer
         Try
-            BeadSize = SE_DrawBead.goUom.ParseUnit(1, UserInput)
+            BeadSizeMeter = SE_DrawBead.goUom.ParseUnit(SE_DrawBead.UnitDistance, UserInput)
         Catch ex As Exception
-            ' On a parse failure BeadSize stays 0, so the too-small message below replaces this
+            ' On a parse failure BeadSizeMeter stays 0, so the too-small message below replaces this
             ' one.
             ErrorMessage = gCmdNLS.GetNLString("Cmd1.MsgNoNumber", RC)
         End Try
-        If BeadSize < 0.0001 Then
+        If BeadSizeMeter < 0.0001 Then
             ErrorMessage = gCmdNLS.GetNLString("Cmd1.MsgBeadSizeTooSmall", RC)
-        ElseIf BeadSize > 0.02 Then
+        ElseIf BeadSizeMeter > 0.02 Then
             ErrorMessage = gCmdNLS.GetNLString("Cmd1.MsgBeadSizeTooLarge", RC)
         Else
-            Formated = SE_DrawBead.goUom.FormatUnit(1, BeadSize)
+            Formated = SE_DrawBead.goUom.FormatUnit(SE_DrawBead.UnitDistance, BeadSizeMeter)
         End If
-        Return (BeadSize * 1000)
+        Return (BeadSizeMeter * 1000)
     End Function
 
     ''' <summary>
