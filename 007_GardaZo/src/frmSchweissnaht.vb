@@ -45,7 +45,7 @@ Public Class frmSchweissnaht
         End Set
     End Property
 
-    Private Sub frmSchweissraupe_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSchweissnaht_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 
         Dim WSize As Double
         Dim ErrorMessage As String
@@ -55,7 +55,7 @@ Public Class frmSchweissnaht
 
         Me.Text = gCmdNLS.GetNLString("Cmd1.CmdText", NLSError)
         If NLSError > 0 Then
-            Me.Text = "Schweißnähte 2D"
+            Me.Text = MY_NAME
         End If
 
         chkHidden.Checked = DoHidden
