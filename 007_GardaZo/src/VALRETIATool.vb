@@ -178,7 +178,7 @@ Public Class VALRETIATool
     ''' </summary>
     Public Function GetUpdatedUICommand(ByVal i As Short) As Integer Implements IPBUTool.GetUpdatedUICommand
         If m_MyCommand Is Nothing = False Then
-            If m_SEApplication.WindowState = 1 Then
+            If m_SEApplication.WindowState = SolidEdgeFramework_VALRETIA.SeWindowState.igWindowMinimized Then
                 m_MyCommand.FormToTop(True)
             Else
                 m_MyCommand.FormToTop(False)
