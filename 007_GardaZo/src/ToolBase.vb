@@ -239,7 +239,6 @@ Module ToolBase
     ''' subfolder.
     ''' </summary>
     Friend Function GetLanguageSource(ByVal Startpath As String) As String
-        Dim LanguagesPath As String = ""
         Dim WorkDir As New DirectoryInfo(Startpath)
 
         Dim DirStr As String
@@ -249,15 +248,13 @@ Module ToolBase
             DirStr = WorkDir.FullName
         End If
         DirStr = DirStr & "\Languages"
-        LanguagesPath = DirStr
         WorkDir = Nothing
-        Return LanguagesPath
+        Return DirStr
     End Function
     Friend Function RegistryPath() As String
         ' The key includes the compiled Solid Edge version, so each version keeps its own
         ' settings.
-        Dim RegPath As String = "VALRETIA\SE Tools\Version " & CStr(GardaZo.MY_SE_VERSION) & "\Tools\" & MY_SHORT_NAME
-        Return (RegPath)
+        Return "VALRETIA\SE Tools\Version " & CStr(GardaZo.MY_SE_VERSION) & "\Tools\" & MY_SHORT_NAME
     End Function
     ''' <summary>
     ''' A Nothing argument is ignored, so it is safe to call on references that were never set.
