@@ -1054,7 +1054,7 @@ Module SE_DrawBead
     ''' </summary>
     Public Sub DrawBead(ByRef oDraftDoc As DraftDocument, ByVal FunctionName As String)
         Dim nBeadCounter As Short
-        Dim dBeadHalf, dBeadHalfOver2 As Double
+        Dim dBeadArcRadius, dArcCenterOffset As Double
         Dim dStartAngle, dEndAngle As Double
         Dim dHighAngle, dLowAngle As Double
         Dim dArcSweepAngle As Double
@@ -1088,10 +1088,10 @@ Module SE_DrawBead
         End If
         InitLineStyle(oDraftDoc, Weld2D.DoHidden)
         ' Each bead arc has a radius of 0.6 times the bead size. Its chord is one bead size long.
-        dBeadHalf = gdBeadSize * 1.2 / 2 'Halbkreis 120% der Schweißnahtdicke
+        dBeadArcRadius = gdBeadSize * 1.2 / 2 'Halbkreis 120% der Schweißnahtdicke
         ' Distance from the chord midpoint to the arc centre: sqrt(0.36 - 0.25) = 0.3317 times the
         ' bead size. Example: 0.0070711 gives a radius of 0.0042426 and an offset of 0.0023452.
-        dBeadHalfOver2 = Math.Sqrt(dBeadHalf * dBeadHalf - gdBeadSize * gdBeadSize * 0.25) 'Höhe bei Schweißgriff
+        dArcCenterOffset = Math.Sqrt(dBeadArcRadius * dBeadArcRadius - gdBeadSize * gdBeadSize * 0.25) 'Höhe bei Schweißgriff
 
         oArcs2d = oSheet.Arcs2d
         oGroups = oSheet.Groups
@@ -1133,16 +1133,16 @@ Module SE_DrawBead
                     pTempEnd.x = lGeneralLine.pU.x + lGeneralLine.pV.x * gdBeadSize / 2
                     pTempEnd.y = lGeneralLine.pU.y + lGeneralLine.pV.y * gdBeadSize / 2
                     lPerpendicularLine.SetExplicit(lGeneralLine.pU, lGeneralLine.pV.Perpendicular.Normalize)
-                    pTempInEnd.x = lPerpendicularLine.pU.x + lPerpendicularLine.pV.x * dBeadHalfOver2  'Endpunkt halbkreis
-                    pTempInEnd.y = lPerpendicularLine.pU.y + lPerpendicularLine.pV.y * dBeadHalfOver2
+                    pTempInEnd.x = lPerpendicularLine.pU.x + lPerpendicularLine.pV.x * dArcCenterOffset  'Endpunkt halbkreis
+                    pTempInEnd.y = lPerpendicularLine.pU.y + lPerpendicularLine.pV.y * dArcCenterOffset
                 Else
                     pTempEnd.x = lGeneralLine.pU.x + lGeneralLine.pV.x * gdBeadSize
                     pTempEnd.y = lGeneralLine.pU.y + lGeneralLine.pV.y * gdBeadSize
                     ' The arc centre sits halfway along the chord, moved along the line by
-                    ' dBeadHalfOver2.
+                    ' dArcCenterOffset.
                     lPerpendicularLine.SetExplicit(lGeneralLine.pU + (lGeneralLine.pV * (gdBeadSize / 2)), lGeneralLine.pV.Perpendicular.Normalize)
-                    pTempInEnd.x = lPerpendicularLine.pU.x + lPerpendicularLine.pV.x * dBeadHalfOver2  'Endpunkt halbkreis
-                    pTempInEnd.y = lPerpendicularLine.pU.y + lPerpendicularLine.pV.y * dBeadHalfOver2
+                    pTempInEnd.x = lPerpendicularLine.pU.x + lPerpendicularLine.pV.x * dArcCenterOffset  'Endpunkt halbkreis
+                    pTempInEnd.y = lPerpendicularLine.pU.y + lPerpendicularLine.pV.y * dArcCenterOffset
                 End If
 
                 oGroup(0) = oGroups.Add
@@ -1231,7 +1231,7 @@ Module SE_DrawBead
                         dOutRadius = m_dCircleRadius - gdBeadSize / 2
                         dInRadius = m_dCircleRadius - gdBeadSize
                         ' The negated offset makes the inside beads bulge the other way round.
-                        dBeadHalfOver2 = -dBeadHalfOver2 'nach innen
+                        dArcCenterOffset = -dArcCenterOffset 'nach innen
 
                     Case 2
                         'Start unten
@@ -1260,7 +1260,7 @@ Module SE_DrawBead
                 pTempEnd.x = dInRadius
                 pTempEnd.y = 0
                 pTempInEnd.x = dOutRadius
-                pTempInEnd.y = dBeadHalfOver2 'Verfügbare Breite bis Linie
+                pTempInEnd.y = dArcCenterOffset 'Verfügbare Breite bis Linie
 
                 ' Applies the margin. For sides 2 and 3 it is negative and is taken off the high
                 ' angle.
@@ -1292,7 +1292,7 @@ Module SE_DrawBead
                     'Start oben
                     dOutRadius = m_dCircleRadius - gdBeadSize / 2
                     dInRadius = m_dCircleRadius - gdBeadSize
-                    dBeadHalfOver2 = -dBeadHalfOver2 'nach innen
+                    dArcCenterOffset = -dArcCenterOffset 'nach innen
                 Case 2
                     'Start unten
                     dOutRadius = m_dCircleRadius + gdBeadSize / 2
@@ -1310,7 +1310,7 @@ Module SE_DrawBead
             pTempEnd.x = dInRadius
             pTempEnd.y = 0
             pTempInEnd.x = dOutRadius
-            pTempInEnd.y = dBeadHalfOver2 'Verfügbare Breite bis Linie
+            pTempInEnd.y = dArcCenterOffset 'Verfügbare Breite bis Linie
 
             Dim pTempCurve As New cls2DArithmetik.Point2D
             Dim pTempEndCurve As New cls2DArithmetik.Point2D
