@@ -49,10 +49,10 @@ Module SE_DrawBead
     Private m_oHighlight2 As Object
     Private m_LineStyleSichtbar As String
     Private m_LineStyleVerdeckt As String
-    Private m_HighlightColor As Integer
-    Private m_SelectedElementColor As Integer = RGB(0, 255, 255)
+    Private m_SelectedElementColor As Integer
+    Private m_HighlightedElementColor As Integer = RGB(0, 255, 255)
     Private m_BeadCount As Short
-    Private m_LineLenght As Double
+    Private m_LineLength As Double
     Private m_lLine As cls2DArithmetik.Line2D
     Private m_dArcStartAngle As Double
     Private m_dArcEndAngle As Double
@@ -77,11 +77,11 @@ Module SE_DrawBead
         ' Bead size in metres times the square root of two. The group name formats BeadSize / 1000
         ' as a distance. Example: BeadSize 5 gives 0.005 * 1.41421 = 0.0070711.
         gdBeadSize = Weld2D.BeadSize / 1000 * Math.Sqrt(2)
-        ' m_HighlightColor receives the application's selected-element colour and
-        ' m_SelectedElementColor its highlighted-element colour. The cyan default only stands
+        ' m_SelectedElementColor receives the application's selected-element colour and
+        ' m_HighlightedElementColor its highlighted-element colour. The cyan default only stands
         ' until this call.
-        oAppl.GetGlobalParameter(SolidEdgeFramework_VALRETIA.ApplicationGlobalConstants.seApplicationGlobalSelectedElementColor, m_HighlightColor)
-        oAppl.GetGlobalParameter(SolidEdgeFramework_VALRETIA.ApplicationGlobalConstants.seApplicationGlobalHighlightedElementColor, m_SelectedElementColor)
+        oAppl.GetGlobalParameter(SolidEdgeFramework_VALRETIA.ApplicationGlobalConstants.seApplicationGlobalSelectedElementColor, m_SelectedElementColor)
+        oAppl.GetGlobalParameter(SolidEdgeFramework_VALRETIA.ApplicationGlobalConstants.seApplicationGlobalHighlightedElementColor, m_HighlightedElementColor)
         oStyles = ActiveDoc.LinearStyles
         ' Saved so RestoreSEEnvironment can make this style active again when the command ends.
         m_sOldLinearStyle = oStyles.Active
@@ -212,7 +212,7 @@ Module SE_DrawBead
         Dim oStyle As GeometryStyle2d = Nothing
         If Not oObject Is Nothing Then
             oStyle = oObject.Style
-            oStyle.LinearColor = m_SelectedElementColor
+            oStyle.LinearColor = m_HighlightedElementColor
             oStyle.Width = 0.0005
         Else
             If Not m_oArrow1 Is Nothing Then
@@ -241,9 +241,9 @@ Module SE_DrawBead
     ''' </summary>
     Public Sub ShowSectionStart(ByRef nMode As Short, ByRef oDoc As DraftDocument, ByVal dXClick As Double, ByVal dYClick As Double, ByVal FunctionName As String)
         Dim lGeneralLine As New cls2DArithmetik.Line2D
-        Dim oSheetPoint As New cls2DArithmetik.Point2D
-        Dim pTempClick As New cls2DArithmetik.Point2D
-        Dim pTempEnd As New cls2DArithmetik.Point2D
+        Dim pViewPoint As New cls2DArithmetik.Point2D
+        Dim pSheetLeft As New cls2DArithmetik.Point2D
+        Dim pSheetRight As New cls2DArithmetik.Point2D
         Dim dSin, dCos As Double
         Dim oSheet As Sheet = Nothing
         Dim oLines2d As Lines2d = Nothing
@@ -255,9 +255,9 @@ Module SE_DrawBead
         If m_bObjectInView Then
             ' Stored geometry lives in view space, so the click is taken into the view before
             ' projecting.
-            m_oSelectedView.SheetToView(m_pSectionStartClick.x, m_pSectionStartClick.y, oSheetPoint.x, oSheetPoint.y)
+            m_oSelectedView.SheetToView(m_pSectionStartClick.x, m_pSectionStartClick.y, pViewPoint.x, pViewPoint.y)
         Else
-            oSheetPoint.Copy(m_pSectionStartClick)
+            pViewPoint.Copy(m_pSectionStartClick)
         End If
 
         'Pfeil 2 löschen
@@ -274,7 +274,7 @@ Module SE_DrawBead
         oLines2d = oSheet.Lines2d
         If nMode = Weld2D.DrawMode.MODE_LINE Then
             'Punkt auf Linie bestimmen
-            m_pArrowStart1.Copy(m_lLine.PointOnLineNearestPoint(oSheetPoint))
+            m_pArrowStart1.Copy(m_lLine.PointOnLineNearestPoint(pViewPoint))
             ' m_pStart becomes the projected start. DrawBead later runs the beads from this point,
             ' not from the real line end.
             m_pStart.Copy(m_pArrowStart1)
@@ -288,16 +288,16 @@ Module SE_DrawBead
             m_pArrowEndLeft1.y = lGeneralLine.pU.y + lGeneralLine.pV.y * gdBeadSize
 
             If m_bObjectInView Then
-                m_oSelectedView.ViewToSheet(m_pArrowEndLeft1.x, m_pArrowEndLeft1.y, pTempClick.x, pTempClick.y)
-                m_oSelectedView.ViewToSheet(m_pArrowEndRight1.x, m_pArrowEndRight1.y, pTempEnd.x, pTempEnd.y)
-                m_oArrow1 = oLines2d.AddBy2Points(pTempEnd.x, pTempEnd.y, pTempClick.x, pTempClick.y)
+                m_oSelectedView.ViewToSheet(m_pArrowEndLeft1.x, m_pArrowEndLeft1.y, pSheetLeft.x, pSheetLeft.y)
+                m_oSelectedView.ViewToSheet(m_pArrowEndRight1.x, m_pArrowEndRight1.y, pSheetRight.x, pSheetRight.y)
+                m_oArrow1 = oLines2d.AddBy2Points(pSheetRight.x, pSheetRight.y, pSheetLeft.x, pSheetLeft.y)
             Else
                 m_oArrow1 = oLines2d.AddBy2Points(m_pArrowEndRight1.x, m_pArrowEndRight1.y, m_pArrowEndLeft1.x, m_pArrowEndLeft1.y)
             End If
 
         ElseIf (nMode = Weld2D.DrawMode.MODE_CIRCLE Or nMode = Weld2D.DrawMode.MODE_ARC) Then
             ' Angle of the click seen from the centre, in the same space as m_pCenter.
-            m_dSectionStartAngle = m_pCenter.LineAngle(oSheetPoint)
+            m_dSectionStartAngle = m_pCenter.LineAngle(pViewPoint)
             dSin = Math.Sin(m_dSectionStartAngle)
             dCos = Math.Cos(m_dSectionStartAngle)
 
@@ -315,21 +315,21 @@ Module SE_DrawBead
             ' Preview lines are always created on the sheet, so every point is taken out of view
             ' space first.
             If m_bObjectInView Then
-                m_oSelectedView.ViewToSheet(m_pArrowEndLeft1.x, m_pArrowEndLeft1.y, pTempClick.x, pTempClick.y)
-                m_oSelectedView.ViewToSheet(m_pArrowEndRight1.x, m_pArrowEndRight1.y, pTempEnd.x, pTempEnd.y)
-                m_oArrow1 = oLines2d.AddBy2Points(pTempEnd.x, pTempEnd.y, pTempClick.x, pTempClick.y)
+                m_oSelectedView.ViewToSheet(m_pArrowEndLeft1.x, m_pArrowEndLeft1.y, pSheetLeft.x, pSheetLeft.y)
+                m_oSelectedView.ViewToSheet(m_pArrowEndRight1.x, m_pArrowEndRight1.y, pSheetRight.x, pSheetRight.y)
+                m_oArrow1 = oLines2d.AddBy2Points(pSheetRight.x, pSheetRight.y, pSheetLeft.x, pSheetLeft.y)
             Else
                 m_oArrow1 = oLines2d.AddBy2Points(m_pArrowEndRight1.x, m_pArrowEndRight1.y, m_pArrowEndLeft1.x, m_pArrowEndLeft1.y)
             End If
         End If
         oStyle = m_oArrow1.Style
-        oStyle.LinearColor = m_HighlightColor
+        oStyle.LinearColor = m_SelectedElementColor
         oStyle.Width = 0.0005
 
         lGeneralLine = Nothing
-        oSheetPoint = Nothing
-        pTempClick = Nothing
-        pTempEnd = Nothing
+        pViewPoint = Nothing
+        pSheetLeft = Nothing
+        pSheetRight = Nothing
         ToolBase.ReleaseCOM(oStyle)
         ToolBase.ReleaseCOM(oLines2d)
         ToolBase.ReleaseCOM(oSheet)
@@ -340,9 +340,9 @@ Module SE_DrawBead
     ''' </summary>
     Public Sub ShowSectionEnd(ByRef nMode As Short, ByRef oDoc As DraftDocument, ByVal dXClick As Double, ByVal dYClick As Double, ByVal FunctionName As String)
         Dim lGeneralLine As New cls2DArithmetik.Line2D
-        Dim oSheetPoint As New cls2DArithmetik.Point2D
-        Dim pTempClick As New cls2DArithmetik.Point2D
-        Dim pTempEnd As New cls2DArithmetik.Point2D
+        Dim pViewPoint As New cls2DArithmetik.Point2D
+        Dim pSheetLeft As New cls2DArithmetik.Point2D
+        Dim pSheetRight As New cls2DArithmetik.Point2D
         Dim dSin, dCos As Double
         Dim oSheet As Sheet = Nothing
         Dim oLines2d As Lines2d = Nothing
@@ -352,9 +352,9 @@ Module SE_DrawBead
         m_pSectionEndClick.x = dXClick
         m_pSectionEndClick.y = dYClick
         If m_bObjectInView Then
-            m_oSelectedView.SheetToView(m_pSectionEndClick.x, m_pSectionEndClick.y, oSheetPoint.x, oSheetPoint.y)
+            m_oSelectedView.SheetToView(m_pSectionEndClick.x, m_pSectionEndClick.y, pViewPoint.x, pViewPoint.y)
         Else
-            oSheetPoint.Copy(m_pSectionEndClick)
+            pViewPoint.Copy(m_pSectionEndClick)
         End If
 
         If m_pArrowStart2 Is Nothing Then m_pArrowStart2 = New cls2DArithmetik.Point2D
@@ -364,7 +364,7 @@ Module SE_DrawBead
         oLines2d = oSheet.Lines2d
         If nMode = Weld2D.DrawMode.MODE_LINE Then
             'Punkt auf Linie bestimmen
-            m_pArrowStart2.Copy(m_lLine.PointOnLineNearestPoint(oSheetPoint))
+            m_pArrowStart2.Copy(m_lLine.PointOnLineNearestPoint(pViewPoint))
             m_pEnd.Copy(m_pArrowStart2)
             m_dLineAngle = m_pStart.LineAngle(m_pEnd)
             ' m_lLine now runs from the section start to the section end. If the end click
@@ -388,15 +388,15 @@ Module SE_DrawBead
             m_pArrowEndLeft2.y = lGeneralLine.pU.y + lGeneralLine.pV.y * gdBeadSize
 
             If m_bObjectInView Then
-                m_oSelectedView.ViewToSheet(m_pArrowEndLeft2.x, m_pArrowEndLeft2.y, pTempClick.x, pTempClick.y)
-                m_oSelectedView.ViewToSheet(m_pArrowEndRight2.x, m_pArrowEndRight2.y, pTempEnd.x, pTempEnd.y)
-                m_oArrow2 = oLines2d.AddBy2Points(pTempEnd.x, pTempEnd.y, pTempClick.x, pTempClick.y)
+                m_oSelectedView.ViewToSheet(m_pArrowEndLeft2.x, m_pArrowEndLeft2.y, pSheetLeft.x, pSheetLeft.y)
+                m_oSelectedView.ViewToSheet(m_pArrowEndRight2.x, m_pArrowEndRight2.y, pSheetRight.x, pSheetRight.y)
+                m_oArrow2 = oLines2d.AddBy2Points(pSheetRight.x, pSheetRight.y, pSheetLeft.x, pSheetLeft.y)
             Else
                 m_oArrow2 = oLines2d.AddBy2Points(m_pArrowEndRight2.x, m_pArrowEndRight2.y, m_pArrowEndLeft2.x, m_pArrowEndLeft2.y)
             End If
 
         ElseIf (nMode = Weld2D.DrawMode.MODE_CIRCLE Or nMode = Weld2D.DrawMode.MODE_ARC) Then
-            m_dSectionEndAngle = m_pCenter.LineAngle(oSheetPoint)
+            m_dSectionEndAngle = m_pCenter.LineAngle(pViewPoint)
             dSin = Math.Sin(m_dSectionEndAngle)
             dCos = Math.Cos(m_dSectionEndAngle)
 
@@ -412,9 +412,9 @@ Module SE_DrawBead
         End If
 
         lGeneralLine = Nothing
-        oSheetPoint = Nothing
-        pTempClick = Nothing
-        pTempEnd = Nothing
+        pViewPoint = Nothing
+        pSheetLeft = Nothing
+        pSheetRight = Nothing
         ToolBase.ReleaseCOM(oStyle)
         ToolBase.ReleaseCOM(oLines2d)
         ToolBase.ReleaseCOM(oSheet)
@@ -561,11 +561,11 @@ Module SE_DrawBead
                         End If
                 End Select
                 oStyle = m_oArrow1.Style
-                oStyle.LinearColor = m_HighlightColor
+                oStyle.LinearColor = m_SelectedElementColor
                 oStyle.Width = 0.0005
                 ToolBase.ReleaseCOM(oStyle)
                 oStyle = m_oArrow2.Style
-                oStyle.LinearColor = m_HighlightColor
+                oStyle.LinearColor = m_SelectedElementColor
                 oStyle.Width = 0.0005
                 ToolBase.ReleaseCOM(oStyle)
             Else
@@ -582,7 +582,7 @@ Module SE_DrawBead
                         m_oArrow1 = oLines2d.AddBy2Points(pArrow1ScreenEnd.x, pArrow1ScreenEnd.y, pArrow1ScreenStart.x, pArrow1ScreenStart.y)
                 End Select
                 oStyle = m_oArrow1.Style
-                oStyle.LinearColor = m_HighlightColor
+                oStyle.LinearColor = m_SelectedElementColor
                 oStyle.Width = 0.0005
                 ToolBase.ReleaseCOM(oStyle)
             End If
@@ -695,7 +695,7 @@ Module SE_DrawBead
 
                 If Not m_oHighlight2 Is Nothing Then
                     oStyle = m_oHighlight2.Style
-                    oStyle.LinearColor = m_HighlightColor
+                    oStyle.LinearColor = m_SelectedElementColor
                     oStyle.Width = 0.0005
                     ToolBase.ReleaseCOM(oStyle)
                 End If
@@ -740,7 +740,7 @@ Module SE_DrawBead
         Dim oStyle As GeometryStyle2d = Nothing
         Dim oObject As Object
         Dim pDirection As cls2DArithmetik.Point2D
-        Dim pFirstGallop As New cls2DArithmetik.Point2D
+        Dim pSwap As New cls2DArithmetik.Point2D
 
         ' Any earlier selection is dropped first, so a failed pick leaves nothing selected.
         ToolBase.ReleaseCOM(m_oSelectedObject)
@@ -785,10 +785,10 @@ Module SE_DrawBead
         Select Case nObjectType
             Case SolidEdgeConstants_VALRETIA.ObjectType.igLine2d, SolidEdgeConstants_VALRETIA.ObjectType.igDVLine2d
                 Weld2D.gObjectType = Weld2D.DrawMode.MODE_LINE
-                m_LineLenght = m_oSelectedObject.Length
+                m_LineLength = m_oSelectedObject.Length
                 ' The count is checked before any geometry is stored. On zero the message has
                 ' already been shown and the function returns False.
-                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLenght, gdBeadSize, FunctionName)
+                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLength, gdBeadSize, FunctionName)
                 If m_BeadCount = 0 Then
                     Exit Function
                 Else
@@ -827,14 +827,14 @@ Module SE_DrawBead
                     'Highlight Anfangslinie
                     m_oHighlight1 = oLines2d.AddBy2Points(pTemp1ScreenStart.x, pTemp1ScreenStart.y, pTemp1ScreenEnd.x, pTemp1ScreenEnd.y)
                     oStyle = m_oHighlight1.Style
-                    oStyle.LinearColor = m_SelectedElementColor
+                    oStyle.LinearColor = m_HighlightedElementColor
                     oStyle.Width = 0.0005
 
                 End If
             Case SolidEdgeConstants_VALRETIA.ObjectType.igCircle2d, SolidEdgeConstants_VALRETIA.ObjectType.igDVCircle2d
                 Weld2D.gObjectType = Weld2D.DrawMode.MODE_CIRCLE
-                m_LineLenght = m_oSelectedObject.Circumference
-                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLenght, gdBeadSize, FunctionName)
+                m_LineLength = m_oSelectedObject.Circumference
+                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLength, gdBeadSize, FunctionName)
                 If m_BeadCount = 0 Then
                     Exit Function
                 Else
@@ -870,7 +870,7 @@ Module SE_DrawBead
                     oCircles2d = oSheet.Circles2d
                     m_oHighlight1 = oCircles2d.AddByCenterRadius(pTempScreenCenter.x, pTempScreenCenter.y, m_dScaledRadius)
                     oStyle = m_oHighlight1.Style
-                    oStyle.LinearColor = m_SelectedElementColor
+                    oStyle.LinearColor = m_HighlightedElementColor
                     oStyle.Width = 0.0005
                 End If
             Case SolidEdgeConstants_VALRETIA.ObjectType.igArc2d, SolidEdgeConstants_VALRETIA.ObjectType.igDVArc2d
@@ -878,9 +878,9 @@ Module SE_DrawBead
                 m_dCircleRadius = m_oSelectedObject.Radius
                 ' Arc length is sweep in radians times radius. Example: radius 0.02 and sweep pi/2
                 ' give 0.031416.
-                m_LineLenght = m_oSelectedObject.SweepAngle * m_dCircleRadius
+                m_LineLength = m_oSelectedObject.SweepAngle * m_dCircleRadius
 
-                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLenght, gdBeadSize, FunctionName)
+                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLength, gdBeadSize, FunctionName)
                 If m_BeadCount = 0 Then
                     Exit Function
                 Else
@@ -899,9 +899,9 @@ Module SE_DrawBead
                 ' After this block m_pStart and m_pEnd match m_dArcStartAngle and m_dArcEndAngle,
                 ' and the end angle is the start angle plus SweepAngle in both branches.
                 If m_oSelectedObject.Orientation = 0 Then
-                    pFirstGallop.Copy(m_pStart)
+                    pSwap.Copy(m_pStart)
                     m_pStart.Copy(m_pEnd)
-                    m_pEnd.Copy(pFirstGallop)
+                    m_pEnd.Copy(pSwap)
 
                     m_dArcEndAngle = m_dArcStartAngle
                     m_dArcStartAngle = m_dArcEndAngle - m_oSelectedObject.SweepAngle
@@ -952,13 +952,13 @@ Module SE_DrawBead
                     oArcs2d = oSheet.Arcs2d
                     m_oHighlight1 = oArcs2d.AddByCenterStartEnd(pTempScreenCenter.x, pTempScreenCenter.y, pTempStart.x, pTempStart.y, pTempEnd.x, pTempEnd.y)
                     oStyle = m_oHighlight1.Style
-                    oStyle.LinearColor = m_SelectedElementColor
+                    oStyle.LinearColor = m_HighlightedElementColor
                     oStyle.Width = 0.0005
                 End If
         End Select
         UpdateHighlight(oSheet.Application, m_oHighlight1)
 
-        pFirstGallop = Nothing
+        pSwap = Nothing
         pDirection = Nothing
         ToolBase.ReleaseCOM(oStyle)
         ToolBase.ReleaseCOM(oLines2d)
@@ -973,7 +973,7 @@ Module SE_DrawBead
     ''' return 0 after a message. A zero bead size returns 1.
     ''' </summary>
     Private Function GetBeadArcCount(ByRef nObjectType As Short, ByRef LengthIn As Double, ByRef BeadSizeMeter As Double, ByVal FunctionName As String) As Short
-        Dim lAfterPointCount As Integer
+        Dim RC As Integer
         GetBeadArcCount = 0
         If BeadSizeMeter = 0 Then
             GetBeadArcCount = 1
@@ -990,10 +990,10 @@ Module SE_DrawBead
             End Select
             Select Case GetBeadArcCount
                 Case 0
-                    MsgBox(Weld2D.gCmdNLS.GetNLString("Cmd1.MsgBeadLengthTooSmall", lAfterPointCount), MsgBoxStyle.Information, FunctionName)
+                    MsgBox(Weld2D.gCmdNLS.GetNLString("Cmd1.MsgBeadLengthTooSmall", RC), MsgBoxStyle.Information, FunctionName)
                 Case Is > 998
                     GetBeadArcCount = 0
-                    MsgBox(Weld2D.gCmdNLS.GetNLString("Cmd1.MsgBeadLengthTooLarge", lAfterPointCount), MsgBoxStyle.Information, FunctionName)
+                    MsgBox(Weld2D.gCmdNLS.GetNLString("Cmd1.MsgBeadLengthTooLarge", RC), MsgBoxStyle.Information, FunctionName)
             End Select
         End If
     End Function
@@ -1006,7 +1006,7 @@ Module SE_DrawBead
     Public Sub InitLineStyle(ByRef oDoc As DraftDocument, ByVal DrawHidden As Boolean)
         Dim oStyles As SolidEdgeFramework_VALRETIA.LinearStyles = Nothing
         Dim oStyle As SolidEdgeFramework_VALRETIA.LinearStyle = Nothing
-        Dim dTempDouble As Object
+        Dim dBaseWidth As Object
 
         Try
             oStyles = oDoc.LinearStyles
@@ -1026,12 +1026,12 @@ Module SE_DrawBead
                 Else
                     oStyles.Add(BEAD_LINE_STYLE, m_LineStyleSichtbar)
                     oStyle = oStyles.Item(m_LineStyleSichtbar)
-                    dTempDouble = oStyle.Width
+                    dBaseWidth = oStyle.Width
                     ToolBase.ReleaseCOM(oStyle)
                     oStyle = oStyles.Item(BEAD_LINE_STYLE)
                     ' A new visible bead style gets half the width of its base style. A new hidden
                     ' one keeps the base width.
-                    oStyle.Width = dTempDouble / 2
+                    oStyle.Width = dBaseWidth / 2
                 End If
             Catch ex As Exception
 
@@ -1054,17 +1054,17 @@ Module SE_DrawBead
     ''' </summary>
     Public Sub DrawBead(ByRef oDraftDoc As DraftDocument, ByVal FunctionName As String)
         Dim nBeadCounter As Short
-        Dim dBeadHalf, dBeadHalfOver2 As Double
+        Dim dBeadArcRadius, dArcCenterOffset As Double
         Dim dStartAngle, dEndAngle As Double
         Dim dHighAngle, dLowAngle As Double
         Dim dArcSweepAngle As Double
-        Dim dArcHalfSweepAngle As Double
-        Dim dRadius As Double
-        Dim dScaledRadius As Double
+        Dim dBeadStepAngle As Double
+        Dim dStartFraction As Double
+        Dim dMarginAngle As Double
         Dim dOutRadius As Double
         Dim dInRadius As Double
-        Dim dAngle As Double
-        Dim dBeadAngle As Double
+        Dim dStepX As Double
+        Dim dStepY As Double
         Dim lPerpendicularLine As New cls2DArithmetik.Line2D
         Dim lGeneralLine As New cls2DArithmetik.Line2D
         Dim pTemp As cls2DArithmetik.Point2D
@@ -1088,10 +1088,10 @@ Module SE_DrawBead
         End If
         InitLineStyle(oDraftDoc, Weld2D.DoHidden)
         ' Each bead arc has a radius of 0.6 times the bead size. Its chord is one bead size long.
-        dBeadHalf = gdBeadSize * 1.2 / 2 'Halbkreis 120% der Schweißnahtdicke
+        dBeadArcRadius = gdBeadSize * 1.2 / 2 'Halbkreis 120% der Schweißnahtdicke
         ' Distance from the chord midpoint to the arc centre: sqrt(0.36 - 0.25) = 0.3317 times the
         ' bead size. Example: 0.0070711 gives a radius of 0.0042426 and an offset of 0.0023452.
-        dBeadHalfOver2 = Math.Sqrt(dBeadHalf * dBeadHalf - gdBeadSize * gdBeadSize * 0.25) 'Höhe bei Schweißgriff
+        dArcCenterOffset = Math.Sqrt(dBeadArcRadius * dBeadArcRadius - gdBeadSize * gdBeadSize * 0.25) 'Höhe bei Schweißgriff
 
         oArcs2d = oSheet.Arcs2d
         oGroups = oSheet.Groups
@@ -1102,10 +1102,10 @@ Module SE_DrawBead
             pDrawStart = New cls2DArithmetik.Point2D(m_pStart)
             pDrawEnd = New cls2DArithmetik.Point2D(m_pEnd)
             If Weld2D.DoPartial Then
-                m_LineLenght = pDrawStart.DistanceBetweenPoints(pDrawEnd)
+                m_LineLength = pDrawStart.DistanceBetweenPoints(pDrawEnd)
                 ' A section changes the length, so the count is taken again. Start and end at the
                 ' same point give 0 beads and the too-small message.
-                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLenght, gdBeadSize, FunctionName)
+                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLength, gdBeadSize, FunctionName)
             End If
             If m_BeadCount > 0 Then
                 'Punkte vertauschen, wenn oberer Strich gewählt ist
@@ -1115,15 +1115,15 @@ Module SE_DrawBead
                     pDrawEnd = pSwap
                 End If
                 m_lLine.ThroughTwoPoints(pDrawStart, pDrawEnd)
-                ' dAngle and dBeadAngle hold the x and y step between beads: the line direction
+                ' dStepX and dStepY hold the x and y step between beads: the line direction
                 ' scaled to one bead size.
-                dAngle = (pDrawEnd.x - pDrawStart.x) * gdBeadSize / m_LineLenght 'Winkel
-                dBeadAngle = (pDrawEnd.y - pDrawStart.y) * gdBeadSize / m_LineLenght
+                dStepX = (pDrawEnd.x - pDrawStart.x) * gdBeadSize / m_LineLength 'Winkel
+                dStepY = (pDrawEnd.y - pDrawStart.y) * gdBeadSize / m_LineLength
                 ' Fraction of the line left free before the first bead, so the beads are centred.
                 ' Example: length 0.05 with 7 beads of 0.0070711 leaves 0.0075736, and 0.0075736 /
                 ' 0.1 = 0.0757, i.e. 3.79 mm at each end.
-                dRadius = (m_LineLenght - gdBeadSize * (m_BeadCount - 1)) / (2 * m_LineLenght) 'auf linie bezogen
-                pTemp = pDrawStart.LinearInterpolatedVector(pDrawEnd, dRadius) 'Startpunkt der Start-linie
+                dStartFraction = (m_LineLength - gdBeadSize * (m_BeadCount - 1)) / (2 * m_LineLength) 'auf linie bezogen
+                pTemp = pDrawStart.LinearInterpolatedVector(pDrawEnd, dStartFraction) 'Startpunkt der Start-linie
                 lGeneralLine.SetExplicit(pTemp, m_lLine.pV.Perpendicular.Normalize)
                 ' The middle side puts the chord half a bead size to each side of the line. The
                 ' other sides run the chord from the line out to one bead size.
@@ -1133,21 +1133,21 @@ Module SE_DrawBead
                     pTempEnd.x = lGeneralLine.pU.x + lGeneralLine.pV.x * gdBeadSize / 2
                     pTempEnd.y = lGeneralLine.pU.y + lGeneralLine.pV.y * gdBeadSize / 2
                     lPerpendicularLine.SetExplicit(lGeneralLine.pU, lGeneralLine.pV.Perpendicular.Normalize)
-                    pTempInEnd.x = lPerpendicularLine.pU.x + lPerpendicularLine.pV.x * dBeadHalfOver2  'Endpunkt halbkreis
-                    pTempInEnd.y = lPerpendicularLine.pU.y + lPerpendicularLine.pV.y * dBeadHalfOver2
+                    pTempInEnd.x = lPerpendicularLine.pU.x + lPerpendicularLine.pV.x * dArcCenterOffset  'Endpunkt halbkreis
+                    pTempInEnd.y = lPerpendicularLine.pU.y + lPerpendicularLine.pV.y * dArcCenterOffset
                 Else
                     pTempEnd.x = lGeneralLine.pU.x + lGeneralLine.pV.x * gdBeadSize
                     pTempEnd.y = lGeneralLine.pU.y + lGeneralLine.pV.y * gdBeadSize
                     ' The arc centre sits halfway along the chord, moved along the line by
-                    ' dBeadHalfOver2.
+                    ' dArcCenterOffset.
                     lPerpendicularLine.SetExplicit(lGeneralLine.pU + (lGeneralLine.pV * (gdBeadSize / 2)), lGeneralLine.pV.Perpendicular.Normalize)
-                    pTempInEnd.x = lPerpendicularLine.pU.x + lPerpendicularLine.pV.x * dBeadHalfOver2  'Endpunkt halbkreis
-                    pTempInEnd.y = lPerpendicularLine.pU.y + lPerpendicularLine.pV.y * dBeadHalfOver2
+                    pTempInEnd.x = lPerpendicularLine.pU.x + lPerpendicularLine.pV.x * dArcCenterOffset  'Endpunkt halbkreis
+                    pTempInEnd.y = lPerpendicularLine.pU.y + lPerpendicularLine.pV.y * dArcCenterOffset
                 End If
 
                 oGroup(0) = oGroups.Add
                 For nBeadCounter = 0 To m_BeadCount - 1
-                    oArc2d(0) = oArcs2d.AddByCenterStartEnd(pTempInEnd.x + nBeadCounter * dAngle, pTempInEnd.y + nBeadCounter * dBeadAngle, pTemp.x + nBeadCounter * dAngle, pTemp.y + nBeadCounter * dBeadAngle, pTempEnd.x + nBeadCounter * dAngle, pTempEnd.y + nBeadCounter * dBeadAngle)
+                    oArc2d(0) = oArcs2d.AddByCenterStartEnd(pTempInEnd.x + nBeadCounter * dStepX, pTempInEnd.y + nBeadCounter * dStepY, pTemp.x + nBeadCounter * dStepX, pTemp.y + nBeadCounter * dStepY, pTempEnd.x + nBeadCounter * dStepX, pTempEnd.y + nBeadCounter * dStepY)
                     oGroup(0).AddToGroup(1, oArc2d)
                     ToolBase.ReleaseCOM(oArc2d(0))
                 Next nBeadCounter
@@ -1210,20 +1210,20 @@ Module SE_DrawBead
                     End If
                 End If
             End If
-            m_LineLenght = m_dCircleRadius * dArcSweepAngle
+            m_LineLength = m_dCircleRadius * dArcSweepAngle
             If Weld2D.DoPartial Then
                 ' A section is always counted with rounding, even on a circle.
-                m_BeadCount = GetBeadArcCount(Weld2D.DrawMode.MODE_ARC, m_LineLenght, gdBeadSize, FunctionName)
+                m_BeadCount = GetBeadArcCount(Weld2D.DrawMode.MODE_ARC, m_LineLength, gdBeadSize, FunctionName)
             Else
-                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLenght, gdBeadSize, FunctionName)
+                m_BeadCount = GetBeadArcCount(Weld2D.gObjectType, m_LineLength, gdBeadSize, FunctionName)
             End If
 
             If m_BeadCount > 0 Then
                 'Winkelgröße errechenen
-                dArcHalfSweepAngle = dArcSweepAngle * gdBeadSize / m_LineLenght
-                ' dScaledRadius here is an angle: half the sweep not used by the bead steps.
+                dBeadStepAngle = dArcSweepAngle * gdBeadSize / m_LineLength
+                ' dMarginAngle is half the sweep not used by the bead steps.
                 ' Example: sweep pi/2 with 4 beads gives (1.5708 - 3 * 0.35355) / 2 = 0.25507 rad.
-                dScaledRadius = (dArcSweepAngle - dArcHalfSweepAngle * (m_BeadCount - 1)) / 2 'auf Kurve bezogen
+                dMarginAngle = (dArcSweepAngle - dBeadStepAngle * (m_BeadCount - 1)) / 2 'auf Kurve bezogen
                 Select Case m_nBeadSide
                     Case 1
                         'Start oben
@@ -1231,14 +1231,14 @@ Module SE_DrawBead
                         dOutRadius = m_dCircleRadius - gdBeadSize / 2
                         dInRadius = m_dCircleRadius - gdBeadSize
                         ' The negated offset makes the inside beads bulge the other way round.
-                        dBeadHalfOver2 = -dBeadHalfOver2 'nach innen
+                        dArcCenterOffset = -dArcCenterOffset 'nach innen
 
                     Case 2
                         'Start unten
                         dOutRadius = m_dCircleRadius + gdBeadSize / 2
                         dInRadius = m_dCircleRadius + gdBeadSize
-                        dArcHalfSweepAngle = -dArcHalfSweepAngle
-                        dScaledRadius = -dScaledRadius
+                        dBeadStepAngle = -dBeadStepAngle
+                        dMarginAngle = -dMarginAngle
                     Case 3
                         'center
                         dOutRadius = m_dCircleRadius
@@ -1246,8 +1246,8 @@ Module SE_DrawBead
                         ' m_dCircleRadius is lowered in place, so it no longer holds the picked
                         ' radius after this. GetSelectedObject sets it again.
                         m_dCircleRadius = m_dCircleRadius - gdBeadSize / 2 '_ zurückstezen
-                        dArcHalfSweepAngle = -dArcHalfSweepAngle
-                        dScaledRadius = -dScaledRadius
+                        dBeadStepAngle = -dBeadStepAngle
+                        dMarginAngle = -dMarginAngle
 
                 End Select
 
@@ -1260,11 +1260,11 @@ Module SE_DrawBead
                 pTempEnd.x = dInRadius
                 pTempEnd.y = 0
                 pTempInEnd.x = dOutRadius
-                pTempInEnd.y = dBeadHalfOver2 'Verfügbare Breite bis Linie
+                pTempInEnd.y = dArcCenterOffset 'Verfügbare Breite bis Linie
 
                 ' Applies the margin. For sides 2 and 3 it is negative and is taken off the high
                 ' angle.
-                dHighAngle = dHighAngle + dScaledRadius
+                dHighAngle = dHighAngle + dMarginAngle
                 Dim pTempCurve As New cls2DArithmetik.Point2D
                 Dim pTempEndCurve As New cls2DArithmetik.Point2D
                 Dim pTempInEndCurve As New cls2DArithmetik.Point2D
@@ -1272,7 +1272,7 @@ Module SE_DrawBead
 
                 oGroup(0) = oGroups.Add
                 For nBeadCounter = 0 To m_BeadCount - 1
-                    dCreatedArcEndAngle = dHighAngle + nBeadCounter * dArcHalfSweepAngle
+                    dCreatedArcEndAngle = dHighAngle + nBeadCounter * dBeadStepAngle
                     pTempCurve.Copy(pTemp.RotatePoint(dCreatedArcEndAngle))
                     pTempEndCurve.Copy(pTempEnd.RotatePoint(dCreatedArcEndAngle))
                     pTempInEndCurve.Copy(pTempInEnd.RotatePoint(dCreatedArcEndAngle))
@@ -1286,13 +1286,13 @@ Module SE_DrawBead
             End If
         ElseIf Weld2D.gObjectType = Weld2D.DrawMode.MODE_CIRCLE Then
             'Vollständiger Kreis
-            dArcHalfSweepAngle = 2 * Math.PI / m_BeadCount
+            dBeadStepAngle = 2 * Math.PI / m_BeadCount
             Select Case m_nBeadSide
                 Case 1
                     'Start oben
                     dOutRadius = m_dCircleRadius - gdBeadSize / 2
                     dInRadius = m_dCircleRadius - gdBeadSize
-                    dBeadHalfOver2 = -dBeadHalfOver2 'nach innen
+                    dArcCenterOffset = -dArcCenterOffset 'nach innen
                 Case 2
                     'Start unten
                     dOutRadius = m_dCircleRadius + gdBeadSize / 2
@@ -1310,7 +1310,7 @@ Module SE_DrawBead
             pTempEnd.x = dInRadius
             pTempEnd.y = 0
             pTempInEnd.x = dOutRadius
-            pTempInEnd.y = dBeadHalfOver2 'Verfügbare Breite bis Linie
+            pTempInEnd.y = dArcCenterOffset 'Verfügbare Breite bis Linie
 
             Dim pTempCurve As New cls2DArithmetik.Point2D
             Dim pTempEndCurve As New cls2DArithmetik.Point2D
@@ -1319,7 +1319,7 @@ Module SE_DrawBead
 
             oGroup(0) = oGroups.Add
             For nBeadCounter = 0 To m_BeadCount - 1
-                dCreatedArcEndAngle = nBeadCounter * dArcHalfSweepAngle
+                dCreatedArcEndAngle = nBeadCounter * dBeadStepAngle
                 pTempCurve.Copy(pTemp.RotatePoint(dCreatedArcEndAngle))
                 pTempEndCurve.Copy(pTempEnd.RotatePoint(dCreatedArcEndAngle))
                 pTempInEndCurve.Copy(pTempInEnd.RotatePoint(dCreatedArcEndAngle))
