@@ -1,4 +1,3 @@
-Imports SolidEdgeFrameworkSupport_VALRETIA
 Public Module DimEdFunctions
     Friend FormType As Integer
     Friend FormTop As Integer
@@ -233,7 +232,7 @@ Public Module DimEdFunctions
     End Enum
 
     ''' <summary>
-    ''' Applies one function to one dimension. DimType is compared against the dimension types noted
+    ''' Applies one function to one dimension. DimType is compared against the raw numbers noted
     ''' beside each case. Functions that do not fit the dimension's type leave it unchanged.
     ''' SubFunction is used only by the 1401 to 1403 cases.
     ''' </summary>
@@ -250,11 +249,11 @@ Public Module DimEdFunctions
                 Case DimFunctions.NoFunction
                 Case DimFunctions.LineArrowLeft
                     Select Case True  'Linepfeil Links
-                        Case DimType = DimTypeConstants.igLinear Or DimType = DimTypeConstants.igOrdinate  'linear, ordinate
+                        Case DimType = 1 Or DimType = 5  'linear, ordinate
                             .Style.TerminatorDisplay = 3
                             .Style.ProjectionLineDisplay = 3
-                            .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
-                            .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
+                            .Style.OriginTerminatorType = 2
+                            .Style.TerminatorType = 2
                             DisplayData = .GetDisplayData
                             ' Both terminators were just switched on with TerminatorDisplay 3, so
                             ' the display data should list two. With fewer than two, the style
@@ -283,11 +282,11 @@ Public Module DimEdFunctions
                     End Select
                 Case DimFunctions.LineArrowRight 'Linienpfeil Rechts
                     Select Case True   'Linienpfeil rechts
-                        Case DimType = DimTypeConstants.igLinear Or DimType = DimTypeConstants.igOrdinate  'linear, ordinate
+                        Case DimType = 1 Or DimType = 5  'linear, ordinate
                             .Style.TerminatorDisplay = 3
                             .Style.ProjectionLineDisplay = 3
-                            .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
-                            .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
+                            .Style.OriginTerminatorType = 2
+                            .Style.TerminatorType = 2
                             DisplayData = .GetDisplayData
                             If DisplayData.GetTerminatorCount >= 2 Then
                                 DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tTerm0X, tTerm0Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
@@ -309,35 +308,35 @@ Public Module DimEdFunctions
                 Case DimFunctions.LineArrowBoth  'Linienpfeile beidseitig
                     .Style.TerminatorDisplay = 3
                     .Style.ProjectionLineDisplay = 3
-                    .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
-                    .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
+                    .Style.OriginTerminatorType = 2
+                    .Style.TerminatorType = 2
                 Case DimFunctions.LineArrowNone  'Linienpfeile keine
                     .Style.TerminatorDisplay = 3
                     .Style.ProjectionLineDisplay = 0
-                    .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
-                    .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
+                    .Style.OriginTerminatorType = 2
+                    .Style.TerminatorType = 2
                 Case DimFunctions.LineArrowsInside  'Linienpfeile innen
                     .Style.TerminatorDisplay = 3
                     .Style.ProjectionLineDisplay = 3
-                    .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
-                    .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
+                    .Style.OriginTerminatorType = 2
+                    .Style.TerminatorType = 2
                     .TerminatorPosition = False
                 Case DimFunctions.LineArrowsOutside  'Linienpfeile aussen
                     .Style.TerminatorDisplay = 3
                     .Style.ProjectionLineDisplay = 3
-                    .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
-                    .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
+                    .Style.OriginTerminatorType = 2
+                    .Style.TerminatorType = 2
                     .TerminatorPosition = True
                 Case DimFunctions.PointRight  'Punkt rechts
                     Select DimType
-                        Case DimTypeConstants.igLinear, DimTypeConstants.igOrdinate  'linear, ordinate
+                        Case 1, 5  'linear, ordinate
                             ' TerminatorPosition is captured before the style changes and written
                             ' back after them, so the user's inside/outside placement is kept.
                             pTermPosition = .TerminatorPosition
                             .Style.TerminatorDisplay = 3
                             .Style.ProjectionLineDisplay = 3
-                            .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
-                            .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
+                            .Style.OriginTerminatorType = 2
+                            .Style.TerminatorType = 2
                             DisplayData = .GetDisplayData
                             If DisplayData.GetTerminatorCount >= 2 Then
                                 DisplayData.GetTerminatorAtIndex(0, TermType, tFacet, tTerm0X, tTerm0Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
@@ -345,27 +344,27 @@ Public Module DimEdFunctions
                                 Dim Direction As Short = CalcVectorDirection(tTerm0X, tTerm0Y, tTerm1X, tTerm1Y)
                                 Select Case Direction
                                     Case 3, 4, 5, 6
-                                        .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermDot
+                                        .Style.OriginTerminatorType = 7
                                     Case 0, 1, 2, 7
-                                        .Style.TerminatorType = DimTermTypeConstants.igDimTermDot
-                                        .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
+                                        .Style.TerminatorType = 7
+                                        .Style.OriginTerminatorType = 2
                                 End Select
                                 .TerminatorPosition = pTermPosition
                             End If
                         Case Else
                             pTermPosition = .TerminatorPosition
-                            .Style.TerminatorType = DimTermTypeConstants.igDimTermDot
-                            .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
+                            .Style.TerminatorType = 7
+                            .Style.OriginTerminatorType = 2
                             .TerminatorPosition = pTermPosition
                     End Select
                 Case DimFunctions.PointLeft  'Punkt links
                     Select DimType
-                        Case DimTypeConstants.igLinear, DimTypeConstants.igOrdinate  'linear, ordinate
+                        Case 1, 5  'linear, ordinate
                             pTermPosition = .TerminatorPosition
                             .Style.TerminatorDisplay = 3
                             .Style.ProjectionLineDisplay = 3
-                            .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
-                            .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
+                            .Style.OriginTerminatorType = 2
+                            .Style.TerminatorType = 2
                             ' The position is forced to False before the display data is read, so
                             ' the terminator coordinates are taken in that layout. The saved value
                             ' is restored after.
@@ -377,51 +376,51 @@ Public Module DimEdFunctions
                                 Dim Direction As Short = CalcVectorDirection(tTerm0X, tTerm0Y, tTerm1X, tTerm1Y)
                                 Select Case Direction
                                     Case 3, 4, 5, 6
-                                        .Style.TerminatorType = DimTermTypeConstants.igDimTermDot
-                                        .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
+                                        .Style.TerminatorType = 7
+                                        .Style.OriginTerminatorType = 2
                                     Case 0, 1, 2, 7
-                                        .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermDot
+                                        .Style.OriginTerminatorType = 7
                                 End Select
                                 .TerminatorPosition = pTermPosition
                             End If
                         Case Else
                             pTermPosition = .TerminatorPosition
-                            .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermDot
-                            .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
+                            .Style.OriginTerminatorType = 7
+                            .Style.TerminatorType = 2
                             .TerminatorPosition = pTermPosition
                     End Select
                 Case DimFunctions.PointBoth  'Punkt beidseitig
                     pTermPosition = .TerminatorPosition
-                    .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermDot
-                    .Style.TerminatorType = DimTermTypeConstants.igDimTermDot
+                    .Style.OriginTerminatorType = 7
+                    .Style.TerminatorType = 7
                     .Style.TerminatorDisplay = 3
                     .Style.ProjectionLineDisplay = 3
                     .TerminatorPosition = pTermPosition
                 Case DimFunctions.DiameterBent  'durchmesser gebrochen
                     Select DimType
-                        Case DimTypeConstants.igDiameter, DimTypeConstants.igRadius  'diameter, radii
+                        Case 4, 2  'diameter, radii
                             .Style.TextOrientation = 1
                     End Select
                 Case DimFunctions.DiameterNotBent  'durchmesser gerade
                     Select DimType
-                        Case DimTypeConstants.igDiameter, DimTypeConstants.igRadius  'diameter, radii
+                        Case 4, 2  'diameter, radii
                             .Style.TextOrientation = 3
                     End Select
                 Case DimFunctions.RadiusLineNotConnect  'Radiuslinie nicht verbunden
                     Select DimType
-                        Case DimTypeConstants.igRadius  'Radial
+                        Case 2  'Radial
                             .Style.LineConnect = False
                             .TerminatorPosition = False
                     End Select
                 Case DimFunctions.RadiusLineConnect  'Radiuslinie verbunden
                     Select DimType
-                        Case DimTypeConstants.igRadius  'radial
+                        Case 2  'radial
                             .Style.LineConnect = True
                             .TerminatorPosition = False
                     End Select
                 Case DimFunctions.RadiusLineConnInside  'Radiuslinie verbunden innen
                     Select DimType
-                        Case DimTypeConstants.igRadius  'radial
+                        Case 2  'radial
                             .TerminatorPosition = True
                     End Select
                 Case DimFunctions.ValueCenter  'Wert zentrieren
@@ -432,7 +431,7 @@ Public Module DimEdFunctions
                     ' dimensions without two terminators, are left unchanged.
                     Dim ArrowDirection As Short = -1
                     Select Case DimType
-                        Case DimTypeConstants.igLinear, DimTypeConstants.igOrdinate  'linear, ordinate
+                        Case 1, 5  'linear, ordinate
                             .Style.TerminatorDisplay = 3
                             .Style.ProjectionLineDisplay = 3
                             DisplayData = .GetDisplayData
@@ -441,7 +440,7 @@ Public Module DimEdFunctions
                                 DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tTerm1X, tTerm1Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
                                 ArrowDirection = CalcVectorDirection(tTerm0X, tTerm0Y, tTerm1X, tTerm1Y)
                             End If
-                        Case DimTypeConstants.igRadius  'Radial
+                        Case 2  'Radial
                             ' Radial dimensions skip the geometry and are treated as direction 0.
                             ArrowDirection = 0
                     End Select
@@ -462,7 +461,7 @@ Public Module DimEdFunctions
                 Case DimFunctions.ValueLeft  'Wert linksbündig
                     Dim ArrowDirection As Short = -1
                     Select Case DimType
-                        Case DimTypeConstants.igLinear, DimTypeConstants.igOrdinate  'linear, ordinate
+                        Case 1, 5  'linear, ordinate
                             .Style.TerminatorDisplay = 3
                             .Style.ProjectionLineDisplay = 3
                             DisplayData = .GetDisplayData
@@ -471,7 +470,7 @@ Public Module DimEdFunctions
                                 DisplayData.GetTerminatorAtIndex(1, TermType, tFacet, tTerm1X, tTerm1Y, tParams, tStartX, tStartY, tEndX, tEndY, tCLType, tCLWidth, tColor)
                                 ArrowDirection = CalcVectorDirection(tTerm0X, tTerm0Y, tTerm1X, tTerm1Y)
                             End If
-                        Case DimTypeConstants.igRadius  'Radial
+                        Case 2  'Radial
                             ArrowDirection = 0
                     End Select
                     Select Case ArrowDirection  'direction of arrows
@@ -486,7 +485,7 @@ Public Module DimEdFunctions
                     End Select
                 Case DimFunctions.PrefixDiamOn  'Präfix Durchmesser
                     Select Case DimType
-                        Case DimTypeConstants.igLinear  'linear
+                        Case 1  'linear
                             ' The superfix, subfix, prefix and suffix are all cleared first, so
                             ' the new prefix replaces any earlier text instead of adding to it.
                             .SuperfixString = ""
@@ -494,28 +493,28 @@ Public Module DimEdFunctions
                             .PrefixString = ""
                             .SuffixString = ""
                             .PrefixString = "%DI"
-                        Case DimTypeConstants.igRadius, DimTypeConstants.igDiameter, DimTypeConstants.igOrdinate, DimTypeConstants.igAngular  'radial, diameter, ordinate, angular
+                        Case 2, 4, 5, 9  'radial, diameter, ordinate, angular
                             .Style.AutoSuppressDiameter = False
                     End Select
                 Case DimFunctions.PrefixDiamOff  'Präfix Durchmesser aus
                     Select Case DimType
-                        Case DimTypeConstants.igLinear  'linear
+                        Case 1  'linear
                             .SuperfixString = ""
                             .SubfixString = ""
                             .PrefixString = ""
                             .SuffixString = ""
-                        Case DimTypeConstants.igRadius, DimTypeConstants.igDiameter, DimTypeConstants.igOrdinate, DimTypeConstants.igAngular  'radial, diameter, ordinate, angular
+                        Case 2, 4, 5, 9  'radial, diameter, ordinate, angular
                             .Style.AutoSuppressDiameter = True
                     End Select
                 Case DimFunctions.PrefixSquare  'Präfix Quadrat
                     Select Case DimType
-                        Case DimTypeConstants.igLinear  'linear
+                        Case 1  'linear
                             .SuperfixString = ""
                             .SubfixString = ""
                             .PrefixString = ""
                             .SuffixString = ""
                             .PrefixString = "%SQ"
-                        Case DimTypeConstants.igAngular  'angular
+                        Case 9  'angular
                             ' Angular dimensions get the square prefix only when SymbolPosition is
                             ' 1. Otherwise the dimension is left as it was.
                             If .Style.SymbolPosition = 1 Then
@@ -527,7 +526,7 @@ Public Module DimEdFunctions
                             End If
                     End Select
                 Case DimFunctions.PrefixWidthFlats  'Präfix Schlüsselweite
-                    If DimType = DimTypeConstants.igLinear Then  'linear
+                    If DimType = 1 Then  'linear
                         .SuperfixString = ""
                         .SubfixString = ""
                         .PrefixString = ""
@@ -548,7 +547,7 @@ Public Module DimEdFunctions
                     .PrefixString = "Sys"
                 Case DimFunctions.PrefixSphereDiameter  'Präfix Kugeldurchmesser
                     Select Case DimType
-                        Case DimTypeConstants.igLinear, DimTypeConstants.igDiameter, DimTypeConstants.igOrdinate, DimTypeConstants.igAngular  'linear, diameter, ordinate, angular
+                        Case 1, 4, 5, 9  'linear, diameter, ordinate, angular
                             .SuperfixString = ""
                             .SubfixString = ""
                             .PrefixString = ""
@@ -557,14 +556,14 @@ Public Module DimEdFunctions
                     End Select
                 Case DimFunctions.PrefixSphereRadius  'Präfix Kugelradius
                     Select Case DimType
-                        Case DimTypeConstants.igRadius  'radial
+                        Case 2  'radial
                             ' Only the prefix is replaced here. Any existing superfix, subfix and
                             ' suffix stay.
                             .PrefixString = "S"
                     End Select
                 Case DimFunctions.PrefixArcLength  'Präfix Bogenlänge
                     Select Case DimType
-                        Case DimTypeConstants.igArcLength
+                        Case 6
                             .SuperfixString = ""
                             .SubfixString = ""
                             .PrefixString = ""
@@ -573,7 +572,7 @@ Public Module DimEdFunctions
                     End Select
                 Case DimFunctions.PrefixDevelopedLength  'Präfix Abwicklung
                     Select Case DimType
-                        Case DimTypeConstants.igLinear  'linear
+                        Case 1  'linear
                             .SuperfixString = ""
                             .SubfixString = ""
                             .PrefixString = ""
@@ -659,7 +658,7 @@ Public Module DimEdFunctions
                     End Select
                 Case DimFunctions.HoleCallout  'Holecallout
                     Select Case DimType
-                        Case DimTypeConstants.igDiameter, DimTypeConstants.igOrdinate, DimTypeConstants.igLinear, DimTypeConstants.igRadius  'diameter, ordinate, linear, radial
+                        Case 4, 5, 1, 2  'diameter, ordinate, linear, radial
                             ' Only an exact "%TS" prefix is removed. Any other prefix is kept when
                             ' the type changes to 12.
                             If .PrefixString = "%TS" Then
@@ -703,12 +702,12 @@ Public Module DimEdFunctions
                     .Inspection = False
                     .OverrideString = ""
                     .Style.NTSSymbol = 1
-                    .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
-                    .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
+                    .Style.TerminatorType = 2
+                    .Style.OriginTerminatorType = 2
                     .Style.TerminatorDisplay = 3
                     .Style.ProjectionLineDisplay = 3
-                    .Style.OriginTerminatorType = DimTermTypeConstants.igDimTermArrow
-                    .Style.TerminatorType = DimTermTypeConstants.igDimTermArrow
+                    .Style.OriginTerminatorType = 2
+                    .Style.TerminatorType = 2
                     .Style.SymbolPosition = 2
                     .TerminatorPosition = False
                     ' Besides text and style, this also empties both tolerances and the tolerance
