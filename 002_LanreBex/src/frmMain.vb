@@ -81,7 +81,7 @@ Public Class frmMain
 
             ' The value comes back through o and is kept as text. UpdateSheet hands it to
             ' SE_Dimensions.SE_ClassesFile before each redraw.
-            m_SEAppl.GetGlobalParameter(SolidEdgeFramework_VALRETIA.ApplicationGlobalConstants.seApplicationGlobalClassFitsFile, o)
+            m_SEAppl.GetGlobalParameter(CType(99, SolidEdgeFramework_VALRETIA.ApplicationGlobalConstants), o)
             ClassFitFile = CStr(o)
 
             ' The distance unit in force is saved first and then replaced by 17. Every
