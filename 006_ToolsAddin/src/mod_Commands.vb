@@ -122,7 +122,7 @@ Module mod_Commands
     Public Function GenerateEnvironmentCommands(ByVal CurrentEnvironment As String) As Boolean
         Dim m_EnvExist As Boolean
         Dim m_UBoundCommands As Integer
-        Dim m_CommandCounter As Integer = 0           'Zählt die Tools in der Environment um jedes Tool einer eigenen Buttonleistengruppe zuweisen zu können
+        Dim m_CommandCounter As Integer = 0           'Zählt die Befehle in der Environment, die Stelle jedes Befehls in den Befehlslisten
         Dim m_ToolIndex As Integer
         Dim m_ToolCmdIndex As Short
         Dim m_CmdShortName As String
