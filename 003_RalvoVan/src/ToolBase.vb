@@ -171,7 +171,6 @@ Module ToolBase
 #End Region
     Friend Function GetLanguageSource(ByVal Startpath As String) As String
         Dim StartDir As IO.DirectoryInfo
-        Dim Result As String = ""
 
         StartDir = New IO.DirectoryInfo(Startpath)
         Dim LangPath As String
@@ -183,14 +182,12 @@ Module ToolBase
             LangPath = StartDir.FullName
         End If
         LangPath &= "\Languages"
-        Result = LangPath
         StartDir = Nothing
-        Return Result
+        Return LangPath
     End Function
     Friend Function RegistryPath() As String
         ' Changing MY_SE_VERSION moves the settings to a different key.
-        Dim RegPath As String = "PBU\SE Tools\Version " & CStr(MY_SE_VERSION) & "\Tools\DimEd"
-        Return RegPath
+        Return "PBU\SE Tools\Version " & CStr(MY_SE_VERSION) & "\Tools\DimEd"
     End Function
     ''' <summary>
     ''' this is passed ByVal, so only the local copy is cleared; the caller's variable still holds
