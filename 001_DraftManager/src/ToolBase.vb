@@ -21,11 +21,11 @@ Module ToolBase
 ' 31.07.2018  Teamcenter Support
 '*****************************************************************************************
 'Tool Name and Version
-Public Const MY_SE_VERSION As Integer = 105
 ''' <summary>
 ''' Compared with the major part of the Solid Edge version in CheckSEVersion and built into
 ''' RegistryPath, so changing it affects both.
 ''' </summary>
+Public Const MY_SE_VERSION As Integer = 105
 Public Const MY_SE_VERSION_STR As String = "105"
 Public Const MY_TOOL_INDEX As Integer = 10
 Public Const MY_SHORT_NAME As String = "DftMgr"
